@@ -591,10 +591,15 @@ Partial Public Class FTPClient
 #End Region
 
     Private Delegate Sub AddNewTabPageDelegate(ByVal list As FTPdirectory)
-    Private Delegate Sub AddProgresBarrDelegate(ByVal fileordir As String, ByVal status As String, ByVal percents As Long, ByVal dataread As Long, ByVal index As Integer)
-    Private Delegate Sub AddProgressForDownloadDelegate(ByVal fileordir As String, ByVal status As String, ByVal percents As Long, ByVal dataread As Long)
     Private Delegate Sub DoLoadLvDelegate(ByVal theListview As Object)
     Private Delegate Sub DoubleClickListDelegate(ByVal list As FTPdirectory)
-    Private Delegate Sub DragAddProgresBarDelegate(ByVal fileordir As String, ByVal status As String, ByVal percents As Long, ByVal dataread As Long, ByVal index As Integer)
+    Private Delegate Sub RefreshListAfterChangedPermissionDelegate(ByVal list As FTPdirectory)
+    Private Delegate Sub RefreshListAfterDeleteFileDelegate(ByVal list As FTPdirectory)
+    Private Delegate Sub RefreshListAfterRenameFolderDelegate(ByVal list As FTPdirectory)
+    Private Delegate Sub RefreshListAfterDownloadFileDelegate(ByVal list As FTPdirectory)
+    Private Delegate Sub RefreshListAfterCreatingNewFolderDelegate(ByVal list As FTPdirectory)
+    Private Delegate Sub GoBackwardListFilesDelegate(ByVal list As FTPdirectory)
+    Private Delegate Sub MakeItDefaultDelegate(ByVal cursor As Cursor)
+    Private Delegate Sub FTPProgressDelegate(ByVal e As Utilities.FTP.FTPclient.FTPProgressEventArgs)
 
 End Class

@@ -401,7 +401,6 @@ Partial Public Class FTPClient
 #Region "Refresh List, Backwards && Forwards"
 
 #Region "Refresh List After Download"
-   Delegate Sub RefreshListAfterUploadFileDelegate(ByVal list As FTPdirectory)
    ''' <summary>
    ''' Same rebuild as after drag and drop, but it keeps the list in downFileListview.
    ''' </summary>
