@@ -512,16 +512,20 @@ Partial Public Class FTPClient
             Else
                 Dim rc As Byte() = New [Byte](1024) {}
                 Dim ascii As New ASCIIEncoding()
-                rc = ascii.GetBytes("USER " + user + Environment.NewLine) 'write (send) command 'USER' with its argument or parameter (username) to ftp server
+                rc = ascii.GetBytes("USER " + user + vbCrLf) 'write (send) command 'USER' with its argument or parameter (username) to ftp server
                 ns.Write(rc, 0, rc.Length)
-                rc = ascii.GetBytes("PASS " + pwd + Environment.NewLine) 'write (send) command 'PASS' with its parameter (password) to ftp server
+                sr.ReadLine()
+                rc = ascii.GetBytes("PASS " + pwd + vbCrLf) 'write (send) command 'PASS' with its parameter (password) to ftp server
                 ns.Write(rc, 0, rc.Length)
+                sr.ReadLine()
 
                 Try
-                    rc = ascii.GetBytes("LIST" + Environment.NewLine) 'write (send) command 'LIST' to the ftp server to list the content of the current directory
+                    rc = ascii.GetBytes("LIST" + vbCrLf) 'write (send) command 'LIST' to the ftp server to list the content of the current directory
                     ns.Write(rc, 0, rc.Length)
-                    rc = ascii.GetBytes("CHMOD " & chmodcommand & " " & target & Environment.NewLine)
+                    sr.ReadLine()
+                    rc = ascii.GetBytes("SITE CHMOD " & chmodcommand & " " & target & vbCrLf)
                     ns.Write(rc, 0, rc.Length)
+                    sr.ReadLine()
 
                 Catch socketExc As System.Net.Sockets.SocketException
                     MessageBox.Show(socketExc.Message, "socket exception")

@@ -202,7 +202,8 @@ Partial Public Class FTPClient
         End Try
     End Sub
 
-    Private Sub FTPClient_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub FTPClient_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
+        OnExitAbortEvertything()
         ' With no tabs open the saved file is removed, so the next start opens no connections.
         If theTabHolder.TabPages.Count <> 0 Then
             SaveConns()
@@ -216,7 +217,7 @@ Partial Public Class FTPClient
 
 #End Region
 
-    Private Sub MainForm_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MainForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Control.CheckForIllegalCrossThreadCalls = False
         PublicVariables.CurrentLanguage = PublicVariables.findLanguage()
         ci = PublicVariables.CurrentLanguage

@@ -32,6 +32,10 @@ Partial Public Class FTPClient
 #Region "FileTransfer"
 #Region "UploadFile"
     Private Sub DoUploadFile()
+        If chkEncrypt.Checked Then
+            DoEncryptedUpload()
+            Exit Sub
+        End If
         If lv1.SelectedItems.Count > 0 Then
             ' The loop variable is the field lvitem, so after the loop it holds the last selected
             ' item.

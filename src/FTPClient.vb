@@ -65,7 +65,7 @@ Partial Class FTPClient
     Private iSeconds As Integer
 
     'Image loading delegate
-    Private CallLoadImage As MethodInvoker
+    Private CallLoadImage As New MethodInvoker(AddressOf LoadImage)
 
     '-----------------------------UPLOAD----------------------------
     Private dragDropFiles() As String    'array of uploaded files via DragAndDrop
