@@ -16,6 +16,7 @@ start_mariadb() {
     for _ in $(seq 60); do mysqladmin ping >/dev/null 2>&1 && break; sleep 1; done
   fi
   mysql -uroot < src/Database/schema.sql
+  (echo "SET @banners='file://$ROOT/src/Database/banners';"; cat src/Database/example-member.sql) | mysql -uroot ftpupgradekit
 }
 
 start_ftp() {

@@ -402,7 +402,7 @@ Partial Public Class FTPClient
         Try
             GetCredentialsAndPath()
             StartChangingPermission()
-            ChangePermission(cnhPermServer, cnhPermUser, cnhPermPass, Convert.ToInt32(logintracktxtPort.EditValue.ToString()), cnhPermTarget, PublicVariables.intCommand, False)
+            ChangePermission(cnhPermServer, cnhPermUser, cnhPermPass, System.Convert.ToInt32(logintracktxtPort.EditValue.ToString()), cnhPermTarget, PublicVariables.intCommand, False)
             Dim tempPermFTPClient As New FtpUpgradeKit.Utilities.FTP.FTPclient(cnhPermServer, cnhPermUser, cnhPermPass, False)
             Dim Permlist As FTPdirectory = tempPermFTPClient.ListDirectoryDetail(chnPermSemiTarget, False)
             RefreshListAfterChangedPermission(Permlist)

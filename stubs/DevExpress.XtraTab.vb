@@ -1,0 +1,152 @@
+' Stand-in for the DevExpress UI suite (library "DevExpress"), namespaces DevExpress.XtraTab (with
+' XtraTab.ViewInfo) and DevExpress.XtraTabbedMdi: a small working replacement over the plain
+' Windows Forms TabControl, written from this project's callers, with only the members they use.
+
+Namespace DevExpress.XtraTab
+
+    ''' <summary>A tab page; while PageEnabled is False it can't be selected and its controls are disabled.</summary>
+    Public Class XtraTabPage
+        Inherits TabPage
+
+        Private m_PageEnabled As Boolean = True
+
+        Public Property PageEnabled As Boolean
+            Get
+                Return m_PageEnabled
+            End Get
+            Set(ByVal value As Boolean)
+                m_PageEnabled = value
+                Enabled = value
+            End Set
+        End Property
+    End Class
+
+    Public Class TabPageChangedEventArgs
+        Inherits EventArgs
+
+        Public Sub New(ByVal prevPage As XtraTabPage, ByVal page As XtraTabPage)
+            Me.PrevPage = prevPage
+            Me.Page = page
+        End Sub
+
+        Public ReadOnly Property PrevPage As XtraTabPage
+        Public ReadOnly Property Page As XtraTabPage
+    End Class
+
+    Public Delegate Sub TabPageChangedEventHandler(ByVal sender As Object, ByVal e As TabPageChangedEventArgs)
+
+    ''' <summary>The pages of an XtraTabControl, in tab order.</summary>
+    Public Class XtraTabPageCollection
+        Implements IEnumerable
+
+        Private ReadOnly owner As TabControl
+
+        Friend Sub New(ByVal owner As TabControl)
+            Me.owner = owner
+        End Sub
+
+        Public ReadOnly Property Count As Integer
+            Get
+                Return owner.TabPages.Count
+            End Get
+        End Property
+
+        Default Public ReadOnly Property Item(ByVal index As Integer) As XtraTabPage
+            Get
+                Return CType(owner.TabPages(index), XtraTabPage)
+            End Get
+        End Property
+
+        Public Sub Add(ByVal page As XtraTabPage)
+            owner.TabPages.Add(page)
+        End Sub
+
+        Public Sub Remove(ByVal page As XtraTabPage)
+            owner.TabPages.Remove(page)
+        End Sub
+
+        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
+            Return owner.TabPages.GetEnumerator()
+        End Function
+    End Class
+
+    ''' <summary>
+    ''' A tab control of XtraTabPages. SelectedPageChanged is raised when another page is selected;
+    ''' a page with PageEnabled False is refused.
+    ''' </summary>
+    Public Class XtraTabControl
+        Inherits TabControl
+        Implements ISupportInitialize
+
+        Private prevPage As XtraTabPage
+
+        Public Event SelectedPageChanged As TabPageChangedEventHandler
+
+        Public Sub New()
+            TabPages = New XtraTabPageCollection(Me)
+        End Sub
+
+        Public Shadows ReadOnly Property TabPages As XtraTabPageCollection
+
+        Public Property SelectedTabPage As XtraTabPage
+            Get
+                Return TryCast(SelectedTab, XtraTabPage)
+            End Get
+            Set(ByVal value As XtraTabPage)
+                SelectedTab = value
+            End Set
+        End Property
+
+        Public Property SelectedTabPageIndex As Integer
+            Get
+                Return SelectedIndex
+            End Get
+            Set(ByVal value As Integer)
+                SelectedIndex = value
+            End Set
+        End Property
+
+        Protected Overrides Sub OnSelecting(ByVal e As TabControlCancelEventArgs)
+            Dim page As XtraTabPage = TryCast(e.TabPage, XtraTabPage)
+            If page IsNot Nothing AndAlso Not page.PageEnabled Then e.Cancel = True
+            MyBase.OnSelecting(e)
+        End Sub
+
+        Protected Overrides Sub OnSelectedIndexChanged(ByVal e As EventArgs)
+            MyBase.OnSelectedIndexChanged(e)
+            Dim page As XtraTabPage = SelectedTabPage
+            If page IsNot prevPage Then
+                Dim args As New TabPageChangedEventArgs(prevPage, page)
+                prevPage = page
+                RaiseEvent SelectedPageChanged(Me, args)
+            End If
+        End Sub
+
+        Public Sub BeginInit() Implements ISupportInitialize.BeginInit
+        End Sub
+
+        Public Sub EndInit() Implements ISupportInitialize.EndInit
+        End Sub
+    End Class
+
+End Namespace
+
+Namespace DevExpress.XtraTab.ViewInfo
+
+    ''' <summary>The project imports this namespace and uses nothing from it; this marks that it exists.</summary>
+    Public NotInheritable Class NamespaceMarker
+        Private Sub New()
+        End Sub
+    End Class
+
+End Namespace
+
+Namespace DevExpress.XtraTabbedMdi
+
+    ''' <summary>The project imports this namespace and uses nothing from it; this marks that it exists.</summary>
+    Public NotInheritable Class NamespaceMarker
+        Private Sub New()
+        End Sub
+    End Class
+
+End Namespace
