@@ -212,7 +212,6 @@ Partial Public Class FTPClient
                 File.Delete(Path.Combine(Application.StartupPath, "Lastconnection.xml"))
             End If
         End If
-        Application.Exit()
     End Sub
 
 #End Region

@@ -331,31 +331,46 @@ Namespace DevExpress.XtraBars
 
         Friend Overrides Function CreateStripItem(ByVal kind As StripKind) As ToolStripItem
             Dim t As ToolStripItem
-            If TypeOf Edit Is RepositoryItemCheckEdit Then
-                Dim box As New CheckBox With {.Text = CType(Edit, RepositoryItemCheckEdit).Caption, .BackColor = Color.Transparent}
-                AddHandler box.CheckedChanged, Sub(sender As Object, e As EventArgs) TakeValue(box.Checked)
-                t = New ToolStripControlHost(box)
-            ElseIf TypeOf Edit Is RepositoryItemComboBox Then
-                Dim combo As New ToolStripComboBox With {.DropDownStyle = ComboBoxStyle.DropDown}
+            If TypeOf Edit Is RepositoryItemComboBox Then
+                Dim combo As New ToolStripComboBox With {.DropDownStyle = ComboBoxStyle.DropDown, .Width = Width}
                 AddHandler combo.TextChanged, Sub(sender As Object, e As EventArgs) TakeValue(combo.Text)
                 t = combo
+            ElseIf TypeOf Edit Is RepositoryItemCheckEdit Then
+                Dim box As New CheckBox With {.Text = CType(Edit, RepositoryItemCheckEdit).Caption, .BackColor = Color.Transparent}
+                AddHandler box.CheckedChanged, Sub(sender As Object, e As EventArgs) TakeValue(box.Checked)
+                t = New FixedWidthHost(box, Width)
             Else
-                Dim box As New ToolStripTextBox
+                Dim box As New TextBox
                 Dim settings As RepositoryItemTextEdit = TryCast(Edit, RepositoryItemTextEdit)
                 If settings IsNot Nothing Then
-                    box.TextBox.PasswordChar = settings.PasswordChar
+                    box.PasswordChar = settings.PasswordChar
                     AddHandler box.KeyPress, Sub(sender As Object, e As KeyPressEventArgs) e.Handled = Not settings.Accepts(e.KeyChar)
                 End If
                 AddHandler box.TextChanged, Sub(sender As Object, e As EventArgs) TakeValue(box.Text)
-                t = box
+                t = New FixedWidthHost(box, Width)
             End If
-            t.AutoSize = False
-            t.Width = Width
             Show(t)
             updating = True
             ShowValue(t)
             updating = False
             Return t
+        End Function
+    End Class
+
+    ''' <summary>Holds an edit box on a bar at the item's Width (Mono sizes hosted text boxes by their text).</summary>
+    Friend Class FixedWidthHost
+        Inherits ToolStripControlHost
+
+        Private ReadOnly boxWidth As Integer
+
+        Public Sub New(ByVal box As Control, ByVal boxWidth As Integer)
+            MyBase.New(box)
+            Me.boxWidth = boxWidth
+            Width = boxWidth
+        End Sub
+
+        Public Overrides Function GetPreferredSize(ByVal constrainingSize As Size) As Size
+            Return New Size(boxWidth, MyBase.GetPreferredSize(constrainingSize).Height)
         End Function
     End Class
 
@@ -400,6 +415,15 @@ Namespace DevExpress.XtraBars
                 Case Else : strip.Dock = System.Windows.Forms.DockStyle.Top
             End Select
             LinkPersistInfo.Fill(strip.Items, LinksPersistInfo, kind)
+            If kind = StripKind.ToolBar Then
+                ' Tall enough for its tallest item (large glyphs above captions).
+                Dim height As Integer = strip.Height
+                For Each t As ToolStripItem In strip.Items
+                    height = Math.Max(height, t.GetPreferredSize(Size.Empty).Height + t.Margin.Vertical + strip.Padding.Vertical)
+                Next
+                strip.AutoSize = False
+                strip.Height = height
+            End If
             Return strip
         End Function
     End Class
@@ -407,6 +431,10 @@ Namespace DevExpress.XtraBars
     ''' <summary>Marks an edge of the form for the bars; the strips themselves are put on the form by the BarManager.</summary>
     Public Class BarDockControl
         Inherits Control
+
+        Public Sub New()
+            Visible = False
+        End Sub
     End Class
 
     ''' <summary>

@@ -93,7 +93,7 @@ Namespace DevExpress.XtraTab
                 Return TryCast(SelectedTab, XtraTabPage)
             End Get
             Set(ByVal value As XtraTabPage)
-                SelectedTab = value
+                If value Is Nothing OrElse value.PageEnabled Then SelectedTab = value
             End Set
         End Property
 
@@ -102,7 +102,7 @@ Namespace DevExpress.XtraTab
                 Return SelectedIndex
             End Get
             Set(ByVal value As Integer)
-                SelectedIndex = value
+                If value < 0 OrElse value >= TabCount OrElse TabPages(value).PageEnabled Then SelectedIndex = value
             End Set
         End Property
 
@@ -114,6 +114,16 @@ Namespace DevExpress.XtraTab
 
         Protected Overrides Sub OnSelectedIndexChanged(ByVal e As EventArgs)
             MyBase.OnSelectedIndexChanged(e)
+            CheckSelection()
+        End Sub
+
+        Protected Overrides Sub OnControlAdded(ByVal e As ControlEventArgs)
+            MyBase.OnControlAdded(e)
+            CheckSelection()
+        End Sub
+
+        ''' <summary>Raises SelectedPageChanged when the selected page is not the one seen last.</summary>
+        Private Sub CheckSelection()
             Dim page As XtraTabPage = SelectedTabPage
             If page IsNot prevPage Then
                 Dim args As New TabPageChangedEventArgs(prevPage, page)
