@@ -170,7 +170,7 @@ Partial Class FTPClient
     Private m_Servername As String
     Private m_UserName As String
     Private m_Password As String
-    Private iImg As Integer
+    Private iImg As Integer = 1 'ImageList1 starts with the folder icon at index 0
     Private iName As Integer
     '---------------------------FIELD ITEMS track----------------------------
     Private fieldServer As String

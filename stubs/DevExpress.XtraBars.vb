@@ -5,7 +5,6 @@
 ' ToolStrips. Each bar item becomes a strip item that follows its Caption, Glyph, Enabled and
 ' Visibility at once; a click raises ItemClick (never while the item is disabled).
 
-Imports DevExpress.Utils
 Imports DevExpress.XtraEditors.Controls
 Imports DevExpress.XtraEditors.Repository
 

@@ -3,7 +3,6 @@
 ' Forms, written from this project's callers, with only the members they use. Each editor is the
 ' plain Windows Forms control it resembles; its Properties (a repository item) are shown on it.
 
-Imports System.Collections.ObjectModel
 Imports DevExpress.Utils
 Imports DevExpress.LookAndFeel
 Imports DevExpress.XtraEditors.Repository

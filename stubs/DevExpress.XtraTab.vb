@@ -79,6 +79,7 @@ Namespace DevExpress.XtraTab
         Implements ISupportInitialize
 
         Private prevPage As XtraTabPage
+        Private reselecting As Boolean
 
         Public Event SelectedPageChanged As TabPageChangedEventHandler
 
@@ -108,7 +109,7 @@ Namespace DevExpress.XtraTab
 
         Protected Overrides Sub OnSelecting(ByVal e As TabControlCancelEventArgs)
             Dim page As XtraTabPage = TryCast(e.TabPage, XtraTabPage)
-            If page IsNot Nothing AndAlso Not page.PageEnabled Then e.Cancel = True
+            If page IsNot Nothing AndAlso Not page.PageEnabled AndAlso Not reselecting Then e.Cancel = True
             MyBase.OnSelecting(e)
         End Sub
 
@@ -122,10 +123,44 @@ Namespace DevExpress.XtraTab
             CheckSelection()
         End Sub
 
+        Protected Overrides Function CreateControlsInstance() As Control.ControlCollection
+            Return New PageControls(Me)
+        End Function
+
+        ''' <summary>The page controls; after a removal the page selected in its place is shown.</summary>
+        Private Class PageControls
+            Inherits TabControl.ControlCollection
+
+            Private ReadOnly holder As XtraTabControl
+
+            Public Sub New(ByVal owner As XtraTabControl)
+                MyBase.New(owner)
+                holder = owner
+            End Sub
+
+            Public Overrides Sub Remove(ByVal value As Control)
+                MyBase.Remove(value)
+                holder.ShowSelectedPage()
+            End Sub
+        End Class
+
+        Private Sub ShowSelectedPage()
+            Dim index As Integer = SelectedIndex
+            If IsHandleCreated AndAlso index >= 0 AndAlso Not SelectedTab.Visible Then
+                ' Mono keeps the index when the selected page goes, and leaves the page now at that
+                ' index hidden: it is selected again.
+                reselecting = True
+                SelectedIndex = -1
+                SelectedIndex = index
+                reselecting = False
+            End If
+            CheckSelection()
+        End Sub
+
         ''' <summary>Raises SelectedPageChanged when the selected page is not the one seen last.</summary>
         Private Sub CheckSelection()
             Dim page As XtraTabPage = SelectedTabPage
-            If page IsNot prevPage Then
+            If page IsNot prevPage AndAlso Not (reselecting AndAlso page Is Nothing) Then
                 Dim args As New TabPageChangedEventArgs(prevPage, page)
                 prevPage = page
                 RaiseEvent SelectedPageChanged(Me, args)

@@ -14,6 +14,13 @@ Public Module TestSupport
 
     ''' <summary>The texts of the message boxes answered so far (caption and message).</summary>
     Public ReadOnly Answered As New List(Of String)
+    ''' <summary>Exceptions that reached the UI thread's message loop (Application.ThreadException) since the first AnswerDialogs.</summary>
+    Public ReadOnly UiErrors As New List(Of Exception)
+    ''' <summary>
+    ''' What a user types into the next file dialog (Mono shows it as a form of its own) before pressing its
+    ''' Open/Save button; Nothing presses Cancel. A question the dialog asks then ("replace?") gets the AnswerDialogs result.
+    ''' </summary>
+    Public FileDialogAnswer As String
     Private answerWith As DialogResult = DialogResult.OK
     Private answerTimer As System.Windows.Forms.Timer
 
@@ -44,13 +51,27 @@ Public Module TestSupport
             answerTimer = New System.Windows.Forms.Timer With {.Interval = 100}
             AddHandler answerTimer.Tick, AddressOf AnswerOpenDialogs
             answerTimer.Start()
+            AddHandler Application.ThreadException, Sub(sender As Object, e As ThreadExceptionEventArgs) UiErrors.Add(e.Exception)
         End If
     End Sub
     Private answerPrepare As Action(Of Form)
+    Private answeringFile As Boolean
 
     Private Sub AnswerOpenDialogs(ByVal sender As Object, ByVal e As EventArgs)
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
             If Not f.Modal OrElse Not f.Visible Then Continue For
+            Dim owner As FieldInfo = f.GetType.GetField("owner", BindingFlags.Instance Or BindingFlags.NonPublic)
+            Dim fileDialog As FileDialog = If(owner Is Nothing, Nothing, TryCast(owner.GetValue(f), FileDialog))
+            If fileDialog IsNot Nothing Then
+                ' The button's handler may ask a question, answered by a nested tick meanwhile.
+                If answeringFile Then Continue For
+                answeringFile = True
+                Answered.Add(fileDialog.Title)
+                Field(Of ComboBox)(fileDialog, "fileNameComboBox").Text = FileDialogAnswer
+                Field(Of Button)(fileDialog, If(FileDialogAnswer Is Nothing, "cancelButton", "openSaveButton")).PerformClick()
+                answeringFile = False
+                Continue For
+            End If
             Dim texts As New List(Of String) From {f.Text}
             For Each fi As FieldInfo In f.GetType.GetFields(BindingFlags.Instance Or BindingFlags.NonPublic)
                 If fi.FieldType Is GetType(String) AndAlso fi.DeclaringType Is f.GetType Then texts.Add(CStr(fi.GetValue(f)))

@@ -1,0 +1,359 @@
+Imports System.Reflection
+Imports System.Threading
+Imports DevExpress.XtraBars
+Imports DevExpress.XtraEditors
+Imports DevExpress.XtraTab
+Imports FtpUpgradeKit
+Imports FtpUpgradeKit.Utilities
+
+''' <summary>
+''' Drives the main window (FTPClient) as a user does after logging in as the demo member: the top bar,
+''' menus, tool bar, context menu, the local tree and lists, answering its dialogs.
+''' </summary>
+Friend Module MainWindowDriver
+    ''' <summary>A file beside the program (where it keeps Language.txt, Skin.txt, Lastconnection.xml).</summary>
+    Public Function Beside(ByVal name As String) As String
+        Return Path.Combine(Application.StartupPath, name)
+    End Function
+
+    ''' <summary>What the login window learns about the demo member, read as it reads it.</summary>
+    Public Sub LoginAsDemo()
+        Dim cmd As New MySql.Data.MySqlClient.MySqlCommand("SELECT CustomerID, CustomerNickName, CustomerEncryptionKey, ApplicationName, CustomerUniqueID, CustomerUpgrade FROM Members WHERE CustomerUserName = @u", PublicVariables.mysqlcon)
+        cmd.Parameters.AddWithValue("@u", "demo")
+        PublicVariables.mysqlcon.Open()
+        Try
+            Using r As Data.IDataReader = cmd.ExecuteReader()
+                r.Read()
+                PublicVariables.Customer_ID = r.GetInt32(0)
+                PublicVariables.CustomerNickName = r.GetString(1)
+                PublicVariables.EncryptionKEY = r.GetString(2)
+                PublicVariables.ApplicationName = r.GetString(3)
+                PublicVariables.CustomerUniqueID = r.GetString(4)
+                PublicVariables.CustomerUpgrade = r.GetString(5)
+            End Using
+        Finally
+            PublicVariables.mysqlcon.Close()
+        End Try
+    End Sub
+
+    ''' <summary>Opens the main window as the login does, and lets its Load run.</summary>
+    Public Function OpenMain() As FTPClient
+        Dim f As New FTPClient
+        f.Text = PublicVariables.ApplicationName
+        f.Show()
+        Pump(0.5)
+        Return f
+    End Function
+
+    ''' <summary>Clicks a tool bar or menu item, a context menu item or a button of the window.</summary>
+    Public Sub Click(ByVal f As FTPClient, ByVal name As String)
+        Dim c As Object = Field(Of Object)(f, name)
+        If TypeOf c Is BarItem Then
+            CType(c, BarItem).PerformClick()
+        ElseIf TypeOf c Is ToolStripItem Then
+            CType(c, ToolStripItem).PerformClick()
+        Else
+            CType(c, Button).PerformClick()
+        End If
+    End Sub
+
+    Public Function Tabs(ByVal f As FTPClient) As XtraTabControl
+        Return Field(Of XtraTabControl)(f, "theTabHolder")
+    End Function
+
+    ''' <summary>The selected tab's list of the server's files.</summary>
+    Public Function ServerList(ByVal f As FTPClient) As ListView
+        Return Tabs(f).SelectedTabPage.Controls.OfType(Of ListView).First(Function(l) l.Name.StartsWith("ServerFiles"))
+    End Function
+
+    ''' <summary>The selected tab's box with the server folder shown.</summary>
+    Public Function PathBox(ByVal f As FTPClient) As ComboBoxEdit
+        Return Tabs(f).SelectedTabPage.Controls.OfType(Of PanelControl).First.Controls.OfType(Of ComboBoxEdit).First
+    End Function
+
+    Public Function Names(ByVal lv As ListView) As List(Of String)
+        Return lv.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToList
+    End Function
+
+    Public Function Row(ByVal lv As ListView, ByVal name As String) As String()
+        Return lv.Items.Cast(Of ListViewItem).First(Function(i) i.Text = name).SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text).ToArray
+    End Function
+
+    ''' <summary>Fills the top bar and clicks the given connect item; waits for the new tab.</summary>
+    Public Sub Connect(ByVal f As FTPClient, ByVal address As String, Optional ByVal item As String = "logintrackbtnGo")
+        Dim before As Integer = Tabs(f).TabPages.Count
+        Field(Of BarEditItem)(f, "logintrackComboURL").EditValue = address
+        Field(Of BarEditItem)(f, "logintracktxtUsername").EditValue = FtpUser
+        Field(Of BarEditItem)(f, "logintracktxtPassword").EditValue = FtpPass
+        Click(f, item)
+        Assert.True(WaitFor(Function() Tabs(f).TabPages.Count = before + 1), "no tab for " & address & ": " & String.Join(" / ", Answered))
+        Pump(0.2)
+    End Sub
+
+    ''' <summary>Selects exactly the named rows of a list.</summary>
+    Public Sub SelectRows(ByVal lv As ListView, ByVal ParamArray names As String())
+        For Each i As ListViewItem In lv.Items
+            i.Selected = names.Contains(i.Text)
+        Next
+    End Sub
+
+    ''' <summary>Double-clicks a list as its wired DoubleClick handlers see it.</summary>
+    Public Sub DoubleClick(ByVal c As Control)
+        CallPrivate(c, "OnDoubleClick", EventArgs.Empty)
+    End Sub
+
+    ''' <summary>Picks the folder in the local tree and selects the named items in the local list.</summary>
+    Public Sub PickLocal(ByVal f As FTPClient, ByVal folder As String, ByVal ParamArray names As String())
+        Field(Of Jugoars.ExpTree)(f, "ExpTree1").ExpandANode(New Jugoars.CShItem(folder))
+        Dim lv1 As ListView = Field(Of ListView)(f, "lv1")
+        Assert.True(WaitFor(Function() lv1.Items.Count > 0 AndAlso CType(lv1.Items(0).Tag, Jugoars.CShItem).Path.StartsWith(folder)))
+        Pump(0.3)
+        SelectRows(lv1, names)
+    End Sub
+
+    ''' <summary>The transfer list.</summary>
+    Public Function Transfers(ByVal f As FTPClient) As ListView
+        Return Field(Of ListView)(f, "ListView1")
+    End Function
+
+    ''' <summary>Waits for the window's worker threads (they call back into it), then disposes it.</summary>
+    Public Sub CloseMain(ByVal f As FTPClient)
+        If f.IsDisposed Then Return
+        Field(Of Windows.Forms.Timer)(f, "tmrRotatorBanner").Enabled = False
+        For Each fi As FieldInfo In GetType(FTPClient).GetFields(BindingFlags.Instance Or BindingFlags.NonPublic).Where(Function(x) x.FieldType Is GetType(Thread))
+            Dim t As Thread = CType(fi.GetValue(f), Thread)
+            If t IsNot Nothing Then WaitFor(Function() Not t.IsAlive, 30)
+        Next
+        Pump(0.3)
+        f.Dispose()
+    End Sub
+
+    ''' <summary>An executable that notes it was started in marker; a stand-in for a member's or affiliate's address.</summary>
+    Public Function Opener(ByVal marker As String) As String
+        Dim script As String = Path.Combine(NewLocalFolder(), "open.sh")
+        File.WriteAllText(script, "#!/bin/sh" & vbLf & "echo started > '" & marker & "'" & vbLf)
+        Process.Start("chmod", "+x " & script).WaitForExit()
+        Return script
+    End Function
+
+    ''' <summary>A file's mode on this machine as octal digits, e.g. "644".</summary>
+    Public Function Mode(ByVal file As String) As String
+        Dim p As Process = Process.Start(New ProcessStartInfo("stat", "-c %a " & file) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim text As String = p.StandardOutput.ReadToEnd.Trim
+        p.WaitForExit()
+        Return text
+    End Function
+End Module
+
+''' <summary>Jobs 7 to 23 of JOBS.md: browsing, connecting, transfers and the remote file and folder commands.</summary>
+Public Class MainWindowTests
+    Implements IDisposable
+
+    Private ReadOnly saved As New Dictionary(Of String, String)
+    Private ReadOnly culture As Globalization.CultureInfo = Thread.CurrentThread.CurrentUICulture
+    Private ReadOnly folders As New List(Of String)
+
+    Public Sub New()
+        For Each name As String In {"Language.txt", "Skin.txt", "Lastconnection.xml"}
+            saved(name) = If(File.Exists(Beside(name)), File.ReadAllText(Beside(name)), Nothing)
+        Next
+        File.Delete(Beside("Lastconnection.xml"))
+        AnswerDialogs(DialogResult.OK)
+        Answered.Clear()
+        UiErrors.Clear()
+        LoginAsDemo()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each f As FTPClient In Application.OpenForms.OfType(Of FTPClient).ToList
+            CloseMain(f)
+        Next
+        For Each entry As KeyValuePair(Of String, String) In saved
+            If entry.Value Is Nothing Then File.Delete(Beside(entry.Key)) Else File.WriteAllText(Beside(entry.Key), entry.Value)
+        Next
+        Thread.CurrentThread.CurrentUICulture = culture
+        FileDialogAnswer = Nothing
+        For Each folder As String In folders
+            If Directory.Exists(folder) Then Directory.Delete(folder, True)
+        Next
+        Dim errors As String = String.Join(" / ", UiErrors.Select(Function(e) e.Message))
+        UiErrors.Clear()
+        Assert.True(errors = "", "exceptions in the window's handlers: " & errors)
+    End Sub
+
+    ''' <summary>A new folder on the test FTP server, removed after the test; "/name/".</summary>
+    Private Function Remote() As String
+        Dim name As String = NewFtpFolder()
+        folders.Add(FtpRoot & name)
+        Return name
+    End Function
+
+    ''' <summary>A new local folder with files (name, content), removed after the test.</summary>
+    Private Function Local(ByVal ParamArray files As String()) As String
+        Dim dir As String = NewLocalFolder(files)
+        folders.Add(dir)
+        Return dir
+    End Function
+
+    <Fact>
+    Public Sub Job07_LocalFolderListsItsItemsAndOpensThemOnDoubleClick()
+        Dim dir As String = Local("a.txt", New String("x"c, 5120), "b.txt", "hello", ".hidden", "h")
+        File.SetAttributes(Path.Combine(dir, "b.txt"), FileAttributes.ReadOnly)
+        Directory.CreateDirectory(Path.Combine(dir, "sub"))
+        Dim marker As String = Path.Combine(dir, "started")
+        File.Copy(Opener(marker), Path.Combine(dir, "sub", "run.sh"))
+        Dim f As FTPClient = OpenMain()
+        PickLocal(f, dir)
+        Dim lv1 As ListView = Field(Of ListView)(f, "lv1")
+
+        Assert.Equal({"sub", ".hidden", "a.txt", "b.txt"}, Names(lv1).ToArray)
+        Assert.Equal({"a.txt", "", "5 KB", "TXT File", CStr(File.GetLastWriteTime(Path.Combine(dir, "a.txt")))}, Row(lv1, "a.txt"))
+        Assert.Equal({"b.txt", "R", "5 Bytes", "TXT File"}, Row(lv1, "b.txt").Take(4).ToArray)
+        Assert.Equal("H", Row(lv1, ".hidden")(1))
+        Assert.Equal("File Folder", Row(lv1, "sub")(3))
+        Assert.Equal(dir & "                 1 Directories 3 Files", Field(Of BarStaticItem)(f, "statusBarShowInfo").Caption)
+
+        SelectRows(lv1, "sub")
+        DoubleClick(lv1)
+        Assert.True(WaitFor(Function() Names(lv1).SequenceEqual({"run.sh"})))
+        Assert.StartsWith(Path.Combine(dir, "sub") & " ", Field(Of BarStaticItem)(f, "statusBarShowInfo").Caption)
+        Pump(0.3)
+        SelectRows(lv1, "run.sh")
+        DoubleClick(lv1)
+        Assert.True(WaitFor(Function() File.Exists(marker), 5), "the file was not started: " & String.Join(" / ", Answered))
+    End Sub
+
+    <Fact>
+    Public Sub Job08_GoConnectButtonAndFileConnectEachOpenATabOnTheServerRoot()
+        Dim folder As String = Remote()
+        Directory.CreateDirectory(FtpRoot & folder & "sub")
+        File.WriteAllText(FtpRoot & folder & "r.txt", "r")
+        Dim f As FTPClient = OpenMain()
+        Assert.True(Field(Of PanelControl)(f, "panelBlankConnection").Visible)
+        Assert.False(Field(Of BarItem)(f, "toolBarUpload").Enabled)
+
+        For Each item As String In {"logintrackbtnGo", "toolBarConnect", "submenuConnect"}
+            Connect(f, "127.0.0.1" & folder, item)
+            Assert.Equal("127.0.0.1" & folder, Tabs(f).SelectedTabPage.Text)
+            Assert.Equal("/", PathBox(f).Text)
+            Assert.Equal({"sub", "r.txt"}, Names(ServerList(f)).ToArray)
+            Assert.Equal("Folder", Row(ServerList(f), "sub")(2))
+            Assert.Equal({"r.txt", " KB", "File"}, Row(ServerList(f), "r.txt").Take(3).ToArray)
+        Next
+        Assert.Equal(3, Tabs(f).TabPages.Count)
+        Assert.False(Field(Of PanelControl)(f, "panelBlankConnection").Visible)
+        Assert.True(Field(Of BarItem)(f, "toolBarUpload").Enabled)
+        Assert.Empty(Answered)
+    End Sub
+
+    <Fact>
+    Public Sub Job08_EmptyAddressUnknownHostAndWrongPasswordEachGetTheirMessage()
+        Dim f As FTPClient = OpenMain()
+        Click(f, "logintrackbtnGo")
+        Assert.Equal({"Please enter the server URL to the Address field"}, Answered.ToArray)
+
+        Answered.Clear()
+        Field(Of BarEditItem)(f, "logintrackComboURL").EditValue = "no-such-host.invalid"
+        Field(Of BarEditItem)(f, "logintracktxtUsername").EditValue = FtpUser
+        Field(Of BarEditItem)(f, "logintracktxtPassword").EditValue = FtpPass
+        Click(f, "logintrackbtnGo")
+        Assert.True(WaitFor(Function() Answered.Count > 0))
+        Dim unknownHost As String = Answered(0)
+
+        Answered.Clear()
+        Field(Of BarEditItem)(f, "logintrackComboURL").EditValue = FtpHost
+        Field(Of BarEditItem)(f, "logintracktxtPassword").EditValue = "wrong"
+        Click(f, "logintrackbtnGo")
+        Assert.True(WaitFor(Function() Answered.Count > 0))
+        Dim wrongPassword As String = Answered(0)
+        Pump(0.5)
+        Assert.Equal(0, Tabs(f).TabPages.Count)
+        Assert.NotEqual(unknownHost, wrongPassword)
+        Assert.Contains("530", wrongPassword)
+    End Sub
+
+    <Fact>
+    Public Sub Job09_EachConnectionHasItsTabAndPickingOnePutsItsLoginBack()
+        Dim one As String = Remote(), two As String = Remote()
+        Dim f As FTPClient = OpenMain()
+        Connect(f, "127.0.0.1" & one)
+        File.WriteAllText(FtpRoot & two & "two.txt", "2")
+        Connect(f, "127.0.0.1" & two)
+        Assert.Equal({"two.txt"}, Names(ServerList(f)).ToArray)
+        Field(Of BarEditItem)(f, "logintrackComboURL").EditValue = ""
+        Field(Of BarEditItem)(f, "logintracktxtUsername").EditValue = ""
+
+        Tabs(f).SelectedTabPageIndex = 0
+        Pump(0.2)
+        Assert.Equal("127.0.0.1" & one, Field(Of BarEditItem)(f, "logintrackComboURL").EditValue)
+        Assert.Equal(FtpUser, Field(Of BarEditItem)(f, "logintracktxtUsername").EditValue)
+        Assert.Equal(FtpPass, Field(Of BarEditItem)(f, "logintracktxtPassword").EditValue)
+        Assert.Empty(Names(ServerList(f)))
+        Tabs(f).SelectedTabPageIndex = 1
+        Pump(0.2)
+        Assert.Equal("127.0.0.1" & two, Field(Of BarEditItem)(f, "logintrackComboURL").EditValue)
+    End Sub
+
+    <Fact>
+    Public Sub Job10_DoubleClickEntersAFolderAndUpGoesBack()
+        Dim folder As String = Remote()
+        Directory.CreateDirectory(FtpRoot & folder & "sub/deeper")
+        File.WriteAllText(FtpRoot & folder & "sub/x.txt", "x")
+        Dim f As FTPClient = OpenMain()
+        Connect(f, "127.0.0.1" & folder)
+        SelectRows(ServerList(f), "sub")
+        DoubleClick(ServerList(f))
+        Assert.True(WaitFor(Function() Names(ServerList(f)).SequenceEqual({"deeper", "x.txt"})))
+        Assert.Equal("/sub/", PathBox(f).Text)
+        Tabs(f).SelectedTabPage.Controls.OfType(Of PanelControl).First.Controls.OfType(Of SimpleButton).First.PerformClick()
+        Assert.True(WaitFor(Function() Names(ServerList(f)).SequenceEqual({"sub"})))
+        Assert.Equal("/", PathBox(f).Text)
+    End Sub
+
+    <Fact>
+    Public Sub Job11_RefreshFromToolBarFileMenuAndContextMenuRelistsTheServer()
+        Dim folder As String = Remote()
+        Dim f As FTPClient = OpenMain()
+        Connect(f, "127.0.0.1" & folder)
+        For Each item As String In {"toolBarRefresh", "submenuRefresh", "contextRefresh"}
+            File.WriteAllText(FtpRoot & folder & item & ".txt", item)
+            Click(f, item)
+            Assert.True(WaitFor(Function() Names(ServerList(f)).Contains(item & ".txt")), item)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub Job12_UploadFromArrowToolBarAndFileMenuWithProgressRows()
+        Dim folder As String = Remote()
+        Dim dir As String = Local("m.txt", "menu", "t.txt", "tool")
+        File.WriteAllBytes(Path.Combine(dir, "big.bin"), Enumerable.Range(0, 1 << 20).Select(Function(i) CByte(i Mod 251)).ToArray)
+        Directory.CreateDirectory(Path.Combine(dir, "tree", "deep"))
+        File.WriteAllText(Path.Combine(dir, "tree", "deep", "d.txt"), "deep")
+        Dim f As FTPClient = OpenMain()
+        Connect(f, "127.0.0.1" & folder)
+
+        PickLocal(f, dir, "big.bin")
+        Click(f, "btnArrowUpdate")
+        Assert.True(WaitFor(Function() Transfers(f).Items.Count > 0))
+        Dim first As String() = Row(Transfers(f), "big.bin")
+        Dim progress As New List(Of String)
+        Assert.True(WaitFor(Function()
+                                If Transfers(f).Items.Count > 0 Then progress.Add(Transfers(f).Items(0).SubItems(2).Text)
+                                Return Names(ServerList(f)).Contains("big.bin")
+                            End Function))
+        Assert.Equal({"big.bin", "Upload ...", "0"}, {first(0), first(1), first(4)})
+        Assert.Contains(progress, Function(p) p <> "0" AndAlso p <> "100")
+        Assert.Equal(File.ReadAllBytes(Path.Combine(dir, "big.bin")), File.ReadAllBytes(FtpRoot & folder & "big.bin"))
+        Assert.Empty(Transfers(f).Items)
+
+        SelectRows(Field(Of ListView)(f, "lv1"), "tree", "t.txt")
+        Click(f, "toolBarUpload")
+        Assert.True(WaitFor(Function() Names(ServerList(f)).Contains("tree") AndAlso Names(ServerList(f)).Contains("t.txt")))
+        Assert.Equal("deep", File.ReadAllText(FtpRoot & folder & "tree/deep/d.txt"))
+
+        SelectRows(Field(Of ListView)(f, "lv1"), "m.txt")
+        Click(f, "submenuUpload")
+        Assert.True(WaitFor(Function() Names(ServerList(f)).Contains("m.txt")))
+        Assert.Equal("menu", File.ReadAllText(FtpRoot & folder & "m.txt"))
+    End Sub
+End Class
