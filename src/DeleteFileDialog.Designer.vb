@@ -65,7 +65,7 @@ Partial Class DeleteFileDialog
         Me.MinimizeBox = False
         Me.Name = "DeleteFileDialog"
         Me.ShowInTaskbar = False
-        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "Delete file"
         Me.ResumeLayout(False)
         Me.PerformLayout()

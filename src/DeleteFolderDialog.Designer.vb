@@ -65,7 +65,7 @@ Partial Class DeleteFolderDialog
         Me.MinimizeBox = False
         Me.Name = "DeleteFolderDialog"
         Me.ShowInTaskbar = False
-        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "Delete folder"
         Me.ResumeLayout(False)
         Me.PerformLayout()

@@ -75,7 +75,7 @@ Partial Class NewFolderDialog
         Me.MinimizeBox = False
         Me.Name = "NewFolderDialog"
         Me.ShowInTaskbar = False
-        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "New folder"
         CType(Me.txtNewFolder.Properties, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)

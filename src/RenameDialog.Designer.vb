@@ -75,7 +75,7 @@ Partial Class RenameDialog
         Me.MinimizeBox = False
         Me.Name = "RenameDialog"
         Me.ShowInTaskbar = False
-        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "Rename"
         CType(Me.txtNewName.Properties, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
