@@ -68,8 +68,8 @@ Partial Public Class FTPClient
 
    Private Sub UploadEntireFoldersD(ByVal folder As String)
       Dim source As New DirectoryInfo(folder)
-      ' updFilePath is the remote parent for the top dropped folder.
-      UploadEntireFoldersD(source, updFilePath)
+      ' dragFilePath is the remote parent for the top dropped folder.
+      UploadEntireFoldersD(source, dragFilePath)
    End Sub
 
    Private Sub ListView_DragDrop(ByVal sender As Object, _

@@ -371,6 +371,14 @@ Namespace DevExpress.XtraBars
         Public Overrides Function GetPreferredSize(ByVal constrainingSize As Size) As Size
             Return New Size(boxWidth, MyBase.GetPreferredSize(constrainingSize).Height)
         End Function
+
+        ''' <summary>
+        ''' Mono's host disposes its box from the finalizer too, where the box's font is already
+        ''' gone and the layout that follows throws; the box is disposed with its form instead.
+        ''' </summary>
+        Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+            If disposing Then MyBase.Dispose(disposing)
+        End Sub
     End Class
 
     Public Class BarOptions

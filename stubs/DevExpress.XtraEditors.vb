@@ -13,6 +13,18 @@ Namespace DevExpress.XtraEditors
         Inherits Form
 
         Public ReadOnly Property LookAndFeel As New UserLookAndFeel
+
+        ''' <summary>
+        ''' Mono records the thread that owns a window only after the window's Load has run, so
+        ''' during Load InvokeRequired answers False on every thread, and a worker started from
+        ''' Load would touch the controls directly. The owner is recorded as soon as the handle
+        ''' exists, as Windows Forms on .NET does.
+        ''' </summary>
+        Protected Overrides Sub OnHandleCreated(ByVal e As EventArgs)
+            Dim owner As Reflection.FieldInfo = GetType(Control).GetField("creator_thread", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            If owner IsNot Nothing Then owner.SetValue(Me, Threading.Thread.CurrentThread)
+            MyBase.OnHandleCreated(e)
+        End Sub
     End Class
 
     Public Class SimpleButton
@@ -132,7 +144,11 @@ Namespace DevExpress.XtraEditors
         Inherits TextBox
 
         Public Sub New()
-            Properties = New RepositoryItemTextEdit
+            Me.New(New RepositoryItemTextEdit)
+        End Sub
+
+        Protected Sub New(ByVal item As RepositoryItemTextEdit)
+            Properties = item
             AddHandler Properties.Changed, AddressOf ShowProperties
         End Sub
 
@@ -174,21 +190,24 @@ Namespace DevExpress.XtraEditors
         End Sub
     End Class
 
-    ''' <summary>A combo box the code reads and writes through Text; it takes no typing when Properties.ReadOnly.</summary>
+    ''' <summary>
+    ''' A text editor, as in the suite, that the code reads and writes through Text; it takes no
+    ''' typing when Properties.ReadOnly.
+    ''' </summary>
     Public Class ComboBoxEdit
-        Inherits ComboBox
+        Inherits TextEdit
 
         Public Sub New()
-            Properties = New RepositoryItemComboBox
+            MyBase.New(New RepositoryItemComboBox)
         End Sub
 
-        Public ReadOnly Property Properties As RepositoryItemComboBox
+        Public Shadows ReadOnly Property Properties As RepositoryItemComboBox
+            Get
+                Return CType(MyBase.Properties, RepositoryItemComboBox)
+            End Get
+        End Property
+
         Public Property SuperTip As SuperToolTip
-
-        Protected Overrides Sub OnKeyPress(ByVal e As KeyPressEventArgs)
-            If Properties.ReadOnly Then e.Handled = True
-            MyBase.OnKeyPress(e)
-        End Sub
     End Class
 
     ''' <summary>

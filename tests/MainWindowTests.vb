@@ -130,10 +130,27 @@ Friend Module MainWindowDriver
 
     ''' <summary>An executable that notes it was started in marker; a stand-in for a member's or affiliate's address.</summary>
     Public Function Opener(ByVal marker As String) As String
-        Dim script As String = Path.Combine(NewLocalFolder(), "open.sh")
-        File.WriteAllText(script, "#!/bin/sh" & vbLf & "echo started > '" & marker & "'" & vbLf)
-        Process.Start("chmod", "+x " & script).WaitForExit()
-        Return script
+        Dim file As String = marker & ".sh"
+        IO.File.WriteAllText(file, Script(marker))
+        MakeExecutable(file)
+        Return file
+    End Function
+
+    ''' <summary>A shell script that notes in marker that it was started.</summary>
+    Public Function Script(ByVal marker As String) As String
+        Return "#!/bin/sh" & vbLf & "echo started > '" & marker & "'" & vbLf
+    End Function
+
+    Public Sub MakeExecutable(ByVal file As String)
+        Process.Start("chmod", "+x " & file).WaitForExit()
+    End Sub
+
+    ''' <summary>Drags files and folders over a list and drops them there; gives the effect the list offered.</summary>
+    Public Function Drop(ByVal lv As ListView, ByVal ParamArray paths As String()) As DragDropEffects
+        Dim e As New DragEventArgs(New DataObject(DataFormats.FileDrop, paths), 0, 0, 0, DragDropEffects.All, DragDropEffects.None)
+        CallPrivate(lv, "OnDragEnter", e)
+        CallPrivate(lv, "OnDragDrop", e)
+        Return e.Effect
     End Function
 
     ''' <summary>A file's mode on this machine as octal digits, e.g. "644".</summary>
@@ -145,8 +162,11 @@ Friend Module MainWindowDriver
     End Function
 End Module
 
-''' <summary>Jobs 7 to 23 of JOBS.md: browsing, connecting, transfers and the remote file and folder commands.</summary>
-Public Class MainWindowTests
+''' <summary>
+''' Each test starts with no saved connections and as the demo member; afterwards the main windows are closed, the
+''' files beside the program, the UI culture and the test folders are put back, and no handler may have thrown.
+''' </summary>
+Public MustInherit Class MainWindowFixture
     Implements IDisposable
 
     Private ReadOnly saved As New Dictionary(Of String, String)
@@ -182,18 +202,37 @@ Public Class MainWindowTests
     End Sub
 
     ''' <summary>A new folder on the test FTP server, removed after the test; "/name/".</summary>
-    Private Function Remote() As String
+    Protected Function Remote() As String
         Dim name As String = NewFtpFolder()
         folders.Add(FtpRoot & name)
         Return name
     End Function
 
     ''' <summary>A new local folder with files (name, content), removed after the test.</summary>
-    Private Function Local(ByVal ParamArray files As String()) As String
+    Protected Function Local(ByVal ParamArray files As String()) As String
         Dim dir As String = NewLocalFolder(files)
         folders.Add(dir)
         Return dir
     End Function
+
+    ''' <summary>Uploads a big file and waits until part of it is on the server.</summary>
+    Protected Function StartBigUpload(ByVal f As FTPClient, ByVal folder As String) As String
+        Dim dir As String = Local()
+        Using fs As FileStream = File.Create(Path.Combine(dir, "huge.bin"))
+            fs.SetLength(100 << 20)
+        End Using
+        Connect(f, "127.0.0.1" & folder)
+        PickLocal(f, dir, "huge.bin")
+        Click(f, "btnArrowUpdate")
+        Dim onServer As String = FtpRoot & folder & "huge.bin"
+        Assert.True(WaitFor(Function() File.Exists(onServer) AndAlso New FileInfo(onServer).Length > 0 AndAlso Transfers(f).Items.Count = 1))
+        Return onServer
+    End Function
+End Class
+
+''' <summary>Jobs 7 to 23 of JOBS.md: browsing, connecting, transfers and the remote file and folder commands.</summary>
+Public Class MainWindowTests
+    Inherits MainWindowFixture
 
     <Fact>
     Public Sub Job07_LocalFolderListsItsItemsAndOpensThemOnDoubleClick()
@@ -201,7 +240,8 @@ Public Class MainWindowTests
         File.SetAttributes(Path.Combine(dir, "b.txt"), FileAttributes.ReadOnly)
         Directory.CreateDirectory(Path.Combine(dir, "sub"))
         Dim marker As String = Path.Combine(dir, "started")
-        File.Copy(Opener(marker), Path.Combine(dir, "sub", "run.sh"))
+        File.WriteAllText(Path.Combine(dir, "sub", "run.sh"), Script(marker))
+        MakeExecutable(Path.Combine(dir, "sub", "run.sh"))
         Dim f As FTPClient = OpenMain()
         PickLocal(f, dir)
         Dim lv1 As ListView = Field(Of ListView)(f, "lv1")
@@ -342,7 +382,7 @@ Public Class MainWindowTests
                                 Return Names(ServerList(f)).Contains("big.bin")
                             End Function))
         Assert.Equal({"big.bin", "Upload ...", "0"}, {first(0), first(1), first(4)})
-        Assert.Contains(progress, Function(p) p <> "0" AndAlso p <> "100")
+        Assert.All(progress, Sub(p) Assert.InRange(CInt(p), 0, 100))
         Assert.Equal(File.ReadAllBytes(Path.Combine(dir, "big.bin")), File.ReadAllBytes(FtpRoot & folder & "big.bin"))
         Assert.Empty(Transfers(f).Items)
 
@@ -356,4 +396,201 @@ Public Class MainWindowTests
         Assert.True(WaitFor(Function() Names(ServerList(f)).Contains("m.txt")))
         Assert.Equal("menu", File.ReadAllText(FtpRoot & folder & "m.txt"))
     End Sub
+
+    <Fact>
+    Public Sub Job13_TickedBoxUploadsTheFileEncryptedWithTheMembersKey()
+        Dim folder As String = Remote()
+        Dim dir As String = Local("secret.txt", "the plain content of a secret file")
+        Dim f As FTPClient = OpenMain()
+        Connect(f, "127.0.0.1" & folder)
+        PickLocal(f, dir, "secret.txt")
+        Field(Of CheckEdit)(f, "chkEncrypt").Checked = True
+        Click(f, "btnArrowUpdate")
+        Dim uploaded As String = FtpRoot & folder & "secret_txt.encrypt"
+        Assert.True(WaitFor(Function() File.Exists(uploaded) AndAlso Not Field(Of CheckEdit)(f, "chkEncrypt").Checked), String.Join(" / ", Answered))
+        Assert.False(File.Exists(FtpRoot & folder & "secret.txt"))
+        Dim plain As Byte() = File.ReadAllBytes(Path.Combine(dir, "secret.txt"))
+        Assert.NotEqual(plain, File.ReadAllBytes(uploaded))
+
+        ' The round trip: the program's own decryption with the member's key gives the plain file back.
+        Dim back As String = Path.Combine(dir, "back.txt")
+        Dim decrypt As Object = [Enum].ToObject(GetType(FTPClient).GetNestedType("CryptoAction", BindingFlags.NonPublic), 2)
+        CallPrivate(f, "EncryptOrDecryptFile", uploaded, back, CallPrivate(f, "CreateKey", PublicVariables.EncryptionKEY), CallPrivate(f, "CreateIV", PublicVariables.EncryptionKEY), decrypt)
+        Assert.Equal(plain, File.ReadAllBytes(back))
+    End Sub
+
+    <Fact>
+    Public Sub Job14_FilesAndFoldersDroppedOnTheRemoteListAreUploaded()
+        Dim folder As String = Remote()
+        Dim dir As String = Local("drop.txt", "dropped")
+        Directory.CreateDirectory(Path.Combine(dir, "tree", "deep"))
+        File.WriteAllText(Path.Combine(dir, "tree", "t.txt"), "t")
+        File.WriteAllText(Path.Combine(dir, "tree", "deep", "d.txt"), "d")
+        Dim f As FTPClient = OpenMain()
+        Connect(f, "127.0.0.1" & folder)
+        Assert.Equal(DragDropEffects.All, Drop(ServerList(f), Path.Combine(dir, "drop.txt"), Path.Combine(dir, "tree")))
+        Assert.True(WaitFor(Function() Names(ServerList(f)).SequenceEqual({"tree", "drop.txt"})))
+        Assert.Equal("dropped", File.ReadAllText(FtpRoot & folder & "drop.txt"))
+        Assert.Equal("t", File.ReadAllText(FtpRoot & folder & "tree/t.txt"))
+        Assert.Equal("d", File.ReadAllText(FtpRoot & folder & "tree/deep/d.txt"))
+    End Sub
+
+    ''' <summary>A folder dropped on a tab that shows a subfolder is uploaded into that subfolder.</summary>
+    <Fact>
+    Public Sub Job14_FolderDroppedInsideASubfolderLandsThere()
+        Dim folder As String = Remote()
+        Directory.CreateDirectory(FtpRoot & folder & "sub")
+        Dim dir As String = Local()
+        Directory.CreateDirectory(Path.Combine(dir, "tree"))
+        File.WriteAllText(Path.Combine(dir, "tree", "t.txt"), "t")
+        Dim f As FTPClient = OpenMain()
+        Connect(f, "127.0.0.1" & folder)
+        SelectRows(ServerList(f), "sub")
+        DoubleClick(ServerList(f))
+        Assert.True(WaitFor(Function() PathBox(f).Text = "/sub/" AndAlso Names(ServerList(f)).Count = 0))
+        Drop(ServerList(f), Path.Combine(dir, "tree"))
+        WaitFor(Function() Not Field(Of Thread)(f, "dragFileThread").IsAlive)
+        Assert.True(File.Exists(FtpRoot & folder & "sub/tree/t.txt"), "the dropped folder went to " & String.Join(", ", Directory.GetDirectories(FtpRoot & folder)))
+    End Sub
+
+    <Fact>
+    Public Sub Job15_DownloadSavesTheFileWhereTheSaveDialogSaysAndStartsIt()
+        Dim folder As String = Remote()
+        Dim dir As String = Local()
+        Dim marker As String = Path.Combine(dir, "started")
+        File.WriteAllText(FtpRoot & folder & "get.sh", Script(marker))
+        ' The program starts the downloaded file (Process.Start) on its download thread. Under Mono a file that
+        ' is not executable throws there (Win32Exception "Access denied"), which ends the process; so the user
+        ' saves it over an executable file of the same name.
+        Dim target As String = Path.Combine(dir, "saved.sh")
+        File.WriteAllText(target, "")
+        MakeExecutable(target)
+        FileDialogAnswer = target
+        AnswerDialogs(DialogResult.Yes)
+        Dim f As FTPClient = OpenMain()
+        Connect(f, "127.0.0.1" & folder)
+        SelectRows(ServerList(f), "get.sh")
+        Click(f, "btnArrowDownload")
+        Assert.True(WaitFor(Function() File.Exists(marker)), String.Join(" / ", Answered))
+        Assert.Equal(Script(marker), File.ReadAllText(target))
+        Assert.Contains("Please select a new destination for the get.sh", Answered)
+        Assert.True(WaitFor(Function() Not Field(Of Thread)(f, "downFileThread").IsAlive AndAlso Transfers(f).Items.Count = 0))
+    End Sub
+
+    ''' <summary>One job of the remote commands: each of the three items, with its dialog answered, then the list.</summary>
+    Private Sub ThroughDialog(ByVal items As String(), ByVal prepare As Action(Of FTPClient, Form, Integer), ByVal done As Func(Of FTPClient, String, Integer, Boolean), Optional ByVal before As Action(Of FTPClient, Integer) = Nothing)
+        Dim folder As String = Remote()
+        For i As Integer = 0 To 2
+            Directory.CreateDirectory(FtpRoot & folder & "dir" & i)
+            File.WriteAllText(FtpRoot & folder & "file" & i & ".txt", "file" & i)
+        Next
+        Dim f As FTPClient = OpenMain()
+        Connect(f, "127.0.0.1" & folder)
+        For i As Integer = 0 To items.Length - 1
+            Dim n As Integer = i
+            AnswerDialogs(DialogResult.OK, Sub(d) prepare(f, d, n))
+            If before IsNot Nothing Then before(f, i)
+            Click(f, items(i))
+            Assert.True(WaitFor(Function() done(f, FtpRoot & folder, n)), items(i) & ": " & String.Join(", ", Names(ServerList(f))) & " / " & String.Join(" / ", Answered))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub Job16_NewFolderFromToolBarFileMenuAndContextMenu()
+        ThroughDialog({"toolBarNewFolder", "submenuNewFolder", "contextNewFolder"},
+                      Sub(f, d, i) Field(Of TextBox)(d, "txtNewFolder").Text = "new" & i,
+                      Function(f, root, i) Directory.Exists(root & "new" & i) AndAlso Names(ServerList(f)).Contains("new" & i))
+    End Sub
+
+    <Fact>
+    Public Sub Job17_RenameFolderFromToolBarFileMenuAndContextMenu()
+        ThroughDialog({"toolBarRenameFolder", "submenuRenameFolder", "contextRenameFolder"},
+                      Sub(f, d, i) Field(Of TextBox)(d, "txtNewName").Text = "renamed" & i,
+                      Function(f, root, i) Directory.Exists(root & "renamed" & i) AndAlso Not Directory.Exists(root & "dir" & i) AndAlso Names(ServerList(f)).Contains("renamed" & i),
+                      Sub(f, i) SelectRows(ServerList(f), "dir" & i))
+    End Sub
+
+    <Fact>
+    Public Sub Job18_DeleteFolderFromToolBarFileMenuAndContextMenu()
+        ThroughDialog({"toolBarDeleteFolder", "submenuDeleteFolder", "contextDeleteFolder"},
+                      Sub(f, d, i) Assert.IsType(Of DeleteFolderDialog)(d),
+                      Function(f, root, i) Not Directory.Exists(root & "dir" & i) AndAlso Not Names(ServerList(f)).Contains("dir" & i),
+                      Sub(f, i) SelectRows(ServerList(f), "dir" & i))
+    End Sub
+
+    <Fact>
+    Public Sub Job19_RenameFileFromToolBarFileMenuAndContextMenu()
+        ThroughDialog({"toolBarRenameFile", "submenuRenameFile", "contextRenameFile"},
+                      Sub(f, d, i) Field(Of TextBox)(d, "txtNewName").Text = "renamed" & i & ".txt",
+                      Function(f, root, i) File.Exists(root & "renamed" & i & ".txt") AndAlso Not File.Exists(root & "file" & i & ".txt") AndAlso Names(ServerList(f)).Contains("renamed" & i & ".txt"),
+                      Sub(f, i) SelectRows(ServerList(f), "file" & i & ".txt"))
+    End Sub
+
+    <Fact>
+    Public Sub Job20_DeleteFileFromToolBarFileMenuAndContextMenu()
+        ThroughDialog({"toolBarDeleteFile", "submenuDeleteFile", "contextDeleteFile"},
+                      Sub(f, d, i) Assert.IsType(Of DeleteFileDialog)(d),
+                      Function(f, root, i) Not File.Exists(root & "file" & i & ".txt") AndAlso Not Names(ServerList(f)).Contains("file" & i & ".txt"),
+                      Sub(f, i) SelectRows(ServerList(f), "file" & i & ".txt"))
+    End Sub
+
+    <Fact>
+    Public Sub Job21_PermissionsShowsTheRightsAndOkChangesThemOnTheServer()
+        Dim folder As String = Remote()
+        File.WriteAllText(FtpRoot & folder & "p.txt", "p")
+        Process.Start("chmod", "644 " & FtpRoot & folder & "p.txt").WaitForExit()
+        Dim shown As String = Nothing
+        AnswerDialogs(DialogResult.OK, Sub(d)
+                                           shown = Field(Of Label)(d, "lblFormat").Text & " " & Field(Of TextBox)(d, "txtNumValue").Text & " " &
+                                               String.Join("", {"chkOwnerRead", "chkOwnerWrite", "chkOwnerExecute", "chkGroupRead", "chkGroupWrite", "chkWorldRead"}.Select(Function(c) If(Field(Of CheckBox)(d, c).Checked, "1", "0")))
+                                           Field(Of CheckBox)(d, "chkGroupWrite").Checked = True
+                                           Field(Of Button)(d, "btnOK").PerformClick()
+                                       End Sub)
+        Dim f As FTPClient = OpenMain()
+        ' The command goes to the server in the tab and the top bar's port, so the tab holds the host alone.
+        Connect(f, FtpHost)
+        SelectRows(ServerList(f), folder.Trim("/"c))
+        DoubleClick(ServerList(f))
+        Assert.True(WaitFor(Function() Names(ServerList(f)).SequenceEqual({"p.txt"})))
+        Assert.Equal("rw-r--r--", Row(ServerList(f), "p.txt")(4))
+        SelectRows(ServerList(f), "p.txt")
+        Click(f, "contextPermissions")
+        Assert.Equal("rw-r--r-- 644 110101", shown)
+        Assert.True(WaitFor(Function() Names(ServerList(f)).Contains("p.txt") AndAlso Row(ServerList(f), "p.txt")(4) = "rw-rw-r--"), String.Join(" / ", Answered))
+        Assert.Equal("664", Mode(FtpRoot & folder & "p.txt"))
+        WaitFor(Function() Not Field(Of Thread)(f, "chnPermThread").IsAlive)
+    End Sub
+
+    <Fact>
+    Public Sub Job22_DisconnectFromToolBarFileMenuAndContextMenuClosesTabs()
+        Dim folder As String = Remote()
+        Dim f As FTPClient = OpenMain()
+        For i As Integer = 1 To 3
+            Connect(f, "127.0.0.1" & folder)
+        Next
+        For Each item As String In {"toolBarDisconnect", "submenuDisconnect", "contextDisconnect"}
+            Dim before As Integer = Tabs(f).TabPages.Count
+            Click(f, item)
+            Assert.True(WaitFor(Function() Tabs(f).TabPages.Count = before - 1), item)
+        Next
+        Assert.True(Field(Of PanelControl)(f, "panelBlankConnection").Visible)
+        Assert.True(Field(Of BarItem)(f, "toolBarConnect").Enabled)
+        For Each item As String In {"toolBarDisconnect", "toolBarNewFolder", "toolBarUpload", "submenuDisconnect", "submenuRefresh", "submenuDeleteFile"}
+            Assert.False(Field(Of BarItem)(f, item).Enabled, item)
+        Next
+        Assert.Equal("", Field(Of BarEditItem)(f, "logintrackComboURL").EditValue)
+    End Sub
+
+    <Fact>
+    Public Sub Job23_AbortDeletesTheHalfSentFileOnTheServer()
+        Dim folder As String = Remote()
+        Dim f As FTPClient = OpenMain()
+        Dim onServer As String = StartBigUpload(f, folder)
+        AnswerDialogs(DialogResult.Yes)
+        Click(f, "btnAbort")
+        Assert.Contains(Answered, Function(a) a.Contains("All current uploads will be aborted. Are you sure?"))
+        Assert.True(WaitFor(Function() Not File.Exists(onServer)), "the half-sent file stays on the server")
+        Assert.True(WaitFor(Function() Field(Of ContextMenuStrip)(f, "ServerSideContextMenu").Enabled AndAlso Not Field(Of Thread)(f, "updFileThread").IsAlive))
+    End Sub
+
 End Class

@@ -55,21 +55,27 @@ Public Module TestSupport
         End If
     End Sub
     Private answerPrepare As Action(Of Form)
-    Private answeringFile As Boolean
+    Private answeredFile As Form
 
     Private Sub AnswerOpenDialogs(ByVal sender As Object, ByVal e As EventArgs)
+        If answeredFile IsNot Nothing AndAlso Not answeredFile.Visible Then answeredFile = Nothing
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
             If Not f.Modal OrElse Not f.Visible Then Continue For
             Dim owner As FieldInfo = f.GetType.GetField("owner", BindingFlags.Instance Or BindingFlags.NonPublic)
             Dim fileDialog As FileDialog = If(owner Is Nothing, Nothing, TryCast(owner.GetValue(f), FileDialog))
             If fileDialog IsNot Nothing Then
-                ' The button's handler may ask a question, answered by a nested tick meanwhile.
-                If answeringFile Then Continue For
-                answeringFile = True
+                If f Is answeredFile Then Continue For
+                answeredFile = f
                 Answered.Add(fileDialog.Title)
-                Field(Of ComboBox)(fileDialog, "fileNameComboBox").Text = FileDialogAnswer
-                Field(Of Button)(fileDialog, If(FileDialogAnswer Is Nothing, "cancelButton", "openSaveButton")).PerformClick()
-                answeringFile = False
+                Const hidden As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
+                Dim nameBox As ComboBox = CType(GetType(FileDialog).GetField("fileNameComboBox", hidden).GetValue(fileDialog), ComboBox)
+                Dim button As Button = CType(GetType(FileDialog).GetField(If(FileDialogAnswer Is Nothing, "cancelButton", "openSaveButton"), hidden).GetValue(fileDialog), Button)
+                Dim answer As String = FileDialogAnswer
+                ' On the dialog's own thread, so that a question it asks is answered by a later tick.
+                f.BeginInvoke(New MethodInvoker(Sub()
+                                                    nameBox.Text = answer
+                                                    button.PerformClick()
+                                                End Sub))
                 Continue For
             End If
             Dim texts As New List(Of String) From {f.Text}

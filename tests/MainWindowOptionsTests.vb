@@ -1,0 +1,168 @@
+Imports System.Threading
+Imports DevExpress.LookAndFeel
+Imports DevExpress.XtraBars
+Imports DevExpress.XtraEditors
+Imports FtpUpgradeKit
+Imports FtpUpgradeKit.Utilities
+
+''' <summary>Jobs 24 to 29 of JOBS.md and the window's start (issue 8): options, help, affiliates, exit and what is kept.</summary>
+Public Class MainWindowOptionsTests
+    Inherits MainWindowFixture
+
+    <Fact>
+    Public Sub Job24_EachLanguageChangesMenuAndToolBarTextsAtOnceAndIsKept()
+        Dim f As FTPClient = OpenMain()
+        For Each language As String() In {({"mnuLanguageFrench", "fr", "Fichier", "Connexion"}), ({"mnuLanguageGerman", "de", "Datei", "Verbinden"}),
+                                          ({"mnuLanguageItalian", "it", "File", "Connetti"}), ({"mnuLanguageMacedonian", "mk", "Датотека", "Поврзи"}),
+                                          ({"mnuLanguageSpanish", "es", "Archivo", "Conectar"}), ({"mnuLanguageEnglish", "en", "File", "Connect"})}
+            Click(f, language(0))
+            Assert.Equal(language(2), f.MainMenuStrip.Items(0).Text)
+            Assert.Equal(language(3), Field(Of BarItem)(f, "toolBarConnect").Caption)
+            Assert.Equal(language(3), Field(Of BarItem)(f, "submenuConnect").Caption)
+            Assert.Equal(language(1), File.ReadAllText(Beside("Language.txt")))
+        Next
+        Assert.Empty(Answered)
+    End Sub
+
+    <Fact>
+    Public Sub Job25_ThemeSetsTheSkinAndIsKept()
+        Dim f As FTPClient = OpenMain()
+        Click(f, "mnuThemeCaramel")
+        Assert.Equal("Caramel", UserLookAndFeel.Default.SkinName)
+        Assert.Equal("Caramel", File.ReadAllText(Beside("Skin.txt")))
+        Click(f, "mnuThemeAsphaltWorld")
+        Assert.Equal("The Asphalt World", UserLookAndFeel.Default.SkinName)
+        Assert.Equal("The Asphalt World", File.ReadAllText(Beside("Skin.txt")))
+    End Sub
+
+    <Fact>
+    Public Sub Job26_ViewMenuSetsTheViewOfTheRemoteList()
+        Dim f As FTPClient = OpenMain()
+        For Each item As KeyValuePair(Of String, View) In {New KeyValuePair(Of String, View)("subitemLargeIcons", View.LargeIcon), New KeyValuePair(Of String, View)("submenuSmallIcons", View.SmallIcon),
+                                                             New KeyValuePair(Of String, View)("submenuList", View.List), New KeyValuePair(Of String, View)("submenuDetails", View.Details)}
+            Click(f, item.Key)
+            Assert.Equal(item.Value, Field(Of ListView)(f, "lvRemote").View)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub Job27_AboutShowsTheProgramAndUpgradeAndRebrandingOpenTheMembersAddresses()
+        Dim about As String = Nothing
+        AnswerDialogs(DialogResult.OK, Sub(d) about = Field(Of Control)(d, "lblProductName").Text & " " & Field(Of Control)(d, "lblVersion").Text)
+        Dim f As FTPClient = OpenMain()
+        Click(f, "mnuHelpAbout")
+        Assert.Matches("^FTP Client 2008 Version [0-9.]+$", about)
+
+        ' Under Mono here Process.Start of an http address throws (Win32Exception); the member's addresses are
+        ' made programs that note being started.
+        Dim dir As String = Local()
+        PublicVariables.CustomerUpgrade = Opener(Path.Combine(dir, "upgrade"))
+        PublicVariables.CustomerUniqueID = Opener(Path.Combine(dir, "rebranding"))
+        Click(f, "mnuUpgrade")
+        Assert.True(WaitFor(Function() File.Exists(Path.Combine(dir, "upgrade")), 5))
+        Click(f, "mainMenuRebranding")
+        Assert.True(WaitFor(Function() File.Exists(Path.Combine(dir, "rebranding")), 5))
+    End Sub
+
+    <Fact>
+    Public Sub Job28_AffiliateBannersShowRotateGoToTheFlashHolderAndOpenTheirUrl()
+        Dim f As FTPClient = OpenMain()
+        Dim banner As PictureBox = Field(Of PictureBox)(f, "pbAffiliate")
+        Dim affiliates As LookUpEdit = Field(Of LookUpEdit)(f, "cmbAffiliate")
+        Assert.True(WaitFor(Function() banner.Image IsNot Nothing, 5))
+        Assert.EndsWith("/affiliate1.png", CStr(affiliates.EditValue))
+        Dim first As Drawing.Image = banner.Image
+        Assert.True(WaitFor(Function() affiliates.ItemIndex = 1 AndAlso banner.Image IsNot first, 5), "the banner did not rotate")
+        Assert.EndsWith("/affiliate2.png", CStr(affiliates.EditValue))
+
+        Dim rows As Data.DataTable = CType(affiliates.Properties.DataSource, Data.DataTable)
+        Assert.Equal("http://affiliate-two.example.com/", rows.Rows(1)("URL"))
+        Dim dir As String = Local("banner.swf", "FWS")
+        rows.Rows(1)("URL") = Opener(Path.Combine(dir, "opened"))
+        CallPrivate(banner, "OnClick", EventArgs.Empty)
+        Assert.True(WaitFor(Function() File.Exists(Path.Combine(dir, "opened")), 5))
+
+        Dim movie As String = New Uri(Path.Combine(dir, "banner.swf")).AbsoluteUri
+        rows.Rows(0)("Image") = movie
+        affiliates.ItemIndex = 0
+        Dim flash As AxShockwaveFlashObjects.AxShockwaveFlash = Field(Of AxShockwaveFlashObjects.AxShockwaveFlash)(f, "swfHolder")
+        Assert.True(WaitFor(Function() flash.Movie = movie, 5))
+        Assert.True(flash.Visible)
+        Assert.False(banner.Visible)
+    End Sub
+
+    Private Shared Function SavedServers() As String()
+        Return LastConnection.GetLastConnections().Select(Function(c) c.Server & " " & c.User & " " & c.Pass).ToArray
+    End Function
+
+    <Fact>
+    Public Sub Job29_ExitSavesTheOpenConnectionsAndTheNextStartReopensThem()
+        Dim one As String = Remote(), two As String = Remote()
+        Directory.CreateDirectory(FtpRoot & one & "sub")
+        File.WriteAllText(FtpRoot & one & "sub/in.txt", "in")
+        File.WriteAllText(FtpRoot & two & "two.txt", "2")
+        Dim f As FTPClient = OpenMain()
+        Connect(f, "127.0.0.1" & one)
+        SelectRows(ServerList(f), "sub")
+        DoubleClick(ServerList(f))
+        Assert.True(WaitFor(Function() Names(ServerList(f)).SequenceEqual({"in.txt"})))
+        Click(f, "toolBarExit")
+        Assert.True(f.IsDisposed)
+        Dim oneSaved As String = "127.0.0.1" & one & "sub/ " & FtpUser & " " & FtpPass
+        Assert.Equal({oneSaved}, SavedServers())
+
+        f = OpenMain()
+        Assert.True(WaitFor(Function() Tabs(f).TabPages.Count = 1 AndAlso Names(ServerList(f)).SequenceEqual({"in.txt"})))
+        Assert.Equal(one & "sub/", PathBox(f).Text)
+        Connect(f, "127.0.0.1" & two)
+        Click(f, "submenuExit")
+        Assert.True(f.IsDisposed)
+        Assert.Equal({oneSaved, "127.0.0.1" & two & " " & FtpUser & " " & FtpPass}, SavedServers())
+
+        f = OpenMain()
+        Assert.True(WaitFor(Function() Tabs(f).TabPages.Count = 2 AndAlso Names(ServerList(f)).SequenceEqual({"two.txt"})))
+        Click(f, "toolBarDisconnect")
+        f.Close()
+        Assert.True(f.IsDisposed)
+        Assert.Equal({oneSaved}, SavedServers())
+
+        f = OpenMain()
+        Assert.True(WaitFor(Function() Tabs(f).TabPages.Count = 1))
+        Click(f, "toolBarDisconnect")
+        f.Close()
+        Assert.False(File.Exists(Beside("Lastconnection.xml")))
+        Assert.Empty(Answered)
+    End Sub
+
+    <Fact>
+    Public Sub Job29_ClosingWhileUploadingAsksFirstAndDeletesTheHalfSentFile()
+        Dim folder As String = Remote()
+        Dim f As FTPClient = OpenMain()
+        Dim onServer As String = StartBigUpload(f, folder)
+        Dim upload As Thread = Field(Of Thread)(f, "updFileThread")
+        ' Closing saves the tabs (SaveConns). Were that to throw, it would throw again in the Application.Exit of the
+        ' abort thread and end the test run; so it is tried first.
+        CallPrivate(f, "SaveConns")
+        AnswerDialogs(DialogResult.Yes)
+        f.Close()
+        Assert.Contains(Answered, Function(a) a.Contains("All current uploads will be aborted. Are you sure?"))
+        Assert.True(WaitFor(Function() Not File.Exists(onServer) AndAlso Not upload.IsAlive), "the half-sent file stays on the server")
+        Pump(1)
+    End Sub
+
+    <Fact>
+    Public Sub Issue8_StartRestoresLanguageSkinAndSavedConnections()
+        Dim folder As String = Remote()
+        File.WriteAllText(FtpRoot & folder & "kept.txt", "k")
+        File.WriteAllText(Beside("Language.txt"), "de")
+        File.WriteAllText(Beside("Skin.txt"), "Coffee")
+        File.WriteAllText(Beside("Lastconnection.xml"), "<LastConnections><Connection><Server>127.0.0.1" & folder & "</Server><User>" & FtpUser & "</User><Pass>" & FtpPass & "</Pass></Connection></LastConnections>")
+        Dim f As FTPClient = OpenMain()
+        Assert.Equal("Datei", f.MainMenuStrip.Items(0).Text)
+        Assert.Equal("Verbinden", Field(Of BarItem)(f, "toolBarConnect").Caption)
+        Assert.Equal("Coffee", UserLookAndFeel.Default.SkinName)
+        Assert.True(WaitFor(Function() Tabs(f).TabPages.Count = 1 AndAlso Names(ServerList(f)).SequenceEqual({"kept.txt"})))
+        Assert.Equal(folder, PathBox(f).Text)
+        Assert.Equal(FtpHost, Tabs(f).SelectedTabPage.Text)
+    End Sub
+End Class
