@@ -105,7 +105,6 @@ Namespace DevExpress.XtraBars
         Protected ReadOnly shown As New List(Of ToolStripItem)
         Private ReadOnly separators As New List(Of ToolStripItem)
         Private m_Caption As String = String.Empty
-        Private m_Hint As String = String.Empty
         Private m_Glyph As Image
         Private m_Enabled As Boolean = True
         Private m_Visibility As BarItemVisibility
@@ -127,18 +126,6 @@ Namespace DevExpress.XtraBars
                 m_Caption = value
                 For Each t As ToolStripItem In shown
                     ShowCaption(t)
-                Next
-            End Set
-        End Property
-
-        Public Property Hint As String
-            Get
-                Return m_Hint
-            End Get
-            Set(ByVal value As String)
-                m_Hint = value
-                For Each t As ToolStripItem In shown
-                    t.ToolTipText = value
                 Next
             End Set
         End Property
@@ -224,7 +211,6 @@ Namespace DevExpress.XtraBars
             t.Image = m_Glyph
             t.Enabled = m_Enabled
             t.Visible = m_Visibility <> BarItemVisibility.Never
-            If m_Hint <> String.Empty Then t.ToolTipText = m_Hint
             If Alignment = BarItemLinkAlignment.Right Then t.Alignment = ToolStripItemAlignment.Right
             shown.Add(t)
             Return t

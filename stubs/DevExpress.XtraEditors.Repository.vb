@@ -18,7 +18,6 @@ Namespace DevExpress.XtraEditors.Repository
         Friend Event Changed As EventHandler
 
         Public Property Name As String = String.Empty
-        Public Property AutoHeight As Boolean = True
         Public ReadOnly Property Appearance As New AppearanceObject
         Public ReadOnly Property AppearanceDisabled As New AppearanceObject
         Public ReadOnly Property AppearanceFocused As New AppearanceObject

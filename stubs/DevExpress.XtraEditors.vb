@@ -82,15 +82,14 @@ Namespace DevExpress.XtraEditors
     End Class
 
     ''' <summary>
-    ''' Two panels with a splitter between them: side by side when Horizontal (the default), one
-    ''' above the other otherwise. SplitterPosition is the size of Panel1.
+    ''' Two panels side by side with a splitter between them. SplitterPosition is the width of
+    ''' Panel1.
     ''' </summary>
     Public Class SplitContainerControl
         Inherits Panel
         Implements ISupportInitialize
 
-        Private ReadOnly splitter As New Splitter With {.Width = 5, .Height = 5}
-        Private m_Horizontal As Boolean = True
+        Private ReadOnly splitter As New Splitter With {.Width = 5, .Dock = DockStyle.Left}
 
         Public Sub New()
             Panel2.Dock = DockStyle.Fill
@@ -98,35 +97,20 @@ Namespace DevExpress.XtraEditors
             Controls.Add(Panel2)
             Controls.Add(splitter)
             Controls.Add(Panel1)
-            Arrange()
+            Panel1.Dock = DockStyle.Left
         End Sub
 
         Public ReadOnly Property Panel1 As New SplitGroupPanel
         Public ReadOnly Property Panel2 As New SplitGroupPanel
 
-        Public Property Horizontal As Boolean
-            Get
-                Return m_Horizontal
-            End Get
-            Set(ByVal value As Boolean)
-                m_Horizontal = value
-                Arrange()
-            End Set
-        End Property
-
         Public Property SplitterPosition As Integer
             Get
-                Return If(m_Horizontal, Panel1.Width, Panel1.Height)
+                Return Panel1.Width
             End Get
             Set(ByVal value As Integer)
-                If m_Horizontal Then Panel1.Width = value Else Panel1.Height = value
+                Panel1.Width = value
             End Set
         End Property
-
-        Private Sub Arrange()
-            Panel1.Dock = If(m_Horizontal, DockStyle.Left, DockStyle.Top)
-            splitter.Dock = Panel1.Dock
-        End Sub
 
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit
         End Sub
@@ -309,10 +293,7 @@ Namespace DevExpress.XtraEditors.Controls
         End Sub
 
         Public Sub New(ByVal kind As ButtonPredefines)
-            Me.Kind = kind
         End Sub
-
-        Public Property Kind As ButtonPredefines
     End Class
 
     ''' <summary>A field of a LookUpEdit's rows.</summary>

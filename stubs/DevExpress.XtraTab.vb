@@ -24,12 +24,10 @@ Namespace DevExpress.XtraTab
     Public Class TabPageChangedEventArgs
         Inherits EventArgs
 
-        Public Sub New(ByVal prevPage As XtraTabPage, ByVal page As XtraTabPage)
-            Me.PrevPage = prevPage
+        Public Sub New(ByVal page As XtraTabPage)
             Me.Page = page
         End Sub
 
-        Public ReadOnly Property PrevPage As XtraTabPage
         Public ReadOnly Property Page As XtraTabPage
     End Class
 
@@ -161,7 +159,7 @@ Namespace DevExpress.XtraTab
         Private Sub CheckSelection()
             Dim page As XtraTabPage = SelectedTabPage
             If page IsNot prevPage AndAlso Not (reselecting AndAlso page Is Nothing) Then
-                Dim args As New TabPageChangedEventArgs(prevPage, page)
+                Dim args As New TabPageChangedEventArgs(page)
                 prevPage = page
                 RaiseEvent SelectedPageChanged(Me, args)
             End If
