@@ -285,7 +285,11 @@ Partial Public Class FTPClient
     Private Sub mainMenuRebranding_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles mainMenuRebranding.ItemClick
         ' Process.Start hands the string to the shell, so CustomerUniqueID has to hold something
         ' the shell can open, such as a URL.
-        System.Diagnostics.Process.Start(PublicVariables.CustomerUniqueID)
+        Try
+            System.Diagnostics.Process.Start(PublicVariables.CustomerUniqueID)
+        Catch eError As Exception
+            MsgBox(eError.Message, , "Error in starting application")
+        End Try
     End Sub
 
 #End Region

@@ -72,7 +72,11 @@ Partial Public Class FTPClient
     End Sub
 
     Private Sub mnuHelpF1_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles mnuUpgrade.ItemClick
-        System.Diagnostics.Process.Start(PublicVariables.CustomerUpgrade)
+        Try
+            System.Diagnostics.Process.Start(PublicVariables.CustomerUpgrade)
+        Catch eError As Exception
+            MsgBox(eError.Message, , "Error in starting application")
+        End Try
     End Sub
 
     Private Sub mnuHelpAbout_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles mnuHelpAbout.ItemClick

@@ -336,11 +336,19 @@ Partial Public Class FTPClient
 
     Private Sub pbAffiliate_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles pbAffiliate.Click
         ' Opens the hidden URL column of the selected affiliate with the system's default handler.
-        Process.Start(cmbAffiliate.GetColumnValue("URL").ToString())
+        Try
+            Process.Start(cmbAffiliate.GetColumnValue("URL").ToString())
+        Catch eError As Exception
+            MsgBox(eError.Message, , "Error in starting application")
+        End Try
     End Sub
 
     Private Sub swfHolder_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles swfHolder.Enter
-        Process.Start(cmbAffiliate.GetColumnValue("URL").ToString())
+        Try
+            Process.Start(cmbAffiliate.GetColumnValue("URL").ToString())
+        Catch eError As Exception
+            MsgBox(eError.Message, , "Error in starting application")
+        End Try
     End Sub
 
     Private Sub LoadAffiliates(ByVal custID As Integer)

@@ -340,8 +340,8 @@ Partial Public Class FTPClient
    End Sub
 
    ''' <summary>
-   ''' A thread is started for each selected file. A selected folder shows a message and returns, so
-   ''' selected rows after it are not started, while those before it already run.
+   ''' One thread is started at the first selected file, and it asks for every selected row in turn. A
+   ''' selected folder before that file shows a message and returns.
    ''' </summary>
    Private Sub DoDownloadFile()
       For Each ctl As Control In theTabHolder.SelectedTabPage.Controls
@@ -355,6 +355,7 @@ Partial Public Class FTPClient
                   downFileThread.IsBackground = True
                   downFileThread.Name = "DownloadFileThread"
                   downFileThread.Start()
+                  Exit For
                Else : MessageBox.Show("This version still doesn't support downloading entire folders") : Return
                End If
             Next
@@ -388,7 +389,11 @@ Partial Public Class FTPClient
                      Next
 
                      ' Opens the downloaded file with whatever program Windows associates with it.
-                     System.Diagnostics.Process.Start(DownloadDestination.FileName)
+                     Try
+                        System.Diagnostics.Process.Start(DownloadDestination.FileName)
+                     Catch eError As Exception
+                        MsgBox(eError.Message, , "Error in starting application")
+                     End Try
                      Dim ListAfterDownload As FTPdirectory = ftp.ListDirectoryDetail(downFilePath, False)
                      RefreshListAfterDownloadFile(ListAfterDownload)
                   End If

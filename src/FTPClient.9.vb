@@ -738,7 +738,11 @@ Partial Public Class FTPClient
 
                                     ' Opens the downloaded file with the program Windows
                                     ' associates with its type.
-                                    Process.Start(DownloadDestination.FileName)
+                                    Try
+                                        Process.Start(DownloadDestination.FileName)
+                                    Catch eError As Exception
+                                        MsgBox(eError.Message, , "Error in starting application")
+                                    End Try
 
                                     tmrStatus.Enabled = False
                                     ' Disposing the timer raises tmrStatus_Disposed, which clears

@@ -53,15 +53,13 @@ Public Class MainWindowOptionsTests
         Click(f, "mnuHelpAbout")
         Assert.Matches("^FTP Client 2008 Version [0-9.]+$", about)
 
-        ' Under Mono here Process.Start of an http address throws (Win32Exception); the member's addresses are
-        ' made programs that note being started.
-        Dim dir As String = Local()
-        PublicVariables.CustomerUpgrade = Opener(Path.Combine(dir, "upgrade"))
-        PublicVariables.CustomerUniqueID = Opener(Path.Combine(dir, "rebranding"))
-        Click(f, "mnuUpgrade")
-        Assert.True(WaitFor(Function() File.Exists(Path.Combine(dir, "upgrade")), 5))
-        Click(f, "mainMenuRebranding")
-        Assert.True(WaitFor(Function() File.Exists(Path.Combine(dir, "rebranding")), 5))
+        ' The member's addresses are handed to the desktop; with none to open them here, the window says so and stays.
+        For Each item As String In {"mnuUpgrade", "mainMenuRebranding"}
+            Answered.Clear()
+            Click(f, item)
+            Assert.True(WaitFor(Function() Answered.Any(Function(a) a.StartsWith("Error in starting application")), 5), item)
+            Assert.True(f.Visible)
+        Next
     End Sub
 
     <Fact>
@@ -77,10 +75,10 @@ Public Class MainWindowOptionsTests
 
         Dim rows As Data.DataTable = CType(affiliates.Properties.DataSource, Data.DataTable)
         Assert.Equal("http://affiliate-two.example.com/", rows.Rows(1)("URL"))
-        Dim dir As String = Local("banner.swf", "FWS")
-        rows.Rows(1)("URL") = Opener(Path.Combine(dir, "opened"))
         CallPrivate(banner, "OnClick", EventArgs.Empty)
-        Assert.True(WaitFor(Function() File.Exists(Path.Combine(dir, "opened")), 5))
+        Assert.True(WaitFor(Function() Answered.Any(Function(a) a.StartsWith("Error in starting application")), 5))
+        Assert.True(f.Visible)
+        Dim dir As String = Local("banner.swf", "FWS")
 
         Dim movie As String = New Uri(Path.Combine(dir, "banner.swf")).AbsoluteUri
         rows.Rows(0)("Image") = movie

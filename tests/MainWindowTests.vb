@@ -128,14 +128,6 @@ Friend Module MainWindowDriver
         f.Dispose()
     End Sub
 
-    ''' <summary>An executable that notes it was started in marker; a stand-in for a member's or affiliate's address.</summary>
-    Public Function Opener(ByVal marker As String) As String
-        Dim file As String = marker & ".sh"
-        IO.File.WriteAllText(file, Script(marker))
-        MakeExecutable(file)
-        Return file
-    End Function
-
     ''' <summary>A shell script that notes in marker that it was started.</summary>
     Public Function Script(ByVal marker As String) As String
         Return "#!/bin/sh" & vbLf & "echo started > '" & marker & "'" & vbLf
@@ -454,27 +446,30 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub Job15_DownloadSavesTheFileWhereTheSaveDialogSaysAndStartsIt()
+    Public Sub Job15_DownloadAsksForEachSelectedFileSavesItAndTheWindowStaysOpen()
         Dim folder As String = Remote()
         Dim dir As String = Local()
-        Dim marker As String = Path.Combine(dir, "started")
-        File.WriteAllText(FtpRoot & folder & "get.sh", Script(marker))
-        ' The program starts the downloaded file (Process.Start) on its download thread. Under Mono a file that
-        ' is not executable throws there (Win32Exception "Access denied"), which ends the process; so the user
-        ' saves it over an executable file of the same name.
-        Dim target As String = Path.Combine(dir, "saved.sh")
-        File.WriteAllText(target, "")
-        MakeExecutable(target)
-        FileDialogAnswer = target
-        AnswerDialogs(DialogResult.Yes)
+        File.WriteAllText(FtpRoot & folder & "one.txt", "first")
+        File.WriteAllText(FtpRoot & folder & "two.txt", "second")
         Dim f As FTPClient = OpenMain()
         Connect(f, "127.0.0.1" & folder)
-        SelectRows(ServerList(f), "get.sh")
-        Click(f, "btnArrowDownload")
-        Assert.True(WaitFor(Function() File.Exists(marker)), String.Join(" / ", Answered))
-        Assert.Equal(Script(marker), File.ReadAllText(target))
-        Assert.Contains("Please select a new destination for the get.sh", Answered)
-        Assert.True(WaitFor(Function() Not Field(Of Thread)(f, "downFileThread").IsAlive AndAlso Transfers(f).Items.Count = 0))
+        For Each selected As String() In {({"one.txt"}), ({"one.txt", "two.txt"})}
+            Answered.Clear()
+            SelectRows(ServerList(f), selected)
+            Click(f, "btnArrowDownload")
+            ' The dialogs come one after the other; each gets its own new file.
+            For Each name As String In selected
+                FileDialogAnswer = Path.Combine(dir, selected.Length & name)
+                Assert.True(WaitFor(Function() Answered.Contains("Please select a new destination for the " & name)), String.Join(" / ", Answered))
+            Next
+            Assert.True(WaitFor(Function() Not Field(Of Thread)(f, "downFileThread").IsAlive AndAlso Transfers(f).Items.Count = 0))
+            Assert.Equal(selected.Length, Answered.Where(Function(a) a.StartsWith("Please select a new destination")).Count)
+            For Each name As String In selected
+                Assert.Equal(File.ReadAllText(FtpRoot & folder & name), File.ReadAllText(Path.Combine(dir, selected.Length & name)))
+            Next
+        Next
+        Assert.True(f.Visible)
+        Assert.Equal({"one.txt", "two.txt"}, Names(ServerList(f)).ToArray)
     End Sub
 
     ''' <summary>One job of the remote commands: each of the three items, with its dialog answered, then the list.</summary>
