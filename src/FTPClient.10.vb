@@ -189,10 +189,11 @@ Partial Public Class FTPClient
 
 
     Private Sub toolBarRenameFolder_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles toolBarRenameFolder.ItemClick
-        ' Same order as the menu handler: MakeItWait, then the action, then TurnOffOn.
+        ' Same order as the menu handler: MakeItWait, then TurnOffOn, then the action, whose Cancel
+        ' turns the controls back on.
         Call MakeItWait()
-        Call DoRenameFolder()
         Call TurnOffOnRenameFolder()
+        Call DoRenameFolder()
     End Sub
 
 
@@ -202,8 +203,8 @@ Partial Public Class FTPClient
 
     Private Sub toolBarNewFolder_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles toolBarNewFolder.ItemClick
         Call MakeItWait()
-        Call DoCreateNewFolder()
         Call TurnOffOnCreateFolder()
+        Call DoCreateNewFolder()
     End Sub
 
 #End Region
@@ -212,8 +213,8 @@ Partial Public Class FTPClient
 
     Private Sub toolBarDeleteFolder_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles toolBarDeleteFolder.ItemClick
         Call MakeItWait()
-        Call DoDeleteFolder()
         Call TurnOffOnDeleteFolder()
+        Call DoDeleteFolder()
     End Sub
 
 #End Region
@@ -222,10 +223,9 @@ Partial Public Class FTPClient
 
     Private Sub toolBarDeleteFile_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles toolBarDeleteFile.ItemClick
         Call MakeItWait()
-        Call DoDeleteFile()
         Call TurnOffOnDeleteFile()
 
-        ' After a delete, double-click is unhooked from every ListView on the selected tab whose
+        ' Before a delete, double-click is unhooked from every ListView on the selected tab whose
         ' name starts with "ServerFiles".
         Dim ctrl As Control
         For Each ctrl In theTabHolder.SelectedTabPage.Controls
@@ -249,6 +249,7 @@ Partial Public Class FTPClient
                 End If
             End If
         Next
+        Call DoDeleteFile()
     End Sub
 
 #End Region
@@ -257,8 +258,8 @@ Partial Public Class FTPClient
 
     Private Sub toolBarRenameFile_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles toolBarRenameFile.ItemClick
         Call MakeItWait()
-        Call DoRenameFile()
         Call TurnOffOnRenameFile()
+        Call DoRenameFile()
     End Sub
 
 #End Region
@@ -433,23 +434,23 @@ Partial Public Class FTPClient
 
     Private Sub submenuNewFolder_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles submenuNewFolder.ItemClick
         Call MakeItWait()
-        Call DoCreateNewFolder()
         Call TurnOffOnCreateFolder()
+        Call DoCreateNewFolder()
 
     End Sub
 
     Private Sub submenuDeleteFolder_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles submenuDeleteFolder.ItemClick
         Call MakeItWait()
-        Call DoDeleteFolder()
         Call TurnOffOnDeleteFolder()
+        Call DoDeleteFolder()
 
 
     End Sub
 
     Private Sub submenuRenameFolder_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles submenuRenameFolder.ItemClick
         Call MakeItWait()
-        Call DoRenameFolder()
         Call TurnOffOnRenameFolder()
+        Call DoRenameFolder()
     End Sub
 
     Private Sub submenuUpload_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles submenuUpload.ItemClick
@@ -458,10 +459,9 @@ Partial Public Class FTPClient
 
     Private Sub submenuDeleteFile_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles submenuDeleteFile.ItemClick
         Call MakeItWait()
-        Call DoDeleteFile()
         Call TurnOffOnDeleteFile()
 
-        ' Same post-delete steps as toolBarDeleteFile_ItemClick. Keep the two handlers in step.
+        ' Same pre-delete steps as toolBarDeleteFile_ItemClick. Keep the two handlers in step.
         Dim ctrl As Control
         For Each ctrl In theTabHolder.SelectedTabPage.Controls
             If ctrl.[GetType]() Is GetType(ListView) Then
@@ -481,12 +481,13 @@ Partial Public Class FTPClient
                 End If
             End If
         Next
+        Call DoDeleteFile()
     End Sub
 
     Private Sub submenuRenameFile_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles submenuRenameFile.ItemClick
         Call MakeItWait()
-        Call DoRenameFile()
         Call TurnOffOnRenameFile()
+        Call DoRenameFile()
 
     End Sub
 

@@ -213,8 +213,8 @@ Partial Public Class FTPClient
 
     Private Sub contextNewFolder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles contextNewFolder.Click
         MakeItWait()
-        DoCreateNewFolder()
         TurnOffOnCreateFolder()
+        DoCreateNewFolder()
     End Sub
 
 #End Region
@@ -223,8 +223,8 @@ Partial Public Class FTPClient
 
     Private Sub contextDeleteFolder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles contextDeleteFolder.Click
         MakeItWait()
-        DoDeleteFolder()
         TurnOffOnDeleteFolder()
+        DoDeleteFolder()
     End Sub
 
 #End Region
@@ -233,8 +233,8 @@ Partial Public Class FTPClient
 
     Private Sub contextRenameFolder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles contextRenameFolder.Click
         MakeItWait()
-        DoRenameFolder()
         TurnOffOnRenameFolder()
+        DoRenameFolder()
     End Sub
 
 #End Region
@@ -243,7 +243,6 @@ Partial Public Class FTPClient
 
     Private Sub contextDeleteFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles contextDeleteFile.Click
         MakeItWait()
-        DoDeleteFile()
         TurnOffOnDeleteFile()
 
         For Each controll As Control In theTabHolder.SelectedTabPage.Controls
@@ -262,6 +261,7 @@ Partial Public Class FTPClient
                 End If
             End If
         Next
+        DoDeleteFile()
     End Sub
 
 #End Region
@@ -270,8 +270,8 @@ Partial Public Class FTPClient
 
     Private Sub contextRenameFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles contextRenameFile.Click
         MakeItWait()
-        DoRenameFile()
         TurnOffOnRenameFile()
+        DoRenameFile()
     End Sub
 
 #End Region

@@ -327,9 +327,10 @@ Partial Public Class FTPClient
 #End Region
     ''' <summary>
     ''' Credentials come from the first row of the "Credentials" list: column 0 server, 1 user, 2
-    ''' password. An empty list throws.
+    ''' password. An empty list throws. False when no file is selected, or a folder is.
     ''' </summary>
-    Private Sub GetCredentialsForRenameFile()
+    Private Function GetCredentialsForRenameFile() As Boolean
+        renFileTarget = Nothing
         For Each ctr As Control In theTabHolder.SelectedTabPage.Controls
             If ctr.GetType() Is GetType(ListView) Then
                 If ctr.Name.StartsWith("Credentials") Then
@@ -346,9 +347,8 @@ Partial Public Class FTPClient
                                 renFileTarget = lvitem.SubItems(0).Text
                             Else
                                 MessageBox.Show("Use another action to rename a file")
-                                ' Leaving here also skips reading renFilePath, so it keeps its
-                                ' previous value.
-                                Exit Sub
+                                ' Leaving here returns False, so nothing is renamed.
+                                Exit Function
                             End If
                         Next
                     End If
@@ -366,18 +366,19 @@ Partial Public Class FTPClient
                 Next
             End If
         Next
-    End Sub
+        Return renFileTarget IsNot Nothing
+    End Function
     Private Sub DoRenameFile()
-        ' Cancelling only restores the cursor.
-        If RenameFileDialog.ShowDialog() = DialogResult.OK Then
+        ' Cancelling, or no file to rename, restores the cursor and the controls.
+        If RenameFileDialog.ShowDialog() = DialogResult.OK AndAlso GetCredentialsForRenameFile() Then
             renFileNewName = RenameFileDialog.txtNewName.Text
-            GetCredentialsForRenameFile()
             renFileThread = New Thread(AddressOf RenameFileAndListTheFiles)
             renFileThread.IsBackground = True
             renFileThread.Name = "RenameFileThread"
             renFileThread.Start()
         Else
             MakeItDefault(Cursors.Default)
+            TurnOnAfterRenameFile()
         End If
     End Sub
     Private Sub RenameFileAndListTheFiles()
@@ -496,6 +497,9 @@ Partial Public Class FTPClient
             delFileThread.Start()
         Else
             MakeItDefault(Cursors.Default)
+            ' The handler also unhooked double-click and disabled the other tabs, which
+            ' TurnOnAfterRenameFile undoes along with the connect controls.
+            TurnOnAfterRenameFile()
         End If
     End Sub
 #End Region

@@ -244,7 +244,7 @@ Partial Public Class FTPClient
 
     Private Sub DoCreateNewFolder()
 
-        ' Cancel only restores the cursor, while OK reads the inputs and starts the worker.
+        ' Cancel restores the cursor and the controls, while OK reads the inputs and starts the worker.
         If NewFolderDialog.ShowDialog() = DialogResult.OK Then
             Me.newFolderNewName = NewFolderDialog.txtNewFolder.Text
             GetCredentialsForNewFolder()
@@ -257,6 +257,7 @@ Partial Public Class FTPClient
 
         Else
             MakeItDefault(Cursors.Default)
+            TurnOnAfterCreateFolder()
         End If
     End Sub
 
@@ -406,9 +407,10 @@ Partial Public Class FTPClient
 
     ''' <summary>
     ''' Besides the credentials and path, this picks the folder to rename from the selected rows of
-    ''' the "ServerFiles" list.
+    ''' the "ServerFiles" list. False when no folder is selected, or a file is.
     ''' </summary>
-    Private Sub GetCredentialsForRenameFolder()
+    Private Function GetCredentialsForRenameFolder() As Boolean
+        Me.renFolderTarget = Nothing
 
         For Each ctl As Control In CType(theTabHolder.SelectedTabPage, System.Windows.Forms.Control).Controls
             If ctl.GetType Is GetType(ListView) Then
@@ -428,10 +430,10 @@ Partial Public Class FTPClient
                             If lvitem.SubItems(2).Text = "Folder" Then
                                 Me.renFolderTarget = lvitem.SubItems(0).Text
                             Else
-                                ' Exit Sub leaves the whole method, so the path lookup below is
-                                ' skipped as well.
+                                ' Exit Function leaves the whole method with False, so nothing is
+                                ' renamed.
                                 MessageBox.Show("Use another action to rename a file")
-                                Exit Sub
+                                Exit Function
                             End If
                         Next
 
@@ -452,15 +454,14 @@ Partial Public Class FTPClient
             End If
         Next
 
-
-    End Sub
+        Return Me.renFolderTarget IsNot Nothing
+    End Function
 
     Private Sub DoRenameFolder()
 
-        If RenameDialog.ShowDialog() = DialogResult.OK Then
+        ' The inputs are read here on the UI thread, and the worker uses only the fields.
+        If RenameDialog.ShowDialog() = DialogResult.OK AndAlso GetCredentialsForRenameFolder() Then
             Me.renFolderNewName = RenameDialog.txtNewName.Text
-            ' The inputs are read here on the UI thread, and the worker uses only the fields.
-            GetCredentialsForRenameFolder()
             Me.renFolderThread = New Thread(AddressOf RenameFolderAndListTheFiles)
             Me.renFolderThread.IsBackground = True
             Me.renFolderThread.Name = "RenameFolderThread"
@@ -468,6 +469,7 @@ Partial Public Class FTPClient
 
         Else
             MakeItDefault(Cursors.Default)
+            TurnOnAfterRenameFolder()
         End If
     End Sub
 

@@ -529,6 +529,52 @@ Public Class MainWindowTests
                       Sub(f, i) SelectRows(ServerList(f), "file" & i & ".txt"))
     End Sub
 
+    ''' <summary>Cancel in each of the five dialogs puts the window back as it was before the command.</summary>
+    <Fact>
+    Public Sub Jobs16To20_CancelInEachDialogLeavesConnectAndDoubleClickWorking()
+        Dim folder As String = Remote()
+        Directory.CreateDirectory(FtpRoot & folder & "dir")
+        File.WriteAllText(FtpRoot & folder & "file.txt", "f")
+        Dim f As FTPClient = OpenMain()
+        Connect(f, "127.0.0.1" & folder)
+        Connect(f, "127.0.0.1" & folder)
+        Tabs(f).SelectedTabPageIndex = 0
+        AnswerDialogs(DialogResult.Cancel)
+        For Each item As String In {"toolBarNewFolder", "submenuRenameFolder", "contextDeleteFolder", "toolBarRenameFile", "contextDeleteFile"}
+            SelectRows(ServerList(f), If(item.EndsWith("File"), "file.txt", "dir"))
+            Click(f, item)
+            Pump(0.2)
+            Assert.True(Field(Of BarItem)(f, "logintrackbtnGo").Enabled AndAlso Field(Of BarItem)(f, "submenuConnect").Enabled, item)
+            Assert.True(Tabs(f).TabPages(1).PageEnabled, item)
+        Next
+        AnswerDialogs(DialogResult.OK)
+        Connect(f, "127.0.0.1" & folder, "toolBarConnect")
+        Tabs(f).SelectedTabPageIndex = 0
+        SelectRows(ServerList(f), "dir")
+        DoubleClick(ServerList(f))
+        Assert.True(WaitFor(Function() PathBox(f).Text = "/dir/"))
+        Assert.Equal({"dir", "file.txt"}, Directory.GetFileSystemEntries(FtpRoot & folder).Select(Function(e) Path.GetFileName(e)).OrderBy(Function(n) n).ToArray)
+    End Sub
+
+    ''' <summary>Rename file with a folder selected, or rename folder with nothing selected, sends no rename.</summary>
+    <Fact>
+    Public Sub Jobs17And19_RenameWithNoSuitableRowChangesNothingOnTheServer()
+        Dim folder As String = Remote()
+        Directory.CreateDirectory(FtpRoot & folder & "dir")
+        Dim f As FTPClient = OpenMain()
+        Connect(f, "127.0.0.1" & folder)
+        AnswerDialogs(DialogResult.OK, Sub(d) Field(Of TextBox)(d, "txtNewName").Text = "renamed")
+        SelectRows(ServerList(f), "dir")
+        Click(f, "toolBarRenameFile")
+        Assert.Contains("Use another action to rename a file", Answered)
+        SelectRows(ServerList(f))
+        Click(f, "contextRenameFolder")
+        Pump(1)
+        Assert.True(Directory.Exists(FtpRoot & folder & "dir") AndAlso Not Directory.Exists(FtpRoot & "renamed"))
+        Assert.Equal({"dir"}, Directory.GetFileSystemEntries(FtpRoot & folder).Select(Function(e) Path.GetFileName(e)).ToArray)
+        Assert.True(Field(Of BarItem)(f, "toolBarConnect").Enabled)
+    End Sub
+
     <Fact>
     Public Sub Job21_PermissionsShowsTheRightsAndOkChangesThemOnTheServer()
         Dim folder As String = Remote()
