@@ -137,6 +137,11 @@ Namespace DevExpress.XtraTab
             End Sub
 
             Public Overrides Sub Remove(ByVal value As Control)
+                ' Mono moves the focus off a removed page to the tab control before its selected
+                ' index is updated, and the tab control's Enter then reads the page that is gone:
+                ' the focus is moved there while the page still exists.
+                Dim form As Form = holder.FindForm()
+                If form IsNot Nothing AndAlso value.Contains(form.ActiveControl) Then form.ActiveControl = holder
                 MyBase.Remove(value)
                 holder.ShowSelectedPage()
             End Sub

@@ -605,14 +605,20 @@ Public Class MainWindowTests
     <Fact>
     Public Sub Job22_DisconnectFromToolBarFileMenuAndContextMenuClosesTabs()
         Dim folder As String = Remote()
+        File.WriteAllText(FtpRoot & folder & "row.txt", "r")
         Dim f As FTPClient = OpenMain()
         For i As Integer = 1 To 3
             Connect(f, "127.0.0.1" & folder)
         Next
         For Each item As String In {"toolBarDisconnect", "submenuDisconnect", "contextDisconnect"}
             Dim before As Integer = Tabs(f).TabPages.Count
+            ' A row of the tab's list is clicked first, so the focus is in the tab being closed.
+            Assert.True(ServerList(f).Focus(), item)
+            SelectRows(ServerList(f), "row.txt")
             Click(f, item)
             Assert.True(WaitFor(Function() Tabs(f).TabPages.Count = before - 1), item)
+            Pump(0.2)
+            Assert.True(f.Visible, item)
         Next
         Assert.True(Field(Of PanelControl)(f, "panelBlankConnection").Visible)
         Assert.True(Field(Of BarItem)(f, "toolBarConnect").Enabled)
