@@ -386,19 +386,32 @@ Partial Public Class FTPClient
 #End Region
 
     Private Sub subitemLargeIcons_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles subitemLargeIcons.ItemClick
-        lvRemote.View = View.LargeIcon
+        SetServerFilesView(View.LargeIcon)
     End Sub
 
     Private Sub submenuSmallIcons_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles submenuSmallIcons.ItemClick
-        lvRemote.View = View.SmallIcon
+        SetServerFilesView(View.SmallIcon)
     End Sub
 
     Private Sub submenuList_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles submenuList.ItemClick
-        lvRemote.View = View.List
+        SetServerFilesView(View.List)
     End Sub
 
     Private Sub submenuDetails_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles submenuDetails.ItemClick
-        lvRemote.View = View.Details
+        SetServerFilesView(View.Details)
+    End Sub
+
+    ''' <summary>
+    ''' The View menu sets the view of the selected tab's server list; with no tab open there is
+    ''' none to set.
+    ''' </summary>
+    Private Sub SetServerFilesView(ByVal theView As View)
+        If theTabHolder.SelectedTabPage Is Nothing Then Exit Sub
+        For Each aControl As Control In theTabHolder.SelectedTabPage.Controls
+            If aControl.GetType Is GetType(ListView) AndAlso aControl.Name.StartsWith("ServerFiles") Then
+                CType(aControl, ListView).View = theView
+            End If
+        Next
     End Sub
 
     Private Sub submenuConnect_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles submenuConnect.ItemClick

@@ -339,6 +339,9 @@ Partial Public Class FTPClient
     ''' </summary>
     Private Sub listView_DoubleClickk(ByVal sender As Object, ByVal e As EventArgs)
 
+        ' DoDoubleClick starts no listing for a file row, so nothing is locked for it.
+        If CType(sender, ListView).SelectedItems.Count = 0 OrElse CType(sender, ListView).SelectedItems(0).SubItems(2).Text = "File" Then Exit Sub
+
         Dim Control As Control
 
 

@@ -86,6 +86,7 @@ Partial Public Class FTPClient
                 ' set the view to  details
                 lv.View = View.Details
                 lv.SmallImageList = Me.ImageList1
+                lv.LargeImageList = Me.ImageList1
                 lv.ContextMenuStrip = Me.ServerSideContextMenu
                 lv.FullRowSelect = False
                 lv.MultiSelect = True

@@ -38,10 +38,12 @@ Public Class MainWindowOptionsTests
     <Fact>
     Public Sub Job26_ViewMenuSetsTheViewOfTheRemoteList()
         Dim f As FTPClient = OpenMain()
+        Click(f, "submenuList")
+        Connect(f, "127.0.0.1" & Remote())
         For Each item As KeyValuePair(Of String, View) In {New KeyValuePair(Of String, View)("subitemLargeIcons", View.LargeIcon), New KeyValuePair(Of String, View)("submenuSmallIcons", View.SmallIcon),
                                                              New KeyValuePair(Of String, View)("submenuList", View.List), New KeyValuePair(Of String, View)("submenuDetails", View.Details)}
             Click(f, item.Key)
-            Assert.Equal(item.Value, Field(Of ListView)(f, "lvRemote").View)
+            Assert.Equal(item.Value, ServerList(f).View)
         Next
     End Sub
 

@@ -331,14 +331,20 @@ Public Class MainWindowTests
         Dim folder As String = Remote()
         Directory.CreateDirectory(FtpRoot & folder & "sub/deeper")
         File.WriteAllText(FtpRoot & folder & "sub/x.txt", "x")
+        File.WriteAllText(FtpRoot & folder & "top.txt", "t")
         Dim f As FTPClient = OpenMain()
         Connect(f, "127.0.0.1" & folder)
+        ' A double-click on a file opens nothing and leaves the tab as it was.
+        SelectRows(ServerList(f), "top.txt")
+        DoubleClick(ServerList(f))
+        Pump(0.3)
+        Assert.True(Field(Of BarItem)(f, "logintrackbtnGo").Enabled)
         SelectRows(ServerList(f), "sub")
         DoubleClick(ServerList(f))
         Assert.True(WaitFor(Function() Names(ServerList(f)).SequenceEqual({"deeper", "x.txt"})))
         Assert.Equal("/sub/", PathBox(f).Text)
         Tabs(f).SelectedTabPage.Controls.OfType(Of PanelControl).First.Controls.OfType(Of SimpleButton).First.PerformClick()
-        Assert.True(WaitFor(Function() Names(ServerList(f)).SequenceEqual({"sub"})))
+        Assert.True(WaitFor(Function() Names(ServerList(f)).SequenceEqual({"sub", "top.txt"})))
         Assert.Equal("/", PathBox(f).Text)
     End Sub
 
