@@ -39,6 +39,7 @@ case "${1:-}" in
     start_ftp
     xunit=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
     rc=0
+    rm -f /tmp/ftpupgradekit-tests.xml
     with_display mono "$xunit" tests/bin/Debug/net48/Tests.dll -parallel none -noappdomain \
       -xml /tmp/ftpupgradekit-tests.xml || rc=$?
     python3 - /tmp/ftpupgradekit-tests.xml <<'PY'

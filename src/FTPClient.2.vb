@@ -29,10 +29,14 @@ Partial Public Class FTPClient
 
 #Region "EXIT OR CLOSE"
 
-    Private Sub OnExitAbortEvertything()
+    ''' <summary>
+    ''' True when closing may go ahead now. While uploads run it is False: after No they go on, and
+    ''' after Yes the abort thread closes the program once they are aborted.
+    ''' </summary>
+    Private Function OnExitAbortEvertything() As Boolean
         ' Nothing is uploading, so closing goes ahead without a prompt.
         If ListView1.Items.Count = 0 Then
-            Exit Sub
+            Return True
         Else
             Dim yesORno As DialogResult = MessageBox.Show("All current uploads will be aborted. Are you sure?", "...", MessageBoxButtons.YesNo)
             If yesORno = Windows.Forms.DialogResult.Yes Then
@@ -45,65 +49,14 @@ Partial Public Class FTPClient
                 abortOnExitThread.Start()
             End If
         End If
-    End Sub
+        Return False
+    End Function
 
     Private Sub AbortTheUploadsOnExit()
-
-        ' With one upload, the credential fields as last set are used. With several, each item's
-        ' subitem 4 holds its tab index, and that tab is selected before
-        ' GetCredentialsForUploadFile so the credentials match the item's server.
-        If ListView1.Items.Count = 1 Then
-            Dim aFtpClient As FtpUpgradeKit.Utilities.FTP.FTPclient
-            Try
-                aFtpClient = New FtpUpgradeKit.Utilities.FTP.FTPclient(updFileServername, updFileUserName, updFilePassword, False)
-                RemoveHandler aFtpClient.FTPProgress, AddressOf FTPProgresEvent
-                ' The upload thread is stopped before the remote file is checked and deleted, so
-                ' it cannot keep writing after the delete.
-                updFileThread.Abort()
-                If aFtpClient.FtpFileExists(updFilePath + Me.ListView1.Items.Item(0).SubItems(0).Text) = True Then
-                    aFtpClient.FtpDelete(updFilePath + Me.ListView1.Items.Item(0).SubItems(0).Text)
-                    Application.Exit()
-                End If
-                Exit Sub
-            Catch ex1 As System.Threading.ThreadAbortException
-                MsgBox("this is why the error happens" + ex1.Message)
-            Finally
-
-            End Try
-        ElseIf ListView1.Items.Count > 1 Then
-            Try
-                For Each lv1i As ListViewItem In ListView1.Items
-                    Me.theTabHolder.SelectedTabPageIndex = CInt(lv1i.SubItems(4).Text)
-                    GetCredentialsForUploadFile()
-
-                    Dim aFtpClient As New FtpUpgradeKit.Utilities.FTP.FTPclient(updFileServername, updFileUserName, updFilePassword, False)
-                    RemoveHandler aFtpClient.FTPProgress, AddressOf FTPProgresEvent
-
-                    updFileThread.Abort()
-                    If aFtpClient.FtpFileExists(updFilePath + lv1i.SubItems(0).Text) = True Then
-
-                        aFtpClient.FtpDelete(updFilePath + lv1i.SubItems(0).Text)
-                        For Each aControl As Control In theTabHolder.SelectedTabPage.Controls
-                            If aControl.GetType Is GetType(ListView) Then
-                                If aControl.Name.StartsWith("ServerFiles") Then
-                                    For Each lvi As ListViewItem In CType(aControl, ListView).Items
-                                        If (lvi.SubItems(0).Text.StartsWith(lv1i.SubItems(0).Text)) Then
-                                            updFileListview.Items.Remove(lvi)
-
-                                            ListView1.Items.Remove(lv1i)
-                                        End If
-                                    Next
-                                End If
-                            End If
-                        Next
-                    End If
-                Next
-                Application.Exit()
-            Catch ex6 As Exception
-            End Try
-        Else
-            Application.Exit()
-        End If
+        ' The same abort as the Abort button. With the rows gone, closing asks nothing again; it runs
+        ' on the window's thread.
+        AbortTheUpload()
+        Me.Invoke(New MethodInvoker(AddressOf Application.Exit))
     End Sub
 
     Private Sub SaveConns()
@@ -203,7 +156,10 @@ Partial Public Class FTPClient
     End Sub
 
     Private Sub FTPClient_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
-        OnExitAbortEvertything()
+        If Not OnExitAbortEvertything() Then
+            e.Cancel = True
+            Exit Sub
+        End If
         ' With no tabs open the saved file is removed, so the next start opens no connections.
         If theTabHolder.TabPages.Count <> 0 Then
             SaveConns()

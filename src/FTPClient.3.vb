@@ -123,6 +123,7 @@ Partial Public Class FTPClient
       dragFileThread.IsBackground = True
       dragFileThread.Name = "DragAndDropThread"
       dragFileThread.Start()
+      uploadThreads.Add(dragFileThread)
    End Sub
 
    ''' <summary>

@@ -484,76 +484,43 @@ Partial Public Class FTPClient
 
     Private Sub AbortTheUpload()
 
-        If ListView1.Items.Count() = 1 Then
-            Try
-                ' if user closes ftp client and then abort from task tray
-                ' then threads should be aborted
-                If updFileThread.IsAlive = True Then
-                    updFileThread.Abort()
+        Try
+            ' if user closes ftp client and then abort from task tray
+            ' then threads should be aborted: every upload, so none writes after its file is gone
+            For Each upload As Thread In uploadThreads.ToArray()
+                If upload.IsAlive = True Then
+                    upload.Abort()
                 End If
+            Next
+
+            ' The rows are copied first, since each one is removed in the loop.
+            For Each abc As ListViewItem In New ArrayList(ListView1.Items)
+                ' The tab must be switched before GetCredentialsForUploadFile, because it
+                ' reads the selected tab. The text in column 4 is converted implicitly to the
+                ' index.
+                theTabHolder.SelectedTabPageIndex = abc.SubItems(4).Text
+
+                GetCredentialsForUploadFile()
 
                 Dim ftp As New Utilities.FTP.FTPclient(updFileServername, updFileUserName, updFilePassword, False)
                 ' The remote name is updFilePath plus the row's file name, e.g. "/www/" and
                 ' "a.zip" give "/www/a.zip". The existence check skips files the aborted upload
                 ' never created.
-                If ftp.FtpFileExists(updFilePath + ListView1.Items(0).SubItems(0).Text) = True Then
-                    ftp.FtpDelete(updFilePath + ListView1.Items(0).SubItems(0).Text)
+                If ftp.FtpFileExists(updFilePath + abc.SubItems(0).Text) = True Then
+                    ftp.FtpDelete(updFilePath + abc.SubItems(0).Text)
                 End If
+                ListView1.Items.Remove(abc)
 
                 ' refresh
                 Dim m_oListing As FTPdirectory = ftp.ListDirectoryDetail(updFilePath, False)
                 RefreshListAfterUploadFile(m_oListing)
+            Next
 
-            Catch ex As System.Threading.ThreadAbortException
-                ' thread is not alive
-                MsgBox("this is why the error happens" & ex.Message)
-            Finally
-                ' only called once
-                ThreadCompleted()
-            End Try
-
-
-        ElseIf ListView1.Items.Count() > 1 Then
-            Try
-
-                For Each abc As ListViewItem In ListView1.Items
-                    ' The tab must be switched before GetCredentialsForUploadFile, because it
-                    ' reads the selected tab. The text in column 4 is converted implicitly to the
-                    ' index.
-                    theTabHolder.SelectedTabPageIndex = abc.SubItems(4).Text
-
-                    GetCredentialsForUploadFile()
-
-                    Dim ftp As New Utilities.FTP.FTPclient(updFileServername, updFileUserName, updFilePassword, False)
-                    RemoveHandler ftp.FTPProgress, New Utilities.FTP.FTPclient.FTPProgressHandler(AddressOf Me.FTPProgresEvent)
-
-                    updFileThread.Abort()
-                    If ftp.FtpFileExists(updFilePath + abc.SubItems(0).Text) = True Then
-                        ftp.FtpDelete(updFilePath + abc.SubItems(0).Text)
-
-                        ' remove from server side
-                        For Each ContLoop As Control In theTabHolder.SelectedTabPage.Controls
-                            If ContLoop.[GetType]() Is GetType(ListView) AndAlso ContLoop.Name.StartsWith("ServerFiles") Then
-
-                                For Each Lv As ListViewItem In DirectCast(ContLoop, ListView).Items
-                                    ' Matching is by prefix, so aborting "a.txt" also removes a
-                                    ' listed "a.txt.bak".
-                                    If Lv.SubItems(0).Text.StartsWith(abc.SubItems(0).Text) Then
-                                        updFileListview.Items.Remove(Lv)
-                                        ListView1.Items.Remove(abc)
-                                    End If
-                                Next
-                            End If
-                        Next
-                    End If
-                Next
-
-
-            Catch ex As Exception
-            Finally
-                ThreadCompleted()
-            End Try
-        End If
+        Catch ex As Exception
+        Finally
+            ' only called once
+            ThreadCompleted()
+        End Try
 
     End Sub
 

@@ -57,6 +57,7 @@ Partial Public Class FTPClient
             updFileThread.IsBackground = True
             updFileThread.Name = "UpdateFileThread"
             updFileThread.Start()
+            uploadThreads.Add(updFileThread)
         End If
     End Sub
     Private Sub UploadFileAndListTheFiles()

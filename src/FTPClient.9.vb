@@ -539,16 +539,20 @@ Partial Public Class FTPClient
             Next
 
 
+            ' The encrypted copies are staged in a new folder of their own inside Temp, so none of
+            ' them can be the user's own file or folder.
+            Dim staging As String = Directory.CreateDirectory(Path.Combine(My.Computer.FileSystem.SpecialDirectories.Temp, Path.GetRandomFileName())).FullName
+
             For Each file In itemsCollection
 
                 If IO.Directory.Exists(file) Then
 
                     Dim dir As DirectoryInfo = New DirectoryInfo(file)
 
-                    ' The encrypted copy lands at Temp\dir.Name, which is exactly the path added
+                    ' The encrypted copy lands at staging\dir.Name, which is exactly the path added
                     ' on the next line.
-                    CopyDirsToTemp(file)
-                    directoryCollection.Add(My.Computer.FileSystem.SpecialDirectories.Temp & "\" & dir.Name)
+                    CopyDirsToTemp(file, staging)
+                    directoryCollection.Add(staging & "\" & dir.Name)
 
                 ElseIf IO.File.Exists(file) Then
 
@@ -564,11 +568,11 @@ Partial Public Class FTPClient
                     Dim encryptedFilename As String = tempFilename & ".encrypt"
 
 
-                    EncryptOrDecryptFile(file, My.Computer.FileSystem.SpecialDirectories.Temp & "\" & encryptedFilename, myKey, myIV,  _
+                    EncryptOrDecryptFile(file, staging & "\" & encryptedFilename, myKey, myIV,  _
                                          CryptoAction.ActionEncrypt)
 
 
-                    directoryCollection.Add(My.Computer.FileSystem.SpecialDirectories.Temp & "\" & encryptedFilename)
+                    directoryCollection.Add(staging & "\" & encryptedFilename)
                 End If
             Next
 
@@ -602,6 +606,7 @@ Partial Public Class FTPClient
                 End If
 
             Next
+            Directory.Delete(staging)
 
             Try
                 lvRemote.Cursor = Cursors.WaitCursor
@@ -677,12 +682,12 @@ Partial Public Class FTPClient
 
     End Function
 
-    Private Sub CopyDirsToTemp(ByVal folder As String)
+    Private Sub CopyDirsToTemp(ByVal folder As String, ByVal staging As String)
 
         Dim myfolder As DirectoryInfo = New DirectoryInfo(folder)
-        ' Using Temp as the parent puts the encrypted tree at Temp\<folder name>, the same path
-        ' DoEncryptedUpload records for upload.
-        CopyFoldersToTemp(myfolder, My.Computer.FileSystem.SpecialDirectories.Temp)
+        ' Using the staging folder in Temp as the parent puts the encrypted tree at
+        ' staging\<folder name>, the same path DoEncryptedUpload records for upload.
+        CopyFoldersToTemp(myfolder, staging)
 
     End Sub
 

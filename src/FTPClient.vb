@@ -114,6 +114,7 @@ Partial Class FTPClient
     Private updFileFiles() As String    'array of uploaded files via FileOpen
     Private updFilePath As String       'Online target path for uploading
     Private updFileThread As Thread   'Thread for uploading
+    Private uploadThreads As New List(Of Thread) 'Every upload thread started, dragged ones too, for Abort
     Private updFileListview As ListView
     Private updFileServername As String 'Servername for uploading
     Private updFileUserName As String   'UserName for uploading

@@ -135,19 +135,29 @@ Public Class MainWindowOptionsTests
     End Sub
 
     <Fact>
-    Public Sub Job29_ClosingWhileUploadingAsksFirstAndDeletesTheHalfSentFile()
+    Public Sub Job29_ClosingWhileUploadingAsksNoKeepsItOpenYesDeletesTheHalfSentFileAndCloses()
         Dim folder As String = Remote()
         Dim f As FTPClient = OpenMain()
-        Dim onServer As String = StartBigUpload(f, folder)
+        Connect(f, "127.0.0.1" & folder)
+        Dim onServer As String = StartBigUpload(f, folder, "huge.bin")
         Dim upload As Thread = Field(Of Thread)(f, "updFileThread")
         ' Closing saves the tabs (SaveConns). Were that to throw, it would throw again in the Application.Exit of the
         ' abort thread and end the test run; so it is tried first.
         CallPrivate(f, "SaveConns")
-        AnswerDialogs(DialogResult.Yes)
+        Dim question As Func(Of String, Boolean) = Function(a) a.Contains("All current uploads will be aborted. Are you sure?")
+        AnswerDialogs(DialogResult.No)
         f.Close()
-        Assert.Contains(Answered, Function(a) a.Contains("All current uploads will be aborted. Are you sure?"))
-        Assert.True(WaitFor(Function() Not File.Exists(onServer) AndAlso Not upload.IsAlive), "the half-sent file stays on the server")
+        Assert.True(Answered.Any(question))
+        Dim sent As Long = New FileInfo(onServer).Length
+        Assert.True(WaitFor(Function() New FileInfo(onServer).Length > sent), "the upload stopped")
+        Assert.True(f.Visible AndAlso upload.IsAlive)
+
+        Answered.Clear()
+        AnswerDialogs(DialogResult.Yes)
+        Click(f, "toolBarExit")
+        Assert.True(WaitFor(Function() f.IsDisposed AndAlso Not File.Exists(onServer) AndAlso Not upload.IsAlive), "the half-sent file stays on the server, or the window")
         Pump(1)
+        Assert.Equal(1, Answered.Where(question).Count)
     End Sub
 
     <Fact>

@@ -207,17 +207,23 @@ Public MustInherit Class MainWindowFixture
         Return dir
     End Function
 
-    ''' <summary>Uploads a big file and waits until part of it is on the server.</summary>
-    Protected Function StartBigUpload(ByVal f As FTPClient, ByVal folder As String) As String
+    ''' <summary>
+    ''' Uploads a big file to the open tab's folder (with the arrow button, or dropped on the tab's list) and waits
+    ''' until part of it is on the server.
+    ''' </summary>
+    Protected Function StartBigUpload(ByVal f As FTPClient, ByVal folder As String, ByVal name As String, Optional ByVal dropped As Boolean = False) As String
         Dim dir As String = Local()
-        Using fs As FileStream = File.Create(Path.Combine(dir, "huge.bin"))
+        Using fs As FileStream = File.Create(Path.Combine(dir, name))
             fs.SetLength(100 << 20)
         End Using
-        Connect(f, "127.0.0.1" & folder)
-        PickLocal(f, dir, "huge.bin")
-        Click(f, "btnArrowUpdate")
-        Dim onServer As String = FtpRoot & folder & "huge.bin"
-        Assert.True(WaitFor(Function() File.Exists(onServer) AndAlso New FileInfo(onServer).Length > 0 AndAlso Transfers(f).Items.Count = 1))
+        If dropped Then
+            Drop(ServerList(f), Path.Combine(dir, name))
+        Else
+            PickLocal(f, dir, name)
+            Click(f, "btnArrowUpdate")
+        End If
+        Dim onServer As String = FtpRoot & folder & name
+        Assert.True(WaitFor(Function() File.Exists(onServer) AndAlso New FileInfo(onServer).Length > 0 AndAlso Names(Transfers(f)).Contains(name)))
         Return onServer
     End Function
 End Class
@@ -415,6 +421,16 @@ Public Class MainWindowTests
         Dim decrypt As Object = [Enum].ToObject(GetType(FTPClient).GetNestedType("CryptoAction", BindingFlags.NonPublic), 2)
         CallPrivate(f, "EncryptOrDecryptFile", uploaded, back, CallPrivate(f, "CreateKey", PublicVariables.EncryptionKEY), CallPrivate(f, "CreateIV", PublicVariables.EncryptionKEY), decrypt)
         Assert.Equal(plain, File.ReadAllBytes(back))
+
+        ' A folder that lies directly in the temp folder is uploaded encrypted and stays as it was.
+        Dim name As String = Path.GetFileName(dir)
+        PickLocal(f, Path.GetDirectoryName(dir))
+        Assert.True(WaitFor(Function() Names(Field(Of ListView)(f, "lv1")).Contains(name)))
+        SelectRows(Field(Of ListView)(f, "lv1"), name)
+        Field(Of CheckEdit)(f, "chkEncrypt").Checked = True
+        Click(f, "btnArrowUpdate")
+        Assert.True(WaitFor(Function() File.Exists(FtpRoot & folder & name & "/secret_txt.encrypt") AndAlso Not Field(Of CheckEdit)(f, "chkEncrypt").Checked), String.Join(" / ", Answered))
+        Assert.Equal({"back.txt", "secret.txt"}, Directory.GetFiles(dir).Select(Function(p) Path.GetFileName(p)).OrderBy(Function(n) n).ToArray)
     End Sub
 
     <Fact>
@@ -459,6 +475,9 @@ Public Class MainWindowTests
         File.WriteAllText(FtpRoot & folder & "two.txt", "second")
         Dim f As FTPClient = OpenMain()
         Connect(f, "127.0.0.1" & folder)
+        ' The user browses to the new folder first: Mono's dialog refuses a typed path while the folder it opened in
+        ' (its last one, or the missing ~/Desktop here) does not exist.
+        Field(Of SaveFileDialog)(f, "DownloadDestination").InitialDirectory = dir
         For Each selected As String() In {({"one.txt"}), ({"one.txt", "two.txt"})}
             Answered.Clear()
             SelectRows(ServerList(f), selected)
@@ -634,16 +653,26 @@ Public Class MainWindowTests
         Assert.Equal("", Field(Of BarEditItem)(f, "logintrackComboURL").EditValue)
     End Sub
 
+    ''' <summary>A dragged upload alone, then one by the arrow button beside a dragged one: Abort stops them all.</summary>
     <Fact>
-    Public Sub Job23_AbortDeletesTheHalfSentFileOnTheServer()
+    Public Sub Job23_AbortStopsEveryUploadAndDeletesTheHalfSentFiles()
         Dim folder As String = Remote()
         Dim f As FTPClient = OpenMain()
-        Dim onServer As String = StartBigUpload(f, folder)
-        AnswerDialogs(DialogResult.Yes)
-        Click(f, "btnAbort")
-        Assert.Contains(Answered, Function(a) a.Contains("All current uploads will be aborted. Are you sure?"))
-        Assert.True(WaitFor(Function() Not File.Exists(onServer)), "the half-sent file stays on the server")
-        Assert.True(WaitFor(Function() Field(Of ContextMenuStrip)(f, "ServerSideContextMenu").Enabled AndAlso Not Field(Of Thread)(f, "updFileThread").IsAlive))
+        Connect(f, "127.0.0.1" & folder)
+        For Each uploads As String() In {({"dragged.bin"}), ({"arrow.bin", "dropped.bin"})}
+            Dim onServer As String() = uploads.Select(Function(n) StartBigUpload(f, folder, n, n.StartsWith("dr"))).ToArray
+            Dim threads As Thread() = {Field(Of Thread)(f, "updFileThread"), Field(Of Thread)(f, "dragFileThread")}.Where(Function(t) t IsNot Nothing AndAlso t.IsAlive).ToArray
+            Assert.Equal(uploads.Length, threads.Length)
+            Answered.Clear()
+            AnswerDialogs(DialogResult.Yes)
+            Click(f, "btnAbort")
+            Assert.Equal({"... | All current uploads will be aborted. Are you sure?"}, Answered.ToArray)
+            Assert.True(WaitFor(Function() Not onServer.Any(Function(s) File.Exists(s)) AndAlso Not threads.Any(Function(t) t.IsAlive)), "a half-sent file stays on the server, or its upload goes on")
+            Assert.True(WaitFor(Function() Field(Of ContextMenuStrip)(f, "ServerSideContextMenu").Enabled AndAlso Transfers(f).Items.Count = 0))
+            Pump(0.5)
+            Assert.False(onServer.Any(Function(s) File.Exists(s)))
+            Assert.True(f.Visible)
+        Next
     End Sub
 
 End Class

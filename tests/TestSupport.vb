@@ -56,6 +56,7 @@ Public Module TestSupport
     End Sub
     Private answerPrepare As Action(Of Form)
     Private answeredFile As Form
+    Private answeredTitle As String
 
     Private Sub AnswerOpenDialogs(ByVal sender As Object, ByVal e As EventArgs)
         If answeredFile IsNot Nothing AndAlso Not answeredFile.Visible Then answeredFile = Nothing
@@ -64,8 +65,10 @@ Public Module TestSupport
             Dim owner As FieldInfo = f.GetType.GetField("owner", BindingFlags.Instance Or BindingFlags.NonPublic)
             Dim fileDialog As FileDialog = If(owner Is Nothing, Nothing, TryCast(owner.GetValue(f), FileDialog))
             If fileDialog IsNot Nothing Then
-                If f Is answeredFile Then Continue For
+                ' The same dialog may come back with another title before a tick sees it hidden.
+                If f Is answeredFile AndAlso fileDialog.Title = answeredTitle Then Continue For
                 answeredFile = f
+                answeredTitle = fileDialog.Title
                 Answered.Add(fileDialog.Title)
                 Const hidden As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
                 Dim nameBox As ComboBox = CType(GetType(FileDialog).GetField("fileNameComboBox", hidden).GetValue(fileDialog), ComboBox)
