@@ -35,7 +35,7 @@ Public Class LoginScreen
         If safeNickName IsNot Nothing Then
             safeNickName = safeNickName.Replace("\", "\\").Replace("'", "''")
         End If
-        strSQL = "INSERT INTO LogginTracking(NickName, IPAddress, LoggedTime) VALUES('" & safeNickName & "', '" & MyIPAddress & "', '" & DateTime.Now & "')"
+        strSQL = "INSERT INTO LogginTracking(NickName, IPAddress, LoggedTime) VALUES('" & safeNickName & "', '" & MyIPAddress & "', '" & DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss", CultureInfo.InvariantCulture) & "')"
         Inserting(strSQL)
     End Sub
 
@@ -201,25 +201,24 @@ Public Class LoginScreen
         If File.Exists(Application.StartupPath + "/Credentials.xml") Then
             Try
                 Dim XMLfilepath As String = Path.Combine(Application.StartupPath, "Credentials.xml")
-                Dim xtw As New XmlTextReader(XMLfilepath)
-                xtw.XmlResolver = Nothing
-                xtw.WhitespaceHandling = WhitespaceHandling.None
+                Using xtw As New XmlTextReader(XMLfilepath)
+                    xtw.XmlResolver = Nothing
+                    xtw.WhitespaceHandling = WhitespaceHandling.None
 
-                'Set startup filtering to read "Credentials" nodes.
-                While xtw.Name <> "Credentials"
-                    xtw.Read()
-                End While
+                    'Set startup filtering to read "Credentials" nodes.
+                    While xtw.Name <> "Credentials"
+                        xtw.Read()
+                    End While
 
-                'Reads the values into the node Variables.
-                While xtw.Name = "Credentials"
-                    xtw.ReadStartElement("Credentials")
-                    UsernameTextBox.Text = xtw.ReadElementString("username")
-                    PasswordTextBox.Text = xtw.ReadElementString("password")
-                    checkRemeberMe.Checked = True
-                    xtw.ReadEndElement()
-                End While
-
-                xtw.Close()
+                    'Reads the values into the node Variables. The password is kept protected for this user of the machine.
+                    While xtw.Name = "Credentials"
+                        xtw.ReadStartElement("Credentials")
+                        UsernameTextBox.Text = xtw.ReadElementString("username")
+                        PasswordTextBox.Text = System.Text.Encoding.UTF8.GetString(System.Security.Cryptography.ProtectedData.Unprotect(Convert.FromBase64String(xtw.ReadElementString("password")), Nothing, System.Security.Cryptography.DataProtectionScope.CurrentUser))
+                        checkRemeberMe.Checked = True
+                        xtw.ReadEndElement()
+                    End While
+                End Using
             Catch XMLExc As XmlException
                 UsernameTextBox.Focus()
             Catch ex As Exception
@@ -236,19 +235,21 @@ Public Class LoginScreen
                 Dim XMLfilepath As String = Path.Combine(Application.StartupPath, "Credentials.xml")
                 'Create the XMLdoc.
 
-                Dim xparent As XmlWriter = XmlWriter.Create(XMLfilepath)
-                xparent.WriteStartElement("Credentials")
+                Using xparent As XmlWriter = XmlWriter.Create(XMLfilepath)
+                    xparent.WriteStartElement("Credentials")
 
-                xparent.WriteElementString("username", UsernameTextBox.Text)
-                xparent.WriteElementString("password", PasswordTextBox.Text)
-                xparent.WriteEndElement()
-
-                xparent.Close()
+                    xparent.WriteElementString("username", UsernameTextBox.Text)
+                    xparent.WriteElementString("password", Convert.ToBase64String(System.Security.Cryptography.ProtectedData.Protect(System.Text.Encoding.UTF8.GetBytes(PasswordTextBox.Text), Nothing, System.Security.Cryptography.DataProtectionScope.CurrentUser)))
+                    xparent.WriteEndElement()
+                End Using
             Catch FieldAcessException As FieldAccessException
                 MessageBox.Show(FieldAcessException.Source)
             Catch ex As Exception
                 MessageBox.Show(ex.Message)
             End Try
+        ElseIf File.Exists(Path.Combine(Application.StartupPath, "Credentials.xml")) Then
+            ' Remember me is off: what an earlier login saved goes.
+            File.Delete(Path.Combine(Application.StartupPath, "Credentials.xml"))
         End If
     End Sub
 

@@ -61,7 +61,7 @@ End Module
 
 ''' <summary>
 ''' Sets aside the files the program keeps beside itself (Application.StartupPath) for one test
-''' and puts back what was there after it; also puts back the UI culture and closes what is left
+''' and puts back what was there after it; also puts back the cultures and closes what is left
 ''' open.
 ''' </summary>
 Public Class BesideProgram
@@ -70,6 +70,7 @@ Public Class BesideProgram
     Public Shared ReadOnly Names As String() = {"Language.txt", "Skin.txt", "Credentials.xml", "Lastconnection.xml"}
     Private ReadOnly saved As New Dictionary(Of String, Byte())
     Private ReadOnly culture As CultureInfo = Thread.CurrentThread.CurrentUICulture
+    Private ReadOnly formats As CultureInfo = Thread.CurrentThread.CurrentCulture
 
     Public Sub New()
         For Each name As String In Names
@@ -96,6 +97,7 @@ Public Class BesideProgram
             If saved.ContainsKey(p) Then File.WriteAllBytes(p, saved(p))
         Next
         Thread.CurrentThread.CurrentUICulture = culture
+        Thread.CurrentThread.CurrentCulture = formats
     End Sub
 End Class
 
@@ -115,6 +117,8 @@ Public Class LoginTests
         Dim appName As String = CStr(QueryScalar("SELECT ApplicationName FROM Members WHERE CustomerUserName=?p", "demo"))
         Dim nick As String = CStr(QueryScalar("SELECT CustomerNickName FROM Members WHERE CustomerUserName=?p", "demo"))
         Dim before As Long = CountLogins(nick)
+        ' A machine whose dates read day.month.year.
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("de-DE")
         Dim f As LoginScreen = OpenLogin()
         TryLogin(f, "demo", "demo")
         Assert.True(WaitFor(Function() MainWindow() IsNot Nothing, 10), String.Join("; ", Answered))
@@ -122,6 +126,7 @@ Public Class LoginTests
         Assert.Equal(appName, fc.Text)
         Assert.True(f.IsDisposed)
         Assert.Equal(before + 1, CountLogins(nick))
+        Assert.Equal(before + 1, Convert.ToInt64(QueryScalar("SELECT COUNT(*) FROM LogginTracking WHERE NickName=?p AND LoggedTime > NOW() - INTERVAL 5 MINUTE", nick)))
         Assert.Equal(nick, PublicVariables.CustomerNickName)
         CloseMainWindow(fc, True)
     End Sub
@@ -190,12 +195,21 @@ Public Class LoginTests
         TryLogin(f, "trial", "123")
         Assert.True(WaitFor(Function() MainWindow() IsNot Nothing, 10))
         Assert.True(File.Exists(PathOf("Credentials.xml")))
+        Assert.DoesNotContain(">123<", File.ReadAllText(PathOf("Credentials.xml")))
         CloseMainWindow(MainWindow(), False)
 
         Dim again As LoginScreen = OpenLogin()
         Assert.Equal("trial", Field(Of Control)(again, "UsernameTextBox").Text)
         Assert.Equal("123", Field(Of Control)(again, "PasswordTextBox").Text)
         Assert.True(Field(Of CheckBox)(again, "checkRemeberMe").Checked)
+
+        ' Unticked at the next login, what was saved goes.
+        Field(Of CheckBox)(again, "checkRemeberMe").Checked = False
+        TryLogin(again, "trial", "123")
+        Assert.True(WaitFor(Function() MainWindow() IsNot Nothing, 10))
+        Assert.False(File.Exists(PathOf("Credentials.xml")))
+        CloseMainWindow(MainWindow(), False)
+        Assert.Equal("", Field(Of Control)(OpenLogin(), "PasswordTextBox").Text)
     End Sub
 
     <Fact>

@@ -32,13 +32,12 @@ CREATE TABLE IF NOT EXISTS Members (
     ProductDescription    VARCHAR(255) NOT NULL DEFAULT ''
 );
 
--- One row per member login. LoggedTime gets DateTime.Now as text in the program's culture
--- (e.g. "12/15/2025 9:52:00 PM"), so it is kept as text.
+-- One row per member login; LoggedTime is written as "yyyy-MM-dd HH:mm:ss" whatever the culture.
 CREATE TABLE IF NOT EXISTS LogginTracking (
     LogginTrackingID INT NOT NULL AUTO_INCREMENT PRIMARY KEY,
     NickName         VARCHAR(50) NOT NULL DEFAULT '',
     IPAddress        VARCHAR(45) NOT NULL DEFAULT '',
-    LoggedTime       VARCHAR(40) NOT NULL DEFAULT ''
+    LoggedTime       DATETIME NOT NULL
 );
 
 -- The affiliate banners of a member. Image is the address the banner is downloaded from
