@@ -38,7 +38,7 @@ Partial Public Class FTPClient
                 ' The counter wraps to 0 once it reaches 100. From 98 the next tick gives 100,
                 ' which shows as 0.
                 If countProgress >= 100 Then countProgress = 0
-                lvProgressInfo.Items(i).SubItems(1).Text = countProgress.ToString
+                lvProgressInfo.Items(i).SubItems(2).Text = countProgress.ToString
                 ' Exit Sub stops the whole tick at the first row without a bar, so rows after it
                 ' are not advanced on this tick.
                 Exit Sub
@@ -66,8 +66,8 @@ Partial Public Class FTPClient
 
         Dim pbar As New ProgressBar
         pbar.Value = 0
-        ' The bar is always embedded at column 2 of row 0, whatever row was just added.
-        lvProgressInfo.AddEmbeddedControl(pbar, 2, 0)
+        ' The bar is embedded at column 2 of the row just added.
+        lvProgressInfo.AddEmbeddedControl(pbar, 2, lvitem.Index)
 
         tmrStatus.Enabled = True
     End Sub

@@ -163,11 +163,11 @@ Partial Public Class FTPClient
             Dim fsifinfoo As System.IO.FileInfo
             Dim fsofinfoo As System.IO.FileInfo
             If Direction = CryptoAction.ActionEncrypt Then
-                fsifinfoo = New System.IO.FileInfo(strFileToEncrypt)
+                fsifinfoo = New System.IO.FileInfo(strInputFile)
             End If
 
             If Direction = CryptoAction.ActionDecrypt Then
-                fsofinfoo = New System.IO.FileInfo(strFileToDecrypt)
+                fsofinfoo = New System.IO.FileInfo(strInputFile)
             End If
             Dim fCRLF As String = vbCrLf
 
@@ -176,12 +176,16 @@ Partial Public Class FTPClient
                     MsgBoxStyle.Exclamation, "Invalid Path or Filename")
         Catch
 
-            fsInput.Close()
-            fsOutput.Close()
+            ' A stream that failed to open is Nothing, or still the closed one of an earlier call.
+            If fsInput IsNot Nothing Then fsInput.Close()
+            If fsOutput IsNot Nothing Then fsOutput.Close()
 
             If Direction = CryptoAction.ActionDecrypt Then
                 MessageBox.Show("Please check to make sure that you entered the correctpassword.", _
                     "Invalid Password", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            Else
+                ' The caller must not go on with a missing or partial encrypted copy.
+                Throw
             End If
         End Try
     End Sub
@@ -404,16 +408,22 @@ Partial Public Class FTPClient
 
     Private Sub PreChangePermissions()
         Try
-            GetCredentialsAndPath()
-            StartChangingPermission()
+            ' The tab is read and locked on the window's thread, which owns its controls.
+            Me.Invoke(New MethodInvoker(AddressOf GetCredentialsAndPath))
+            Me.Invoke(New MethodInvoker(AddressOf StartChangingPermission))
             ChangePermission(cnhPermServer, cnhPermUser, cnhPermPass, System.Convert.ToInt32(logintracktxtPort.EditValue.ToString()), cnhPermTarget, PublicVariables.intCommand, False)
             Dim tempPermFTPClient As New FtpUpgradeKit.Utilities.FTP.FTPclient(cnhPermServer, cnhPermUser, cnhPermPass, False)
             Dim Permlist As FTPdirectory = tempPermFTPClient.ListDirectoryDetail(chnPermSemiTarget, False)
             RefreshListAfterChangedPermission(Permlist)
 
-            EndChangingPermission()
         Catch exc As WebException
             MessageBox.Show(exc.Message)
+        Catch exc As Exception
+            ' The command's own connection failed, e.g. the server could not be reached.
+            MessageBox.Show(exc.Message, "general exception")
+        Finally
+            ' Unlocked again, on the window's thread, whether the change worked or not.
+            Me.Invoke(New MethodInvoker(AddressOf EndChangingPermission))
         End Try
     End Sub
 
@@ -448,7 +458,7 @@ Partial Public Class FTPClient
                     If fil.Extension = Nothing Then
                         ImageList1.Images.Add(New Bitmap(My.Resources.Encrypted24))
                         lvitem = cnhPermList.Items.Add(fil.Filename, iImg)
-                        lvitem.SubItems.Add(Format(fil.Size / 1024, "#,### KB"))
+                        lvitem.SubItems.Add(Format(fil.Size / 1024, "#,##0 KB"))
                         lvitem.SubItems.Add("File")
                         lvitem.SubItems.Add(fil.FileDateTime)
                         lvitem.SubItems.Add(fil.Permission)
@@ -456,7 +466,7 @@ Partial Public Class FTPClient
                     Else
                         ImageList1.Images.Add(New Bitmap(IconHandler.IconHandler.IconFromExtension(fil.Extension, IconSize.Large).ToBitmap))
                         lvitem = cnhPermList.Items.Add(fil.Filename, iImg)
-                        lvitem.SubItems.Add(Format(fil.Size / 1024, "#,### KB"))
+                        lvitem.SubItems.Add(Format(fil.Size / 1024, "#,##0 KB"))
                         lvitem.SubItems.Add("File")
                         lvitem.SubItems.Add(fil.FileDateTime)
                         lvitem.SubItems.Add(fil.Permission)
@@ -587,7 +597,8 @@ Partial Public Class FTPClient
                     Dim info As ListViewHitTestInfo = CType(ll, ListView).HitTest(e.X, e.Y)
                     Dim item As New ListViewItem
                     item = info.Item
-                    MessageBox.Show(item.SubItems(0).Text)
+                    ' Released over empty space, there is no row to show.
+                    If item IsNot Nothing Then MessageBox.Show(item.SubItems(0).Text)
                 End If
             End If
         Next

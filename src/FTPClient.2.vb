@@ -20,7 +20,7 @@ Partial Public Class FTPClient
 
     ''' <summary>
     ''' Starts signalled so the first folder selection does not wait. It is cleared while an icon
-    ''' pass runs over lv1 and set again when that pass ends.
+    ''' pass over lv1 is being handed to the UI thread and set again when it has been.
     ''' </summary>
     Shared Event1 As New ManualResetEvent(True)
     Public Shared title As String = String.Empty
@@ -124,11 +124,10 @@ Partial Public Class FTPClient
                     fieldUser = aConnection.User
                     fieldPass = aConnection.Pass
 
+                    ' The saved server holds host and folder together. "host/site/www" gives
+                    ' fieldPath "/site/www" and fieldServer "host"; a host alone is its root "/".
+                    If fieldServer.IndexOf("/", If(fieldServer.StartsWith("ftp://"), 6, 0)) < 0 Then fieldServer &= "/"
                     If Not fieldServer.StartsWith("ftp://") Then
-                        ' The saved server holds host and folder together. "host/site/www" gives
-                        ' fieldPath "/site/www" and fieldServer "host". Without a "/", IndexOf
-                        ' returns -1 and Substring throws, and the WebException handler does not
-                        ' catch that.
                         fieldPath = fieldServer.Substring(fieldServer.IndexOf("/"), fieldServer.Length - fieldServer.IndexOf("/"))
                         fieldServer = fieldServer.Substring(0, fieldServer.IndexOf("/"))
                     Else
@@ -183,7 +182,8 @@ Partial Public Class FTPClient
         LoadAffiliates(PublicVariables.Customer_ID)
         AddHandler cmbAffiliate.EditValueChanged, AddressOf cmbAffiliate_EditValueChanged
 
-        Dim numberOfCmb As Integer = CType(cmbAffiliate.Properties.DataSource, IListSource).GetList().Count
+        ' A failed affiliate query leaves no data source, and so no banners.
+        Dim numberOfCmb As Integer = If(cmbAffiliate.Properties.DataSource Is Nothing, 0, CType(cmbAffiliate.Properties.DataSource, IListSource).GetList().Count)
         If numberOfCmb >= 1 Then
             ' The change handler is attached just above, so selecting the first item here already
             ' starts loading the first banner.
@@ -218,6 +218,9 @@ Partial Public Class FTPClient
 
     Private Sub LoadImage()
         Try
+            ' With no affiliate picked (a failed banner stepped the index back to -1) there is
+            ' nothing to load; the next timer tick picks one again.
+            If cmbAffiliate.EditValue Is Nothing Then Exit Sub
             ' The download runs before the InvokeRequired check, so it happens on the worker
             ' thread started by cmbAffiliate_EditValueChanged. b keeps the bytes until the
             ' UI-thread branch uses them and resets it to Nothing.
@@ -262,7 +265,7 @@ Partial Public Class FTPClient
             If TypeOf exWebException.Response Is HttpWebResponse AndAlso (CType(exWebException.Response, HttpWebResponse)).StatusCode = HttpStatusCode.NotFound Then
                 ' Any failed download steps back one affiliate. Setting ItemIndex raises
                 ' EditValueChanged again, so the next banner is tried straight away. count can
-                ' reach -1 here, and the next timer tick wraps it.
+                ' reach -1 here, which picks none, and the next timer tick wraps it.
                 count -= 1
                 cmbAffiliate.ItemIndex = count
 
@@ -420,7 +423,7 @@ Partial Public Class FTPClient
                         ' Sizes above 1024 bytes show in KB: 5120 gives "5 KB" and 1,048,576 gives
                         ' "1,024 KB". Exactly 1024 shows "1024 Bytes".
                         If o.Length > 1024 Then
-                            .SubItems.Add(Format(o.Length / 1024, "#,### KB"))
+                            .SubItems.Add(Format(o.Length / 1024, "#,##0 KB"))
                         Else
                             .SubItems.Add(Format(o.Length, "##0 Bytes"))
                         End If
@@ -481,9 +484,10 @@ Partial Public Class FTPClient
 
     Private Sub DoLoadLv(ByVal theListview As Object)
         If Me.InvokeRequired Then
-            ' Invoke waits for the UI thread to finish assigning icons, so LoadIcons only sets
-            ' Event1 after every item has its image index.
-            Me.Invoke(New DoLoadLvDelegate(AddressOf DoLoadLv), New Object() {theListview})
+            ' BeginInvoke hands the icons to the UI thread without waiting for it, so LoadIcons sets
+            ' Event1 at once: an AfterNodeSelect waiting for Event1 on the UI thread can't block a
+            ' call that waits for that thread.
+            Me.BeginInvoke(New DoLoadLvDelegate(AddressOf DoLoadLv), New Object() {theListview})
         Else
             Dim lvi As ListViewItem
             For Each lvi In CType(theListview, ListView).Items
@@ -579,6 +583,7 @@ Partial Public Class FTPClient
     Private Sub MakeItDefault(ByVal cursor As Cursor)
         If Me.InvokeRequired Then
             Me.Invoke(New MakeItDefaultDelegate(AddressOf MakeItDefault), New Object() {cursor})
+            Exit Sub
         End If
 
         For Each aControl As Control In theTabHolder.SelectedTabPage.Controls

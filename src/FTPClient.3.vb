@@ -33,10 +33,10 @@ Partial Public Class FTPClient
       Dim ftpDir As String
 
 
-      ' Remote paths are joined with a backslash. For example, parent "pub" and folder "docs" give
-      ' "pub\docs". An empty parent uses the folder name alone.
+      ' Remote paths are joined with "/". For example, parent "pub" and folder "docs" give
+      ' "pub/docs". An empty parent uses the folder name alone.
       If myparent <> "" Then
-         ftpDir = myparent & "\" & myfolder.Name
+         ftpDir = myparent & "/" & myfolder.Name
       Else
          ftpDir = myfolder.Name
       End If
@@ -51,13 +51,16 @@ Partial Public Class FTPClient
          ' The progress row must be the first row in ListView1, because FTPDragProgresEvent only
          ' ever writes to item 0.
          DragAddProgressBar(myFiles.Name, "Upload ...", 0, 0, theTabHolder.SelectedTabPageIndex)
-         ftp.UploadWithPercentage(New FileInfo(myFiles.FullName), ftpDir & "\" & myFiles.Name.ToString)
+         ftp.UploadWithPercentage(New FileInfo(myFiles.FullName), ftpDir & "/" & myFiles.Name.ToString)
 
-         For Each f In ListView1.Items
-            ' The percent column holds text, and VB converts it to a number for this comparison.
-            ' Rows that reached 100 are removed.
-            If f.SubItems(2).Text = 100 Then ListView1.Items.Remove(f)
-         Next
+         ' On the window's thread, which owns the list.
+         Me.Invoke(New MethodInvoker(Sub()
+                                        For Each f In ListView1.Items
+                                           ' The percent column holds text, and VB converts it to a number for this comparison.
+                                           ' Rows that reached 100 are removed.
+                                           If f.SubItems(2).Text = 100 Then ListView1.Items.Remove(f)
+                                        Next
+                                     End Sub))
       Next
 
       For Each myDir In myfolder.GetDirectories
@@ -154,43 +157,46 @@ Partial Public Class FTPClient
             Catch wex As WebException
                If wex.Status = WebExceptionStatus.Timeout Then
                   MessageBox.Show("Please check your internet connection and try again!", "Timeout...")
-                  ListView1.Items.Clear()
-                  ServerSideContextMenu.Enabled = True
-                  updFileThread.Abort()
+                  Me.Invoke(New MethodInvoker(AddressOf ListView1.Items.Clear))
+                  ThreadCompleted()
+                  Thread.CurrentThread.Abort()
                   Return
                ElseIf wex.Status = WebExceptionStatus.ConnectionClosed Then
                   MessageBox.Show("Please check your internet connection and try again!", "ConnectionClosed...")
-                  ListView1.Items.Clear()
-                  ServerSideContextMenu.Enabled = True
-                  updFileThread.Abort()
+                  Me.Invoke(New MethodInvoker(AddressOf ListView1.Items.Clear))
+                  ThreadCompleted()
+                  Thread.CurrentThread.Abort()
                   Return
                ElseIf wex.Status = WebExceptionStatus.ConnectFailure Then
                   MessageBox.Show("Please check your internet connection and try again!", "ConnectFailure...")
-                  ListView1.Items.Clear()
-                  ServerSideContextMenu.Enabled = True
-                  updFileThread.Abort()
+                  Me.Invoke(New MethodInvoker(AddressOf ListView1.Items.Clear))
+                  ThreadCompleted()
+                  Thread.CurrentThread.Abort()
                   Return
                ElseIf wex.Status = WebExceptionStatus.ReceiveFailure Then
                   MessageBox.Show("Please check your internet connection and try again!", "Receive Failure ...")
-                  ListView1.Items.Clear()
-                  ServerSideContextMenu.Enabled = True
-                  updFileThread.Abort()
+                  Me.Invoke(New MethodInvoker(AddressOf ListView1.Items.Clear))
+                  ThreadCompleted()
+                  Thread.CurrentThread.Abort()
                   Return
-               ElseIf CType(wex.Response, FtpWebResponse).StatusCode <> FtpStatusCode.BadCommandSequence Then
+               ElseIf wex.Response Is Nothing OrElse CType(wex.Response, FtpWebResponse).StatusCode <> FtpStatusCode.BadCommandSequence Then
                   MessageBox.Show("Please check your internet connection and try again!", wex.Status.ToString)
-                  ListView1.Items.Clear()
-                  ServerSideContextMenu.Enabled = True
-                  updFileThread.Abort()
+                  Me.Invoke(New MethodInvoker(AddressOf ListView1.Items.Clear))
+                  ThreadCompleted()
+                  Thread.CurrentThread.Abort()
                   Return
                End If
             Catch ex As Exception
                ' Other exceptions end the batch only when no network is available. Otherwise the
-               ' loop moves on to the next file.
+               ' user is told (an Abort aside), the file's row goes and the loop moves on to the next file.
                If Not My.Computer.Network.IsAvailable Then
-                  ListView1.Items.Clear()
-                  ServerSideContextMenu.Enabled = True
-                  updFileThread.Abort()
+                  Me.Invoke(New MethodInvoker(AddressOf ListView1.Items.Clear))
+                  ThreadCompleted()
+                  Thread.CurrentThread.Abort()
                   Return
+               ElseIf Not TypeOf ex Is ThreadAbortException Then
+                  MessageBox.Show(ex.Message)
+                  RemoveTaskRow(New FileInfo(dragDropFiles(i)).Name)
                End If
 
             End Try
@@ -201,7 +207,7 @@ Partial Public Class FTPClient
       ' The listing is refreshed once, after all dropped items have been handled.
       Dim mylist As FTPdirectory = ftp.ListDirectoryDetail(dragFilePath, False)
       RefreshListAfterUploadFile(mylist)
-      ServerSideContextMenu.Enabled = True
+      ThreadCompleted()
    End Sub
 
    Delegate Sub RefreshListAfterDragAndDropDelegate(ByVal list As FTPdirectory)
@@ -254,9 +260,8 @@ Partial Public Class FTPClient
                   ImageList1.Images.Add(New Bitmap(My.Resources.Encrypted24))
                   lvitem = dragFileListview.Items.Add(myfile.Filename, iImg)
                   ' Bytes are divided by 1024. For example, 2048 gives "2 KB" and 1,536,000 gives
-                  ' "1,500 KB". Under 512 bytes the number rounds to 0, which "#" prints as
-                  ' nothing, leaving " KB".
-                  lvitem.SubItems.Add(Format(myfile.Size / 1024, "#,### KB"))
+                  ' "1,500 KB". Under 512 bytes the number rounds to 0, shown as "0 KB".
+                  lvitem.SubItems.Add(Format(myfile.Size / 1024, "#,##0 KB"))
                   lvitem.SubItems.Add("File")
                   lvitem.SubItems.Add(myfile.FileDateTime)
                   lvitem.SubItems.Add(myfile.Permission)
@@ -264,7 +269,7 @@ Partial Public Class FTPClient
                Else
                   ImageList1.Images.Add(New Bitmap(IconHandler.IconFromExtension(myfile.Extension, IconSize.Large).ToBitmap))
                   lvitem = dragFileListview.Items.Add(myfile.Filename, iImg)
-                  lvitem.SubItems.Add(Format(myfile.Size / 1024, "#,### KB"))
+                  lvitem.SubItems.Add(Format(myfile.Size / 1024, "#,##0 KB"))
                   lvitem.SubItems.Add("File")
                   lvitem.SubItems.Add(myfile.FileDateTime)
                   lvitem.SubItems.Add(myfile.Permission)
@@ -303,7 +308,7 @@ Partial Public Class FTPClient
          ' Always updates row 0, so the active transfer must be the first row.
          ListView1.Items(0).SubItems(2).Text = e.Percent
          ' For example, TotalDataread 10240 is shown as "10 KB".
-         ListView1.Items(0).SubItems(3).Text = Format(e.TotalDataread / 1024, "#,### KB")
+         ListView1.Items(0).SubItems(3).Text = Format(e.TotalDataread / 1024, "#,##0 KB")
       End If
 
    End Sub
@@ -354,6 +359,8 @@ Partial Public Class FTPClient
 
                   downFileThread = New Thread(AddressOf DownloadFileAndListTheFiles)
                   downFileThread.IsBackground = True
+                  ' The thread shows the save dialog, which needs a single-threaded apartment.
+                  downFileThread.SetApartmentState(ApartmentState.STA)
                   downFileThread.Name = "DownloadFileThread"
                   downFileThread.Start()
                   Exit For
@@ -379,24 +386,34 @@ Partial Public Class FTPClient
                   .Filter = "Text files (*.txt)|*.txt|JPEG images (*.jpg)|*.jpg|GIF images (*.gif)|*.gif|BMP images (*.bmp)|*.bmp|PNG images (*.png)|*.png|TIF images (*.tif)|*.tif|HTML files (*.html)|*.html|All files|*.*"
                   .Title = "Please select a new destination for the " & lvitem.SubItems(0).Text
                   If DownloadDestination.ShowDialog = DialogResult.OK Then
-                     Dim ftp As New FtpUpgradeKit.Utilities.FTP.FTPclient(downFileServername, downFileUserName, downFilePassword, False)
-                     AddHandler ftp.FtpDownloadProgress, AddressOf FTPDownloadProgresEvent
-
-                     AddProgressForDownload(lvitem.SubItems(0).Text, "Download ...", 0, 0)
-
-                     ftp.DownloadWithPercentage(downFilePath & lvitem.SubItems(0).Text, New FileInfo(.FileName), True)
-                     For Each t As ListViewItem In ListView1.Items
-                        If t.SubItems(2).Text = 100 Then ListView1.Items.Remove(t)
-                     Next
-
-                     ' Opens the downloaded file with whatever program Windows associates with it.
                      Try
-                        System.Diagnostics.Process.Start(DownloadDestination.FileName)
-                     Catch eError As Exception
-                        MsgBox(eError.Message, , "Error in starting application")
+                        Dim ftp As New FtpUpgradeKit.Utilities.FTP.FTPclient(downFileServername, downFileUserName, downFilePassword, False)
+                        AddHandler ftp.FtpDownloadProgress, AddressOf FTPDownloadProgresEvent
+
+                        AddProgressForDownload(lvitem.SubItems(0).Text, "Download ...", 0, 0)
+
+                        ftp.DownloadWithPercentage(downFilePath & lvitem.SubItems(0).Text, New FileInfo(.FileName), True)
+                        ' On the window's thread, which owns the list.
+                        Me.Invoke(New MethodInvoker(Sub()
+                                                       For Each t As ListViewItem In ListView1.Items
+                                                          If t.SubItems(2).Text = 100 Then ListView1.Items.Remove(t)
+                                                       Next
+                                                    End Sub))
+
+                        ' Opens the downloaded file with whatever program Windows associates with it.
+                        Try
+                           System.Diagnostics.Process.Start(DownloadDestination.FileName)
+                        Catch eError As Exception
+                           MsgBox(eError.Message, , "Error in starting application")
+                        End Try
+                        Dim ListAfterDownload As FTPdirectory = ftp.ListDirectoryDetail(downFilePath, False)
+                        RefreshListAfterDownloadFile(ListAfterDownload)
+                     Catch ex As WebException
+                        ' The server refused the file, e.g. it is gone, or could not be reached: the
+                        ' user is told and the file's row goes.
+                        MessageBox.Show(ex.Message)
+                        RemoveTaskRow(lvitem.SubItems(0).Text)
                      End Try
-                     Dim ListAfterDownload As FTPdirectory = ftp.ListDirectoryDetail(downFilePath, False)
-                     RefreshListAfterDownloadFile(ListAfterDownload)
                   End If
                End With
             Next
@@ -444,7 +461,7 @@ Partial Public Class FTPClient
                If myfile.Extension = Nothing Then
                   ImageList1.Images.Add(New Bitmap(My.Resources.Encrypted24))
                   lvitem = downFileListview.Items.Add(myfile.Filename, iImg)
-                  lvitem.SubItems.Add(Format(myfile.Size / 1024, "#,### KB"))
+                  lvitem.SubItems.Add(Format(myfile.Size / 1024, "#,##0 KB"))
                   lvitem.SubItems.Add("File")
                   lvitem.SubItems.Add(myfile.FileDateTime)
                   lvitem.SubItems.Add(myfile.Permission)
@@ -452,7 +469,7 @@ Partial Public Class FTPClient
                Else
                   ImageList1.Images.Add(New Bitmap(IconHandler.IconFromExtension(myfile.Extension, IconSize.Large).ToBitmap))
                   lvitem = downFileListview.Items.Add(myfile.Filename, iImg)
-                  lvitem.SubItems.Add(Format(myfile.Size / 1024, "#,### KB"))
+                  lvitem.SubItems.Add(Format(myfile.Size / 1024, "#,##0 KB"))
                   lvitem.SubItems.Add("File")
                   lvitem.SubItems.Add(myfile.FileDateTime)
                   lvitem.SubItems.Add(myfile.Permission)
@@ -492,7 +509,7 @@ Partial Public Class FTPClient
          Me.Invoke(d, New Object() {e})
       Else
          ListView1.Items(0).SubItems(2).Text = e.Percent
-         ListView1.Items(0).SubItems(3).Text = Format(e.TotalDataread / 1024, "#,### KB")
+         ListView1.Items(0).SubItems(3).Text = Format(e.TotalDataread / 1024, "#,##0 KB")
       End If
 
    End Sub

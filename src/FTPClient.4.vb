@@ -14,15 +14,19 @@ Partial Public Class FTPClient
 #Region "Go Backward"
 
     Private Sub GoBackwardAndListFiles()
+        Try
+            ' visualy not stop the Window
+            Dim m_oFTPClient As New Utilities.FTP.FTPclient(goBackServername, goBackUserName, goBackPassword, False)
+            ' Uses the goBack server, user, password and path fields, which must be set before this
+            ' runs.
+            Dim m_oListing As FTPdirectory = m_oFTPClient.ListDirectoryDetail(goBackPath, False)
 
-        ' visualy not stop the Window
-        Dim m_oFTPClient As New Utilities.FTP.FTPclient(goBackServername, goBackUserName, goBackPassword, False)
-        ' Uses the goBack server, user, password and path fields, which must be set before this
-        ' runs.
-        Dim m_oListing As FTPdirectory = m_oFTPClient.ListDirectoryDetail(goBackPath, False)
-
-        ' add files list to listview
-        RefreshList(m_oListing)
+            ' add files list to listview
+            RefreshList(m_oListing)
+        Catch ex As System.Net.WebException
+            ' The server refused the listing, or could not be reached.
+            MessageBox.Show(ex.Message)
+        End Try
 
         'set cursor type back to default
         MakeItDefault(Cursors.Default)
@@ -81,9 +85,8 @@ Partial Public Class FTPClient
                         lvitem = goBackListview.Items.Add(item.Filename, iImg)
 
                         ' Size in whole kilobytes with digit grouping: 1,572,864 bytes gives
-                        ' "1,536 KB". Files under 512 bytes round to 0, which "#,###" prints as
-                        ' nothing, leaving only " KB".
-                        lvitem.SubItems.Add(Format(item.Size / 1024, "#,### KB"))
+                        ' "1,536 KB". Files under 512 bytes round to 0, shown as "0 KB".
+                        lvitem.SubItems.Add(Format(item.Size / 1024, "#,##0 KB"))
                         lvitem.SubItems.Add("File")
                         lvitem.SubItems.Add(item.FileDateTime)
                         lvitem.SubItems.Add(item.Permission)
@@ -93,7 +96,7 @@ Partial Public Class FTPClient
                         ImageList1.Images.Add(New Bitmap(IconHandler.IconHandler.IconFromExtension(item.Extension, IconHandler.IconSize.Large).ToBitmap()))
                         lvitem = goBackListview.Items.Add(item.Filename, iImg)
 
-                        lvitem.SubItems.Add(Format(item.Size / 1024, "#,### KB"))
+                        lvitem.SubItems.Add(Format(item.Size / 1024, "#,##0 KB"))
                         lvitem.SubItems.Add("File")
                         lvitem.SubItems.Add(item.FileDateTime)
                         lvitem.SubItems.Add(item.Permission)
@@ -177,6 +180,8 @@ Partial Public Class FTPClient
                             dblClickBackgroundThread.IsBackground = True
                             dblClickBackgroundThread.Name = "ListingFilesThread"
                             dblClickBackgroundThread.Start()
+                            ' The thread opens one folder, the last one selected; one thread is enough.
+                            Exit For
                         End If
                     Next
                 End If
@@ -194,36 +199,36 @@ Partial Public Class FTPClient
     End Sub
 
     Private Sub DoubleClickAndListTheFiles()
+        Dim Control As Control
+        Dim Ctrl As Control
         Try
 
-            Dim Control As Control
+            ' The selection is read and the path box changed on the window's thread, which owns them.
+            Me.Invoke(New MethodInvoker(Sub()
+                                            For Each Control In theTabHolder.SelectedTabPage.Controls
+                                                If Control.[GetType]() Is GetType(ListView) And Control.Name.StartsWith("ServerFiles") Then
+                                                    For Each lvitem In DirectCast(Control, ListView).SelectedItems
+                                                        dblClickFolder = lvitem.SubItems(0).Text
+                                                    Next
 
+                                                End If
 
-            For Each Control In theTabHolder.SelectedTabPage.Controls
-                If Control.[GetType]() Is GetType(ListView) And Control.Name.StartsWith("ServerFiles") Then
-                    For Each lvitem In DirectCast(Control, ListView).SelectedItems
-                        dblClickFolder = lvitem.SubItems(0).Text
-                    Next
+                                            Next
 
-                End If
-
-            Next
-
-            Dim Ctrl As Control
-
-            For Each Control In theTabHolder.SelectedTabPage.Controls
-                If Control.[GetType]() Is GetType(PanelControl) Then
-                    For Each Ctrl In DirectCast(Control, PanelControl).Controls
-                        If Ctrl.[GetType]() Is GetType(ComboBoxEdit) Then
-                            ' The combo text must already end with "/" for this to form a path:
-                            ' "/site/" plus folder "img" becomes "/site/img/", which then becomes
-                            ' the new listing path and stays in the box for the next double-click.
-                            DirectCast(Ctrl, ComboBoxEdit).Text += dblClickFolder & "/"
-                            dblClickPath = DirectCast(Ctrl, ComboBoxEdit).Text
-                        End If
-                    Next
-                End If
-            Next
+                                            For Each Control In theTabHolder.SelectedTabPage.Controls
+                                                If Control.[GetType]() Is GetType(PanelControl) Then
+                                                    For Each Ctrl In DirectCast(Control, PanelControl).Controls
+                                                        If Ctrl.[GetType]() Is GetType(ComboBoxEdit) Then
+                                                            ' The combo text must already end with "/" for this to form a path:
+                                                            ' "/site/" plus folder "img" becomes "/site/img/", which then becomes
+                                                            ' the new listing path and stays in the box for the next double-click.
+                                                            DirectCast(Ctrl, ComboBoxEdit).Text += dblClickFolder & "/"
+                                                            dblClickPath = DirectCast(Ctrl, ComboBoxEdit).Text
+                                                        End If
+                                                    Next
+                                                End If
+                                            Next
+                                        End Sub))
 
             ' visualy not stop the Window
             Dim m_oFTPClient As New Utilities.FTP.FTPclient(dblClickServername, dblClickUserName, dblClickPassword, False)
@@ -232,45 +237,49 @@ Partial Public Class FTPClient
             ' add files list to listview
             RefreshList(m_oListing)
 
-            'set cursor type back to default
-            MakeItDefault(Cursors.Default)
-
-
-            For Each Control In theTabHolder.SelectedTabPage.Controls
-                If Control.[GetType]() Is GetType(ListView) AndAlso Control.Name.StartsWith("ServerFiles") Then
-
-                    ' Puts back the handler that listView_DoubleClickk removed before starting
-                    ' this thread. If an exception ends this method earlier, the handler, panel
-                    ' buttons, other tabs and connect controls stay disabled.
-                    AddHandler DirectCast(Control, ListView).DoubleClick, AddressOf listView_DoubleClickk
-                End If
-
-                If Control.[GetType]() Is GetType(PanelControl) Then
-                    For Each Ctrl In Control.Controls
-                        If Ctrl.[GetType]() Is GetType(SimpleButton) Then
-                            DirectCast(Ctrl, SimpleButton).Enabled = True
-                        End If
-                    Next
-                End If
-
-            Next
-
-
-            ' Re-enables the tab pages that listView_DoubleClickk disabled.
-            Dim AllTabPages As Control
-            For Each AllTabPages In theTabHolder.TabPages
-                If AllTabPages.[GetType]() Is GetType(XtraTabPage) Then
-                    If DirectCast(AllTabPages, XtraTabPage).PageEnabled = False Then
-                        DirectCast(AllTabPages, XtraTabPage).PageEnabled = True
-                    End If
-                End If
-            Next
-
-            TurnOnnAfterDoubleClick()
-
         Catch ex As System.ArgumentOutOfRangeException
             MessageBox.Show(ex.TargetSite.Name)
             MessageBox.Show(ex.Message)
+        Catch ex As Exception
+            ' The server refused the listing, or could not be reached.
+            MessageBox.Show(ex.Message)
+        Finally
+
+            'set cursor type back to default
+            MakeItDefault(Cursors.Default)
+
+            ' Puts back, on the window's thread and whether the listing worked or not, the handler
+            ' that listView_DoubleClickk removed before starting this thread, and the panel buttons,
+            ' other tabs and connect controls it disabled.
+            Me.Invoke(New MethodInvoker(Sub()
+                                            For Each Control In theTabHolder.SelectedTabPage.Controls
+                                                If Control.[GetType]() Is GetType(ListView) AndAlso Control.Name.StartsWith("ServerFiles") Then
+                                                    AddHandler DirectCast(Control, ListView).DoubleClick, AddressOf listView_DoubleClickk
+                                                End If
+
+                                                If Control.[GetType]() Is GetType(PanelControl) Then
+                                                    For Each Ctrl In Control.Controls
+                                                        If Ctrl.[GetType]() Is GetType(SimpleButton) Then
+                                                            DirectCast(Ctrl, SimpleButton).Enabled = True
+                                                        End If
+                                                    Next
+                                                End If
+
+                                            Next
+
+
+                                            ' Re-enables the tab pages that listView_DoubleClickk disabled.
+                                            Dim AllTabPages As Control
+                                            For Each AllTabPages In theTabHolder.TabPages
+                                                If AllTabPages.[GetType]() Is GetType(XtraTabPage) Then
+                                                    If DirectCast(AllTabPages, XtraTabPage).PageEnabled = False Then
+                                                        DirectCast(AllTabPages, XtraTabPage).PageEnabled = True
+                                                    End If
+                                                End If
+                                            Next
+
+                                            TurnOnnAfterDoubleClick()
+                                        End Sub))
         End Try
 
     End Sub
@@ -311,7 +320,7 @@ Partial Public Class FTPClient
                         ImageList1.Images.Add(New Bitmap(My.Resources.Encrypted24))
                         lvitem = dblClickListview.Items.Add(item.Filename, iImg)
 
-                        lvitem.SubItems.Add(Format(item.Size / 1024, "#,### KB"))
+                        lvitem.SubItems.Add(Format(item.Size / 1024, "#,##0 KB"))
                         lvitem.SubItems.Add("File")
                         lvitem.SubItems.Add(item.FileDateTime)
                         lvitem.SubItems.Add(item.Permission)
@@ -321,7 +330,7 @@ Partial Public Class FTPClient
                         ImageList1.Images.Add(New Bitmap(IconHandler.IconHandler.IconFromExtension(item.Extension, IconHandler.IconSize.Large).ToBitmap()))
                         lvitem = dblClickListview.Items.Add(item.Filename, iImg)
 
-                        lvitem.SubItems.Add(Format(item.Size / 1024, "#,### KB"))
+                        lvitem.SubItems.Add(Format(item.Size / 1024, "#,##0 KB"))
                         lvitem.SubItems.Add("File")
                         lvitem.SubItems.Add(item.FileDateTime)
                         lvitem.SubItems.Add(item.Permission)
@@ -391,7 +400,7 @@ Partial Public Class FTPClient
     ''' <summary>
     ''' Creates the remote folder, uploads its files, then recurses into subfolders, so each level
     ''' exists before anything is written into it. With myparent "site" and folder "img", files are
-    ''' sent to "site\img/&lt;name&gt;". An empty myparent puts the folder at "img".
+    ''' sent to "site/img/&lt;name&gt;". An empty myparent puts the folder at "img".
     ''' </summary>
     Private Function UploadEntireFolders(ByVal myfolder As DirectoryInfo, ByVal myparent As String) As Boolean
         Dim ftp As New Utilities.FTP.FTPclient(updFileServername, updFileUserName, updFilePassword, False)
@@ -400,7 +409,7 @@ Partial Public Class FTPClient
         Dim myf As FileInfo
         Dim FullFolderLocation As String
         If myparent <> "" Then
-            FullFolderLocation = myparent & "\" & myfolder.Name
+            FullFolderLocation = myparent & "/" & myfolder.Name
         Else
             FullFolderLocation = myfolder.Name
         End If
@@ -497,10 +506,12 @@ Partial Public Class FTPClient
             For Each abc As ListViewItem In New ArrayList(ListView1.Items)
                 ' The tab must be switched before GetCredentialsForUploadFile, because it
                 ' reads the selected tab. The text in column 4 is converted implicitly to the
-                ' index.
-                theTabHolder.SelectedTabPageIndex = abc.SubItems(4).Text
+                ' index. Both run on the window's thread, which owns the tabs.
+                Me.Invoke(New MethodInvoker(Sub()
+                                                theTabHolder.SelectedTabPageIndex = abc.SubItems(4).Text
 
-                GetCredentialsForUploadFile()
+                                                GetCredentialsForUploadFile()
+                                            End Sub))
 
                 Dim ftp As New Utilities.FTP.FTPclient(updFileServername, updFileUserName, updFilePassword, False)
                 ' The remote name is updFilePath plus the row's file name, e.g. "/www/" and
@@ -509,7 +520,7 @@ Partial Public Class FTPClient
                 If ftp.FtpFileExists(updFilePath + abc.SubItems(0).Text) = True Then
                     ftp.FtpDelete(updFilePath + abc.SubItems(0).Text)
                 End If
-                ListView1.Items.Remove(abc)
+                Me.Invoke(New MethodInvoker(Sub() ListView1.Items.Remove(abc)))
 
                 ' refresh
                 Dim m_oListing As FTPdirectory = ftp.ListDirectoryDetail(updFilePath, False)
@@ -517,6 +528,8 @@ Partial Public Class FTPClient
             Next
 
         Catch ex As Exception
+            ' The server could not delete a half-sent file, or could not be reached.
+            MessageBox.Show(ex.Message)
         Finally
             ' only called once
             ThreadCompleted()

@@ -61,20 +61,27 @@ Partial Public Class FTPClient
         End If
     End Sub
     Private Sub UploadFileAndListTheFiles()
-        ' Nothing is done if the selection was emptied after the thread was started.
-        If lv1.SelectedItems.Count = 0 Then Exit Sub
-        ServerSideContextMenu.Enabled = False
+        ' This upload's folder, kept before another upload's GetCredentialsForUploadFile changes the field.
+        Dim uploadPath As String = updFilePath
+        Dim selecteditems() As String = Nothing
+        ' The selection is read and the menu turned off on the window's thread, which owns them.
+        Me.Invoke(New MethodInvoker(Sub()
+                                        ' Nothing is done if the selection was emptied after the thread was started.
+                                        If lv1.SelectedItems.Count = 0 Then Exit Sub
+                                        ServerSideContextMenu.Enabled = False
+                                        Dim n As Integer = 0
+                                        ' The paths are copied first, so the upload loop works on a fixed list. For example, 3
+                                        ' selected items fill indices 0 to 2.
+                                        ReDim selecteditems(lv1.SelectedItems.Count - 1)
+                                        For Each lvitem In lv1.SelectedItems
+                                            selecteditems(n) = CType(lvitem.Tag, CShItem).Path
+                                            n += 1
+                                        Next
+                                    End Sub))
+        If selecteditems Is Nothing Then Exit Sub
         Dim currentlist As FTPdirectory
         Dim client As New Utilities.FTP.FTPclient(updFileServername, updFileUserName, updFilePassword, False)
         AddHandler client.FTPProgress, AddressOf FTPProgresEvent
-        Dim n As Integer = 0
-        ' The paths are copied first, so the upload loop works on a fixed list. For example, 3
-        ' selected items fill indices 0 to 2.
-        Dim selecteditems(lv1.SelectedItems.Count - 1) As String
-        For Each lvitem In lv1.SelectedItems
-            selecteditems(n) = CType(lvitem.Tag, CShItem).Path
-            n += 1
-        Next
         For sc = 0 To selecteditems.Length - 1
             ' Folders go to UploadEntireFolderss, and only plain files get a progress row here. A
             ' path that is neither is skipped without notice.
@@ -86,14 +93,15 @@ Partial Public Class FTPClient
                     ' FTPProgresEvent finds it by name. Its columns are 0 name, 1 status, 2
                     ' percent, 3 data read and 4 tab index.
                     AddProgressBarr(New FileInfo(selecteditems(sc)).Name, "Upload ...", 0, 0, theTabHolder.SelectedTabPageIndex)
-                    ' The remote path is updFilePath plus the bare file name with no separator
-                    ' added, so updFilePath must already end in one. For example, "/www/" &
+                    ' The remote path is uploadPath plus the bare file name with no separator
+                    ' added, so uploadPath must already end in one. For example, "/www/" &
                     ' "a.txt" gives "/www/a.txt".
-                    client.UploadWithPercentage(New FileInfo(selecteditems(sc)), updFilePath & New FileInfo(selecteditems(sc)).Name)
+                    client.UploadWithPercentage(New FileInfo(selecteditems(sc)), uploadPath & New FileInfo(selecteditems(sc)).Name)
                     RemoveFinishedTask(ListView1)
                 Catch ex2 As System.ArgumentOutOfRangeException
                     MessageBox.Show(ex2.TargetSite.Name)
                     MessageBox.Show(ex2.Message)
+                    ThreadCompleted()
                     Exit Sub
                 Catch wx As WebException
                     ' Timeout, ConnectionClosed, ConnectFailure and ReceiveFailure all get the
@@ -101,52 +109,60 @@ Partial Public Class FTPClient
                     ' thread.
                     If wx.Status = WebExceptionStatus.Timeout Then
                         MessageBox.Show("Please check your internet connection and try again!", "Timeout...")
-                        Me.ListView1.Items.Clear()
-                        ServerSideContextMenu.Enabled = True
-                        updFileThread.Abort()
+                        Me.Invoke(New MethodInvoker(AddressOf Me.ListView1.Items.Clear))
+                        ThreadCompleted()
+                        Thread.CurrentThread.Abort()
                         Exit Sub
                     ElseIf wx.Status = WebExceptionStatus.ConnectionClosed Then
                         MessageBox.Show("Please check your internet connection and try again!", "ConnectionClosed...")
-                        Me.ListView1.Items.Clear()
-                        ServerSideContextMenu.Enabled = True
-                        updFileThread.Abort()
+                        Me.Invoke(New MethodInvoker(AddressOf Me.ListView1.Items.Clear))
+                        ThreadCompleted()
+                        Thread.CurrentThread.Abort()
                         Exit Sub
                     ElseIf wx.Status = WebExceptionStatus.ConnectFailure Then
                         MessageBox.Show("Please check your internet connection and try again!", "ConnectFailure...")
-                        Me.ListView1.Items.Clear()
-                        ServerSideContextMenu.Enabled = True
-                        updFileThread.Abort()
+                        Me.Invoke(New MethodInvoker(AddressOf Me.ListView1.Items.Clear))
+                        ThreadCompleted()
+                        Thread.CurrentThread.Abort()
                         Exit Sub
                     ElseIf wx.Status = WebExceptionStatus.ReceiveFailure Then
                         MessageBox.Show("Please check your internet connection and try again!", "Receive Failure ...")
-                        Me.ListView1.Items.Clear()
-                        ServerSideContextMenu.Enabled = True
-                        updFileThread.Abort()
+                        Me.Invoke(New MethodInvoker(AddressOf Me.ListView1.Items.Clear))
+                        ThreadCompleted()
+                        Thread.CurrentThread.Abort()
                         Exit Sub
-                    ElseIf CType(wx.Response, FtpWebResponse).StatusCode <> FtpStatusCode.BadCommandSequence Then
+                    ElseIf wx.Response Is Nothing OrElse CType(wx.Response, FtpWebResponse).StatusCode <> FtpStatusCode.BadCommandSequence Then
                         MessageBox.Show("Please check your internet connection and try again!", wx.Message & " jjj")
                         Console.Write(wx.Message)
-                        Me.ListView1.Items.Clear()
-                        ServerSideContextMenu.Enabled = True
-                        updFileThread.Abort()
+                        Me.Invoke(New MethodInvoker(AddressOf Me.ListView1.Items.Clear))
+                        ThreadCompleted()
+                        Thread.CurrentThread.Abort()
                         Exit Sub
                     End If
                 Catch ex2 As System.Exception
                     ' Other exceptions stop the whole upload only when no network is available.
-                    ' Otherwise this file is skipped and its progress row stays.
+                    ' Otherwise the user is told (an Abort aside), this file is skipped and its
+                    ' progress row goes.
                     If My.Computer.Network.IsAvailable = False Then
-                        Me.ListView1.Items.Clear()
-                        ServerSideContextMenu.Enabled = True
-                        updFileThread.Abort()
+                        Me.Invoke(New MethodInvoker(AddressOf Me.ListView1.Items.Clear))
+                        ThreadCompleted()
+                        Thread.CurrentThread.Abort()
                         Exit Sub
+                    ElseIf Not TypeOf ex2 Is ThreadAbortException Then
+                        MessageBox.Show(ex2.Message)
+                        RemoveTaskRow(New FileInfo(selecteditems(sc)).Name)
                     End If
                 End Try
             End If
         Next
         ' Lists the target folder once, after all selected items are done.
-        currentlist = client.ListDirectoryDetail(updFilePath, False)
-        RefreshListAfterUploadFile(currentlist)
-        ServerSideContextMenu.Enabled = True
+        Try
+            currentlist = client.ListDirectoryDetail(uploadPath, False)
+            RefreshListAfterUploadFile(currentlist)
+        Catch ex As WebException
+            MessageBox.Show(ex.Message)
+        End Try
+        ThreadCompleted()
     End Sub
     Private Delegate Sub RefreshListAfterUploadFileDelegate(ByVal dirList As FTPdirectory)
     Private Sub RefreshListAfterUploadFile(ByVal dirList As FTPdirectory)
@@ -192,9 +208,8 @@ Partial Public Class FTPClient
                         ImageList1.Images.Add(New Bitmap(My.Resources.Encrypted24))
                         lvitem = updFileListview.Items.Add(ftpFile.Filename, iImg)
                         ' Size/1024 is rounded by the format. 2048 bytes shows "2 KB", and 1536
-                        ' bytes (1.5) shows "2 KB". Under 512 bytes no digits are shown, only "
-                        ' KB".
-                        lvitem.SubItems.Add(Format(ftpFile.Size / 1024, "#,### KB"))
+                        ' bytes (1.5) shows "2 KB". Under 512 bytes it shows "0 KB".
+                        lvitem.SubItems.Add(Format(ftpFile.Size / 1024, "#,##0 KB"))
                         lvitem.SubItems.Add("File")
                         lvitem.SubItems.Add(ftpFile.FileDateTime)
                         lvitem.SubItems.Add(ftpFile.Permission)
@@ -202,7 +217,7 @@ Partial Public Class FTPClient
                     Else
                         ImageList1.Images.Add(New Bitmap(IconHandler.IconHandler.IconFromExtension(ftpFile.Extension, IconHandler.IconSize.Large).ToBitmap))
                         lvitem = updFileListview.Items.Add(ftpFile.Filename, iImg)
-                        lvitem.SubItems.Add(Format(ftpFile.Size / 1024, "#,### KB"))
+                        lvitem.SubItems.Add(Format(ftpFile.Size / 1024, "#,##0 KB"))
                         lvitem.SubItems.Add("File")
                         lvitem.SubItems.Add(ftpFile.FileDateTime)
                         lvitem.SubItems.Add(ftpFile.Permission)
@@ -233,6 +248,17 @@ Partial Public Class FTPClient
             Next
         End If
     End Sub
+    ''' <summary>Takes the row of a file that could not be sent out of the transfer list, on the window's thread.</summary>
+    Private Sub RemoveTaskRow(ByVal fileName As String)
+        Me.Invoke(New MethodInvoker(Sub()
+                                        For Each item As ListViewItem In ListView1.Items
+                                            If item.SubItems(0).Text = fileName Then
+                                                ListView1.Items.Remove(item)
+                                                Exit For
+                                            End If
+                                        Next
+                                    End Sub))
+    End Sub
     Private Delegate Sub AddProgresBarrDelegate(ByVal fileordir As String, ByVal statusText As String, ByVal percents As Long, ByVal dataread As Long, ByVal index As Integer)
     Private Sub AddProgressBarr(ByVal fileordir As String, ByVal statusText As String, ByVal percents As Long, ByVal dataread As Long, ByVal index As Integer)
         If Me.InvokeRequired Then
@@ -259,7 +285,7 @@ Partial Public Class FTPClient
                 If item.SubItems(0).Text = e.FileName Then
                     item.SubItems(2).Text = e.Percent
                     ' 1536000 bytes read shows as "1,500 KB".
-                    item.SubItems(3).Text = Format(e.TotalDataread / 1024, "#,### KB")
+                    item.SubItems(3).Text = Format(e.TotalDataread / 1024, "#,##0 KB")
                 End If
             Next
         End If
@@ -383,8 +409,7 @@ Partial Public Class FTPClient
         End If
     End Sub
     Private Sub RenameFileAndListTheFiles()
-        ' On a WebException nothing after the failing call runs, so the list, cursor and controls
-        ' stay as they were.
+        ' On a WebException the list stays as it was; the cursor and controls are put back.
         Try
             Dim currentlist As FTPdirectory
             Dim client As New Utilities.FTP.FTPclient(renFileServername, renFileUserName, renFilePassword, False)
@@ -393,8 +418,12 @@ Partial Public Class FTPClient
             currentlist = client.ListDirectoryDetail(renFilePath, False)
             RefreshListAfterRenameFile(currentlist)
             MakeItDefault(Cursors.Default)
-            TurnOnAfterRenameFile()
+            Me.Invoke(New MethodInvoker(AddressOf TurnOnAfterRenameFile))
         Catch ex As WebException
+            ' The server refused the rename or the listing: the user is told and the window unlocked.
+            MessageBox.Show(ex.Message)
+            MakeItDefault(Cursors.Default)
+            Me.Invoke(New MethodInvoker(AddressOf TurnOnAfterRenameFile))
         End Try
     End Sub
     Private Delegate Sub RefreshListAfterRenameFileDelegate(ByVal dirList As FTPdirectory)
@@ -427,7 +456,7 @@ Partial Public Class FTPClient
                     If ftpFile.Extension = Nothing Then
                         ImageList1.Images.Add(New Bitmap(My.Resources.Encrypted24))
                         lvitem = renFileListview.Items.Add(ftpFile.Filename, iImg)
-                        lvitem.SubItems.Add(Format(ftpFile.Size / 1024, "#,### KB"))
+                        lvitem.SubItems.Add(Format(ftpFile.Size / 1024, "#,##0 KB"))
                         lvitem.SubItems.Add("File")
                         lvitem.SubItems.Add(ftpFile.FileDateTime)
                         lvitem.SubItems.Add(ftpFile.Permission)
@@ -435,7 +464,7 @@ Partial Public Class FTPClient
                     Else
                         ImageList1.Images.Add(New Bitmap(IconHandler.IconHandler.IconFromExtension(ftpFile.Extension, IconHandler.IconSize.Large).ToBitmap))
                         lvitem = renFileListview.Items.Add(ftpFile.Filename, iImg)
-                        lvitem.SubItems.Add(Format(ftpFile.Size / 1024, "#,### KB"))
+                        lvitem.SubItems.Add(Format(ftpFile.Size / 1024, "#,##0 KB"))
                         lvitem.SubItems.Add("File")
                         lvitem.SubItems.Add(ftpFile.FileDateTime)
                         lvitem.SubItems.Add(ftpFile.Permission)

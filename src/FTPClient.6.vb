@@ -15,7 +15,8 @@ Partial Public Class FTPClient
                 If ctl.GetType Is GetType(ListView) Then
                     If ctl.Name.StartsWith("ServerFiles") Then
 
-                        For Each lvitem In DirectCast(ctl, ListView).SelectedItems
+                        ' The selected rows are read on the window's thread, which owns the list.
+                        For Each lvitem In CType(Me.Invoke(New Func(Of Object)(Function() New ArrayList(DirectCast(ctl, ListView).SelectedItems))), ArrayList)
                             ' The name is appended directly to the path, so the path must end with
                             ' the separator, e.g. "/pub/" + "a.txt" gives "/pub/a.txt". Only
                             ' entries for which FtpFileExists returns True are deleted, and other
@@ -35,29 +36,37 @@ Partial Public Class FTPClient
             RefreshListAfterDeleteFolder(list)
             MakeItDefault(Cursors.Default)
 
-            For Each ctl As Control In CType(theTabHolder.SelectedTabPage, System.Windows.Forms.Control).Controls
-                If ctl.GetType Is GetType(ListView) Then
-                    If ctl.Name.StartsWith("ServerFiles") Then
-                        ' This re-adds the double-click handler that was removed when the action
-                        ' started. Adding it without that removal would make one double-click run
-                        ' the handler twice.
-                        AddHandler CType(ctl, ListView).DoubleClick, AddressOf listView_DoubleClickk
-                    End If
-                End If
-            Next
+            ' On the window's thread, which owns the lists, tabs and buttons.
+            Me.Invoke(New MethodInvoker(Sub()
+                                            For Each ctl As Control In CType(theTabHolder.SelectedTabPage, System.Windows.Forms.Control).Controls
+                                                If ctl.GetType Is GetType(ListView) Then
+                                                    If ctl.Name.StartsWith("ServerFiles") Then
+                                                        ' This re-adds the double-click handler that was removed when the action
+                                                        ' started. Adding it without that removal would make one double-click run
+                                                        ' the handler twice.
+                                                        AddHandler CType(ctl, ListView).DoubleClick, AddressOf listView_DoubleClickk
+                                                    End If
+                                                End If
+                                            Next
 
-            ' All tab pages are re-enabled, not only the ones the action disabled.
-            For Each ctl As Control In theTabHolder.TabPages
-                If ctl.GetType Is GetType(XtraTabPage) Then
-                    If CType(ctl, XtraTabPage).PageEnabled = False Then
-                        CType(ctl, XtraTabPage).PageEnabled = True
-                    End If
-                End If
-            Next
+                                            ' All tab pages are re-enabled, not only the ones the action disabled.
+                                            For Each ctl As Control In theTabHolder.TabPages
+                                                If ctl.GetType Is GetType(XtraTabPage) Then
+                                                    If CType(ctl, XtraTabPage).PageEnabled = False Then
+                                                        CType(ctl, XtraTabPage).PageEnabled = True
+                                                    End If
+                                                End If
+                                            Next
 
-            TurnOnAfterDeleteFile()
+                                            TurnOnAfterDeleteFile()
+                                        End Sub))
 
         Catch ex As System.Net.WebException
+            ' The server refused the delete or the listing: the user is told and, as after Cancel,
+            ' TurnOnAfterRenameFile puts back the connect controls, double-click and the tabs.
+            MessageBox.Show(ex.Message)
+            MakeItDefault(Cursors.Default)
+            Me.Invoke(New MethodInvoker(AddressOf TurnOnAfterRenameFile))
         End Try
     End Sub
 
@@ -123,9 +132,9 @@ Partial Public Class FTPClient
                         ImageList1.Images.Add(New Bitmap(My.Resources.Encrypted24))
                         lvitem = Me.delFileListview.Items.Add(file.Filename, iImg)
                         ' The size is shown in kilobytes with thousands separators, e.g. 1,536,000
-                        ' bytes / 1024 = 1500 gives "1,500 KB". A value that rounds to zero prints
-                        ' no digits, because "#" shows nothing for 0.
-                        lvitem.SubItems.Add(Format(file.Size / 1024, "#,### KB"))
+                        ' bytes / 1024 = 1500 gives "1,500 KB". A value that rounds to zero shows
+                        ' "0 KB".
+                        lvitem.SubItems.Add(Format(file.Size / 1024, "#,##0 KB"))
                         lvitem.SubItems.Add("File")
                         lvitem.SubItems.Add(file.FileDateTime)
                         lvitem.SubItems.Add(file.Permission)
@@ -134,7 +143,7 @@ Partial Public Class FTPClient
 
                         ImageList1.Images.Add(New Bitmap(IconHandler.IconHandler.IconFromExtension(file.Extension, IconHandler.IconSize.Large).ToBitmap()))
                         lvitem = Me.delFileListview.Items.Add(file.Filename, iImg)
-                        lvitem.SubItems.Add(Format(file.Size / 1024, "#,### KB"))
+                        lvitem.SubItems.Add(Format(file.Size / 1024, "#,##0 KB"))
                         lvitem.SubItems.Add("File")
                         lvitem.SubItems.Add(file.FileDateTime)
                         lvitem.SubItems.Add(file.Permission)
@@ -279,13 +288,14 @@ Partial Public Class FTPClient
             RefreshListAfterRenameFolder(list)
             MakeItDefault(Cursors.Default)
 
-            TurnOnAfterCreateFolder()
+            Me.Invoke(New MethodInvoker(AddressOf TurnOnAfterCreateFolder))
 
 
         Catch exp As System.Net.WebException
-            ' A server error is shown to the user, and the steps after the failing call do not
-            ' run.
+            ' A server error is shown to the user, and the window is unlocked again.
             MessageBox.Show(exp.Message)
+            MakeItDefault(Cursors.Default)
+            Me.Invoke(New MethodInvoker(AddressOf TurnOnAfterCreateFolder))
         End Try
 
     End Sub
@@ -331,7 +341,7 @@ Partial Public Class FTPClient
 
                         ImageList1.Images.Add(New Bitmap(My.Resources.Encrypted24))
                         lvitem = Me.newFolderListview.Items.Add(file.Filename, iImg)
-                        lvitem.SubItems.Add(Format(file.Size / 1024, "#,### KB"))
+                        lvitem.SubItems.Add(Format(file.Size / 1024, "#,##0 KB"))
                         lvitem.SubItems.Add("File")
                         lvitem.SubItems.Add(file.FileDateTime)
                         lvitem.SubItems.Add(file.Permission)
@@ -340,7 +350,7 @@ Partial Public Class FTPClient
 
                         ImageList1.Images.Add(New Bitmap(IconHandler.IconHandler.IconFromExtension(file.Extension, IconHandler.IconSize.Large).ToBitmap()))
                         lvitem = Me.newFolderListview.Items.Add(file.Filename, iImg)
-                        lvitem.SubItems.Add(Format(file.Size / 1024, "#,### KB"))
+                        lvitem.SubItems.Add(Format(file.Size / 1024, "#,##0 KB"))
                         lvitem.SubItems.Add("File")
                         lvitem.SubItems.Add(file.FileDateTime)
                         lvitem.SubItems.Add(file.Permission)
@@ -490,11 +500,15 @@ Partial Public Class FTPClient
 
             MakeItDefault(Cursors.Default)
 
-            TurnOnAfterRenameFolder()
+            Me.Invoke(New MethodInvoker(AddressOf TurnOnAfterRenameFolder))
 
 
         Catch exp As System.Net.WebException
-
+            ' The server refused the rename, e.g. the name is taken: the user is told and the
+            ' window unlocked.
+            MessageBox.Show(exp.Message)
+            MakeItDefault(Cursors.Default)
+            Me.Invoke(New MethodInvoker(AddressOf TurnOnAfterRenameFolder))
         End Try
     End Sub
 
@@ -539,7 +553,7 @@ Partial Public Class FTPClient
 
                         ImageList1.Images.Add(New Bitmap(My.Resources.Encrypted24))
                         lvitem = Me.renFolderListview.Items.Add(file.Filename, iImg)
-                        lvitem.SubItems.Add(Format(file.Size / 1024, "#,### KB"))
+                        lvitem.SubItems.Add(Format(file.Size / 1024, "#,##0 KB"))
                         lvitem.SubItems.Add("File")
                         lvitem.SubItems.Add(file.FileDateTime)
                         lvitem.SubItems.Add(file.Permission)
@@ -548,7 +562,7 @@ Partial Public Class FTPClient
 
                         ImageList1.Images.Add(New Bitmap(IconHandler.IconHandler.IconFromExtension(file.Extension, IconHandler.IconSize.Large).ToBitmap()))
                         lvitem = Me.renFolderListview.Items.Add(file.Filename, iImg)
-                        lvitem.SubItems.Add(Format(file.Size / 1024, "#,### KB"))
+                        lvitem.SubItems.Add(Format(file.Size / 1024, "#,##0 KB"))
                         lvitem.SubItems.Add("File")
                         lvitem.SubItems.Add(file.FileDateTime)
                         lvitem.SubItems.Add(file.Permission)

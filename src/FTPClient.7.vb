@@ -113,8 +113,9 @@ Partial Public Class FTPClient
             Dim client As New Utilities.FTP.FTPclient(delFolderServername, delFolderUserName, delFolderPassword, False)
             For Each c As Control In CType(Me.theTabHolder.SelectedTabPage, XtraTabPage).Controls
                 If c.GetType Is GetType(ListView) AndAlso c.Name.StartsWith("ServerFiles") Then
-                    ' lvitem is the shared form field, so this loop overwrites whatever it held.
-                    For Each lvitem In CType(c, ListView).SelectedItems
+                    ' lvitem is the shared form field, so this loop overwrites whatever it held. The
+                    ' selected rows are read on the window's thread, which owns the list.
+                    For Each lvitem In CType(Me.Invoke(New Func(Of Object)(Function() New ArrayList(CType(c, ListView).SelectedItems))), ArrayList)
                         If lvitem.SubItems(2).Text = "Folder" Then
                             delFolderTarget = lvitem.SubItems(0).Text
                             ' For example, a path of "/pub/" plus a folder "old" gives "/pub/old".
@@ -125,7 +126,7 @@ Partial Public Class FTPClient
                             If (list.GetFiles().Count > 0) OrElse (list.GetDirectories().Count > 0) Then
                                 MessageBox.Show("Slected folder is not empty. Please open it and delete its content first.")
                                 MakeItDefault(Cursors.Default)
-                                TurnOnAfterDeleteFolder()
+                                Me.Invoke(New MethodInvoker(AddressOf TurnOnAfterDeleteFolder))
                                 Return
                             Else
                                 client.FtpDeleteDirectory(delFolderPath & delFolderTarget)
@@ -136,7 +137,7 @@ Partial Public Class FTPClient
                             MessageBox.Show("Care that you are not trying to delete a file instead folder")
                             delFolderTarget = lvitem.SubItems(0).Text
                             MakeItDefault(Cursors.Default)
-                            TurnOnAfterDeleteFolder()
+                            Me.Invoke(New MethodInvoker(AddressOf TurnOnAfterDeleteFolder))
                             Return
                         End If
                     Next
@@ -146,10 +147,14 @@ Partial Public Class FTPClient
             Dim list2 As FTPdirectory = client.ListDirectoryDetail(delFolderPath, False)
             RefreshListAfterDeleteFolder(list2)
             MakeItDefault(Cursors.Default)
-            TurnOnAfterDeleteFolder()
+            Me.Invoke(New MethodInvoker(AddressOf TurnOnAfterDeleteFolder))
 
-        Catch webex As WebException
-
+        Catch ex As Exception
+            ' The server refused the listing or the delete, or could not be reached: the user is
+            ' told and the window unlocked.
+            MessageBox.Show(ex.Message)
+            MakeItDefault(Cursors.Default)
+            Me.Invoke(New MethodInvoker(AddressOf TurnOnAfterDeleteFolder))
         Finally
 
         End Try
@@ -201,8 +206,8 @@ Partial Public Class FTPClient
                         lvitem = delFolderListview.Items.Add(itm.Filename, iImg)
                         ' Sizes are divided by 1024 and rounded. For example 2,560,000 bytes gives
                         ' "2,500 KB" and 1536 bytes gives "2 KB". Anything under 512 bytes rounds
-                        ' to 0, which "#" prints as nothing, leaving " KB".
-                        lvitem.SubItems.Add(Format(itm.Size / 1024, "#,### KB"))
+                        ' to 0, shown as "0 KB".
+                        lvitem.SubItems.Add(Format(itm.Size / 1024, "#,##0 KB"))
                         lvitem.SubItems.Add("File")
                         lvitem.SubItems.Add(itm.FileDateTime)
                         lvitem.SubItems.Add(itm.Permission)
@@ -210,7 +215,7 @@ Partial Public Class FTPClient
                     Else
                         ImageList1.Images.Add(New Bitmap(IconHandler.IconHandler.IconFromExtension(itm.Extension, IconSize.Large).ToBitmap))
                         lvitem = delFolderListview.Items.Add(itm.Filename, iImg)
-                        lvitem.SubItems.Add(Format(itm.Size / 1024, "#,### KB"))
+                        lvitem.SubItems.Add(Format(itm.Size / 1024, "#,##0 KB"))
                         lvitem.SubItems.Add("File")
                         lvitem.SubItems.Add(itm.FileDateTime)
                         lvitem.SubItems.Add(itm.Permission)
@@ -262,7 +267,9 @@ Partial Public Class FTPClient
             RefreshList(list)
             MakeItDefault(Cursors.Default)
         Catch webex As WebException
-
+            ' The server refused the listing, or could not be reached.
+            MessageBox.Show(webex.Message)
+            MakeItDefault(Cursors.Default)
         End Try
     End Sub
 
@@ -302,7 +309,7 @@ Partial Public Class FTPClient
                     If itm.Extension = Nothing Then
                         ImageList1.Images.Add(New Bitmap(My.Resources.Encrypted24))
                         lvitem = m_Listview.Items.Add(itm.Filename, iImg)
-                        lvitem.SubItems.Add(Format(itm.Size / 1024, "#,### KB"))
+                        lvitem.SubItems.Add(Format(itm.Size / 1024, "#,##0 KB"))
                         lvitem.SubItems.Add("File")
                         lvitem.SubItems.Add(itm.FileDateTime)
                         lvitem.SubItems.Add(itm.Permission)
@@ -310,7 +317,7 @@ Partial Public Class FTPClient
                     Else
                         ImageList1.Images.Add(New Bitmap(IconHandler.IconHandler.IconFromExtension(itm.Extension, IconSize.Large).ToBitmap))
                         lvitem = m_Listview.Items.Add(itm.Filename, iImg)
-                        lvitem.SubItems.Add(Format(itm.Size / 1024, "#,### KB"))
+                        lvitem.SubItems.Add(Format(itm.Size / 1024, "#,##0 KB"))
                         lvitem.SubItems.Add("File")
                         lvitem.SubItems.Add(itm.FileDateTime)
                         lvitem.SubItems.Add(itm.Permission)

@@ -218,9 +218,8 @@ Partial Public Class FTPClient
                             lvitem = fieldList.Items.Add(file.Filename, iImg)
                             ' Size is shown in whole kilobytes with group separators. For example,
                             ' 1,536,000 bytes is 1500 KB and shows as "1,500 KB", and 1500 bytes
-                            ' is about 1.46 KB and shows as "1 KB". A size of 0 prints no digits,
-                            ' only " KB".
-                            lvitem.SubItems.Add(Format(CDbl((file).Size / 1024), "#,### KB"))
+                            ' is about 1.46 KB and shows as "1 KB". A size of 0 shows "0 KB".
+                            lvitem.SubItems.Add(Format(CDbl((file).Size / 1024), "#,##0 KB"))
                             lvitem.SubItems.Add("File")
                             lvitem.SubItems.Add(file.FileDateTime)
                             lvitem.SubItems.Add(file.Permission)
@@ -228,7 +227,7 @@ Partial Public Class FTPClient
                         Else
                             Me.ImageList1.Images.Add(New Bitmap(IconHandler.IconHandler.IconFromExtension(file.Extension, IconHandler.IconSize.Large).ToBitmap()))
                             lvitem = fieldList.Items.Add(file.Filename, iImg)
-                            lvitem.SubItems.Add(Format(CDbl((file).Size / 1024), "#,### KB"))
+                            lvitem.SubItems.Add(Format(CDbl((file).Size / 1024), "#,##0 KB"))
                             lvitem.SubItems.Add("File")
                             lvitem.SubItems.Add(file.FileDateTime)
                             lvitem.SubItems.Add(file.Permission)
@@ -249,9 +248,6 @@ Partial Public Class FTPClient
                 End If
 
                 GetON()
-
-                ' Resubscribe the events handler ever the theTabHolder_SelectedPageChanged event
-                AddHandler theTabHolder.SelectedPageChanged, AddressOf theTabHolder_SelectedPageChangeddd
 
             Catch ex As WebException
                 Dim my_wbEx As System.Net.WebException = ex
@@ -276,6 +272,8 @@ Partial Public Class FTPClient
             Finally
                 ' The wait cursor is reset on every path, including after a failure.
                 theTabHolder.Cursor = Cursors.Default
+                ' Resubscribe the events handler ever the theTabHolder_SelectedPageChanged event
+                AddHandler theTabHolder.SelectedPageChanged, AddressOf theTabHolder_SelectedPageChangeddd
             End Try
         End If
     End Sub
@@ -427,14 +425,14 @@ Partial Public Class FTPClient
                                     If file.Extension = Nothing Then
                                         Me.ImageList1.Images.Add(New Bitmap(My.Resources.Encrypted24))
                                         lvitem = DirectCast(ctl, ListView).Items.Add(file.Filename, iImg)
-                                        lvitem.SubItems.Add(Format(CDbl((file).Size / 1024), "#,### KB"))
+                                        lvitem.SubItems.Add(Format(CDbl((file).Size / 1024), "#,##0 KB"))
                                         lvitem.SubItems.Add("File")
                                         lvitem.SubItems.Add(file.FileDateTime)
                                         iImg = iImg + 1
                                     Else
                                         Me.ImageList1.Images.Add(New Bitmap(IconHandler.IconHandler.IconFromExtension(file.Extension, IconHandler.IconSize.Large).ToBitmap()))
                                         lvitem = DirectCast(ctl, ListView).Items.Add(file.Filename, iImg)
-                                        lvitem.SubItems.Add(Format(CDbl((file).Size / 1024), "#,### KB"))
+                                        lvitem.SubItems.Add(Format(CDbl((file).Size / 1024), "#,##0 KB"))
                                         lvitem.SubItems.Add("File")
                                         lvitem.SubItems.Add(file.FileDateTime)
                                         iImg = iImg + 1
@@ -501,6 +499,8 @@ Partial Public Class FTPClient
                                     Next
                                 End If
                             Next
+                            ' One folder is opened; a second selected one is not inside it.
+                            Exit For
 
                         ElseIf lvitem.SubItems(2).Text = "File" Then
                             ' A selected file triggers the download button once for each selected

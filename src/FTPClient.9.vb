@@ -52,8 +52,8 @@ Partial Public Class FTPClient
                 ' in step only if they matched before the loop.
                 lvitem = lvRemote.Items.Add(file.Filename, Me.i)
                 ' The size is shown in KB, for example 2,560,000 bytes gives "2,500 KB". A value
-                ' that rounds to zero prints no digits, leaving just " KB".
-                lvitem.SubItems.Add(Format(file.Size / 1024, "#,### KB"))
+                ' that rounds to zero shows "0 KB".
+                lvitem.SubItems.Add(Format(file.Size / 1024, "#,##0 KB"))
                 lvitem.SubItems.Add("File")
                 lvitem.SubItems.Add(file.FileDateTime)
                 Me.i += 1
@@ -101,9 +101,9 @@ Partial Public Class FTPClient
 
         If myparent <> "" Then
 
-            ' For example, parent "docs" and folder "img" give "docs\img", and a file inside
-            ' becomes "docs\img\a.png".
-            Dim targetFolder As String = myparent & "\" & myfolder.Name
+            ' For example, parent "docs" and folder "img" give "docs/img", and a file inside
+            ' becomes "docs/img/a.png".
+            Dim targetFolder As String = myparent & "/" & myfolder.Name
 
             ' The directory is created before its files are uploaded and before recursing, so
             ' every child has an existing parent.
@@ -112,7 +112,7 @@ Partial Public Class FTPClient
             Dim myfile As FileInfo
             For Each myfile In myfolder.GetFiles
 
-                MyFTP.UploadWithPercentage(New FileInfo(myfile.FullName), targetFolder & "\" & myfile.Name.ToString)
+                MyFTP.UploadWithPercentage(New FileInfo(myfile.FullName), targetFolder & "/" & myfile.Name.ToString)
 
             Next
 
@@ -132,7 +132,7 @@ Partial Public Class FTPClient
 
             For Each myfile In myfolder.GetFiles
 
-                MyFTP.UploadWithPercentage(New FileInfo(myfile.FullName), targetFolder & "\" & myfile.Name.ToString)
+                MyFTP.UploadWithPercentage(New FileInfo(myfile.FullName), targetFolder & "/" & myfile.Name.ToString)
 
             Next
 
@@ -250,6 +250,8 @@ Partial Public Class FTPClient
 
                             If item.IsFolder Then
 
+                                ' UploadEntireFolder reads the form field, not this method's local.
+                                Me.targetFolder = targetFolder
                                 UploadEntireFolder(item.Path)
                                 tmrUpload.Enabled = False
                                 ' Disposing the timer raises tmrUpload_Disposed, which clears
@@ -354,6 +356,8 @@ Partial Public Class FTPClient
 
                             If item.IsFolder Then
 
+                                ' UploadEntireFolder reads the form field, not this method's local.
+                                Me.targetFolder = targetFolder
                                 UploadEntireFolder(item.Path)
                                 tmrUpload.Enabled = False
                                 tmrUpload.Dispose()
@@ -652,8 +656,8 @@ Partial Public Class FTPClient
         Dim myfile As FileInfo
         For Each myfile In myfolder.GetFiles
 
-            If IsPartition(myfile.FullName) AndAlso _
-                 IsFileShortcut(myfile.FullName) AndAlso _
+            If IsPartition(myfile.FullName) OrElse _
+                 IsFileShortcut(myfile.FullName) OrElse _
                      IsRecycleBin(myfile.FullName) Then
 
                 Continue For
@@ -794,7 +798,7 @@ Partial Public Class FTPClient
                 If percentage >= 100 Then
                     percentage = 0
                 End If
-                lvProgressInfo.Items(i).SubItems(1).Text = CType(percentage, String)
+                lvProgressInfo.Items(i).SubItems(2).Text = CType(percentage, String)
                 Exit For
             Else
                 ' The bar steps by 2 and wraps to Minimum near the top. With a range of 0 to 100,

@@ -57,7 +57,7 @@ Public Class FtpTests
 
     <Fact>
     Public Sub HostAndPathFormsReachTheSameFolder()
-        ' The saved connections set the host bare, with a folder slash; the folder uploads join with "\".
+        ' The saved connections set the host bare, with a folder slash; a path may also be joined with "\".
         Dim other As New Client With {.Hostname = FtpHost & "/", .Username = FtpUser, .Password = FtpPass}
         Assert.True(other.FtpCreateDirectory(dir & "\sub"))
         Assert.True(other.Upload(LocalFile({1, 2, 3}), dir & "\sub\\a.txt"))

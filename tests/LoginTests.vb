@@ -126,7 +126,7 @@ Public Class LoginTests
         Assert.Equal(appName, fc.Text)
         Assert.True(f.IsDisposed)
         Assert.Equal(before + 1, CountLogins(nick))
-        Assert.Equal(before + 1, Convert.ToInt64(QueryScalar("SELECT COUNT(*) FROM LogginTracking WHERE NickName=?p AND LoggedTime > NOW() - INTERVAL 5 MINUTE", nick)))
+        Assert.InRange(CDate(QueryScalar("SELECT MAX(LoggedTime) FROM LogginTracking WHERE NickName=?p", nick)), Date.Now.AddMinutes(-1), Date.Now.AddMinutes(1))
         Assert.Equal(nick, PublicVariables.CustomerNickName)
         CloseMainWindow(fc, True)
     End Sub

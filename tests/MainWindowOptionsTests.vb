@@ -91,6 +91,36 @@ Public Class MainWindowOptionsTests
         Assert.False(banner.Visible)
     End Sub
 
+    ''' <summary>Banners that can't be had: with the members database out of reach, or with every banner's image missing.</summary>
+    <Fact>
+    Public Sub Job28_WithoutItsBannersTheWindowOpensAndStays()
+        Dim members As MySql.Data.MySqlClient.MySqlConnection = PublicVariables.mysqlcon
+        Dim f As FTPClient
+        PublicVariables.mysqlcon = New MySql.Data.MySqlClient.MySqlConnection(New MySql.Data.MySqlClient.MySqlConnectionStringBuilder(members.ConnectionString) With {.Port = 1}.ConnectionString)
+        Try
+            f = OpenMain()
+        Finally
+            PublicVariables.mysqlcon = members
+        End Try
+        Assert.True(f.Visible)
+        Assert.Single(Answered)
+        Assert.Null(Field(Of PictureBox)(f, "pbAffiliate").Image)
+        CloseMain(f)
+
+        f = OpenMain()
+        Dim affiliates As LookUpEdit = Field(Of LookUpEdit)(f, "cmbAffiliate")
+        Assert.True(WaitFor(Function() Field(Of PictureBox)(f, "pbAffiliate").Image IsNot Nothing, 5))
+        Dim rows As Data.DataTable = CType(affiliates.Properties.DataSource, Data.DataTable)
+        Dim dir As String = Local()
+        For Each row As Data.DataRow In rows.Rows
+            row("Image") = New Uri(Path.Combine(dir, "gone" & rows.Rows.IndexOf(row) & ".png")).AbsoluteUri
+        Next
+        affiliates.ItemIndex = rows.Rows.Count - 1
+        Assert.True(WaitFor(Function() affiliates.ItemIndex = -1, 5))
+        Pump(1)
+        Assert.True(f.Visible)
+    End Sub
+
     Private Shared Function SavedServers() As String()
         Return LastConnection.GetLastConnections().Select(Function(c) c.Server & " " & c.User & " " & c.Pass).ToArray
     End Function
@@ -166,13 +196,18 @@ Public Class MainWindowOptionsTests
         File.WriteAllText(FtpRoot & folder & "kept.txt", "k")
         File.WriteAllText(Beside("Language.txt"), "de")
         File.WriteAllText(Beside("Skin.txt"), "Coffee")
-        File.WriteAllText(Beside("Lastconnection.xml"), "<LastConnections><Connection><Server>127.0.0.1" & folder & "</Server><User>" & FtpUser & "</User><Pass>" & FtpPass & "</Pass></Connection></LastConnections>")
+        ' The first connection is a host alone, whose folder is its root.
+        File.WriteAllText(Beside("Lastconnection.xml"), "<LastConnections><Connection><Server>127.0.0.1</Server><User>" & FtpUser & "</User><Pass>" & FtpPass & "</Pass></Connection>" &
+                          "<Connection><Server>127.0.0.1" & folder & "</Server><User>" & FtpUser & "</User><Pass>" & FtpPass & "</Pass></Connection></LastConnections>")
         Dim f As FTPClient = OpenMain()
         Assert.Equal("Datei", f.MainMenuStrip.Items(0).Text)
         Assert.Equal("Verbinden", Field(Of BarItem)(f, "toolBarConnect").Caption)
         Assert.Equal("Coffee", UserLookAndFeel.Default.SkinName)
-        Assert.True(WaitFor(Function() Tabs(f).TabPages.Count = 1 AndAlso Names(ServerList(f)).SequenceEqual({"kept.txt"})))
+        Assert.True(WaitFor(Function() Tabs(f).TabPages.Count = 2 AndAlso Names(ServerList(f)).SequenceEqual({"kept.txt"})))
         Assert.Equal(folder, PathBox(f).Text)
         Assert.Equal(FtpHost, Tabs(f).SelectedTabPage.Text)
+        Tabs(f).SelectedTabPageIndex = 0
+        Assert.Equal("/", PathBox(f).Text)
+        Assert.Contains(folder.Trim("/"c), Names(ServerList(f)))
     End Sub
 End Class

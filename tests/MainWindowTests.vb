@@ -36,10 +36,50 @@ Friend Module MainWindowDriver
         End Try
     End Sub
 
+    ''' <summary>The window's controls, menu items and context menu whose enabled state or cursor a worker thread changed itself.</summary>
+    Public ReadOnly ChangedOffItsThread As New List(Of String)
+
+    ''' <summary>
+    ''' Notes each change of the enabled state or cursor of item and what it holds that is not made on ui; a dialog
+    ''' that a worker thread shows disables and enables the windows itself.
+    ''' </summary>
+    Private Sub WatchThread(ByVal item As Object, ByVal ui As Thread)
+        Dim note As EventHandler = Sub(sender As Object, e As EventArgs)
+                                       If Thread.CurrentThread IsNot ui AndAlso Not New StackTrace().GetFrames().Any(Function(frame) frame.GetMethod().Name = "ShowDialog") Then
+                                           SyncLock ChangedOffItsThread
+                                               ChangedOffItsThread.Add(If(TypeOf sender Is Control, CType(sender, Control).Name, sender.ToString))
+                                           End SyncLock
+                                       End If
+                                   End Sub
+        If TypeOf item Is ToolStripItem Then
+            AddHandler CType(item, ToolStripItem).EnabledChanged, note
+            If TypeOf item Is ToolStripDropDownItem Then
+                For Each child As ToolStripItem In CType(item, ToolStripDropDownItem).DropDownItems
+                    WatchThread(child, ui)
+                Next
+            End If
+            Return
+        End If
+        Dim c As Control = CType(item, Control)
+        AddHandler c.EnabledChanged, note
+        AddHandler c.CursorChanged, note
+        AddHandler c.ControlAdded, Sub(sender As Object, e As ControlEventArgs) WatchThread(e.Control, ui)
+        For Each child As Control In c.Controls
+            WatchThread(child, ui)
+        Next
+        If TypeOf c Is ToolStrip Then
+            For Each child As ToolStripItem In CType(c, ToolStrip).Items
+                WatchThread(child, ui)
+            Next
+        End If
+    End Sub
+
     ''' <summary>Opens the main window as the login does, and lets its Load run.</summary>
     Public Function OpenMain() As FTPClient
         Dim f As New FTPClient
         f.Text = PublicVariables.ApplicationName
+        WatchThread(f, Thread.CurrentThread)
+        WatchThread(Field(Of ContextMenuStrip)(f, "ServerSideContextMenu"), Thread.CurrentThread)
         f.Show()
         Pump(0.5)
         Return f
@@ -173,6 +213,7 @@ Public MustInherit Class MainWindowFixture
         AnswerDialogs(DialogResult.OK)
         Answered.Clear()
         UiErrors.Clear()
+        ChangedOffItsThread.Clear()
         LoginAsDemo()
     End Sub
 
@@ -191,6 +232,7 @@ Public MustInherit Class MainWindowFixture
         Dim errors As String = String.Join(" / ", UiErrors.Select(Function(e) e.Message))
         UiErrors.Clear()
         Assert.True(errors = "", "exceptions in the window's handlers: " & errors)
+        Assert.True(ChangedOffItsThread.Count = 0, "changed by a worker thread, not through Invoke: " & String.Join(", ", ChangedOffItsThread.Distinct))
     End Sub
 
     ''' <summary>A new folder on the test FTP server, removed after the test; "/name/".</summary>
@@ -259,6 +301,20 @@ Public Class MainWindowTests
         SelectRows(lv1, "run.sh")
         DoubleClick(lv1)
         Assert.True(WaitFor(Function() File.Exists(marker), 5), "the file was not started: " & String.Join(" / ", Answered))
+
+        ' Two folders picked one right after the other: the second waits for the first one's icons. Were those to wait
+        ' for the window in turn, the watchdog would have to release them.
+        Dim stuck As Boolean = False
+        Dim iconsDone As ManualResetEvent = CType(GetType(FTPClient).GetField("Event1", BindingFlags.Static Or BindingFlags.NonPublic).GetValue(Nothing), ManualResetEvent)
+        Using watchdog As New System.Threading.Timer(Sub(state)
+                                                         stuck = True
+                                                         iconsDone.Set()
+                                                     End Sub, Nothing, 10000, Timeout.Infinite)
+            Field(Of Jugoars.ExpTree)(f, "ExpTree1").ExpandANode(New Jugoars.CShItem(dir))
+            Field(Of Jugoars.ExpTree)(f, "ExpTree1").ExpandANode(New Jugoars.CShItem(Path.Combine(dir, "sub")))
+        End Using
+        Assert.False(stuck, "picking the second folder hung")
+        Assert.True(WaitFor(Function() Names(lv1).SequenceEqual({"run.sh"})))
     End Sub
 
     <Fact>
@@ -276,7 +332,7 @@ Public Class MainWindowTests
             Assert.Equal("/", PathBox(f).Text)
             Assert.Equal({"sub", "r.txt"}, Names(ServerList(f)).ToArray)
             Assert.Equal("Folder", Row(ServerList(f), "sub")(2))
-            Assert.Equal({"r.txt", " KB", "File"}, Row(ServerList(f), "r.txt").Take(3).ToArray)
+            Assert.Equal({"r.txt", "0 KB", "File"}, Row(ServerList(f), "r.txt").Take(3).ToArray)
         Next
         Assert.Equal(3, Tabs(f).TabPages.Count)
         Assert.False(Field(Of PanelControl)(f, "panelBlankConnection").Visible)
@@ -625,6 +681,55 @@ Public Class MainWindowTests
         Assert.True(WaitFor(Function() Names(ServerList(f)).Contains("p.txt") AndAlso Row(ServerList(f), "p.txt")(4) = "rw-rw-r--"), String.Join(" / ", Answered))
         Assert.Equal("664", Mode(FtpRoot & folder & "p.txt"))
         WaitFor(Function() Not Field(Of Thread)(f, "chnPermThread").IsAlive)
+    End Sub
+
+    ''' <summary>
+    ''' With the tab's folder gone from the server, each command shows the server's refusal and leaves the window
+    ''' unlocked: Connect and the other tab enabled, no wait cursor, the context menu on, double-click hooked once.
+    ''' </summary>
+    <Fact>
+    Public Sub Jobs10To21_ARefusalOfTheServerIsShownAndTheWindowUnlocked()
+        Dim folder As String = Remote()
+        Directory.CreateDirectory(FtpRoot & folder & "dir")
+        File.WriteAllText(FtpRoot & folder & "file.txt", "f")
+        Dim dir As String = Local("up.txt", "u")
+        Dim f As FTPClient = OpenMain()
+        Connect(f, "127.0.0.1" & folder)
+        Connect(f, "127.0.0.1" & folder)
+        Tabs(f).SelectedTabPageIndex = 0
+        Directory.Delete(FtpRoot & folder, True)
+        Field(Of SaveFileDialog)(f, "DownloadDestination").InitialDirectory = dir
+        FileDialogAnswer = Path.Combine(dir, "file.txt")
+        AnswerDialogs(DialogResult.OK, Sub(d)
+                                           For Each box As Control In d.Controls.Find("txtNewFolder", True).Concat(d.Controls.Find("txtNewName", True))
+                                               box.Text = "renamed"
+                                           Next
+                                       End Sub)
+        For Each item As String In {"toolBarRefresh", "toolBarNewFolder", "submenuRenameFolder", "contextDeleteFolder", "toolBarRenameFile", "contextDeleteFile",
+                                    "contextPermissions", "btnArrowDownload", "drop", "double-click", "up"}
+            Answered.Clear()
+            SelectRows(ServerList(f), If(item.Contains("File") OrElse item = "contextPermissions" OrElse item = "btnArrowDownload", "file.txt", "dir"))
+            If item = "drop" Then
+                Drop(ServerList(f), Path.Combine(dir, "up.txt"))
+            ElseIf item = "double-click" Then
+                DoubleClick(ServerList(f))
+            ElseIf item = "up" Then
+                Tabs(f).SelectedTabPage.Controls.OfType(Of PanelControl).First.Controls.OfType(Of SimpleButton).First.PerformClick()
+            Else
+                Click(f, item)
+            End If
+            Assert.True(WaitFor(Function() Answered.Any(Function(a) Not a.Contains("Please select")) AndAlso Field(Of BarItem)(f, "toolBarConnect").Enabled AndAlso Tabs(f).TabPages(1).PageEnabled AndAlso
+                                    ServerList(f).Cursor IsNot Cursors.WaitCursor AndAlso Field(Of ContextMenuStrip)(f, "ServerSideContextMenu").Enabled AndAlso Transfers(f).Items.Count = 0),
+                        item & ": " & String.Join(" / ", Answered))
+            Pump(0.3)
+        Next
+        Directory.CreateDirectory(FtpRoot & folder & "dir")
+        Assert.Equal("/", PathBox(f).Text)
+        SelectRows(ServerList(f), "dir")
+        DoubleClick(ServerList(f))
+        Assert.True(WaitFor(Function() PathBox(f).Text = "/dir/" AndAlso Field(Of BarItem)(f, "toolBarConnect").Enabled))
+        Pump(0.5)
+        Assert.Equal("/dir/", PathBox(f).Text)
     End Sub
 
     <Fact>

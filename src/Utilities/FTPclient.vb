@@ -7,7 +7,7 @@ Namespace Utilities.FTP
 
     ''' <summary>
     ''' The program's FTP calls, each one request of System.Net.FtpWebRequest. Remote paths may be
-    ''' joined with "/" or "\" (the folder uploads use "\"); both reach the server as "/".
+    ''' joined with "/" or "\"; both reach the server as "/".
     ''' Failures come back to the callers as WebException.
     ''' </summary>
     Public Class FTPclient
