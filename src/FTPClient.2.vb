@@ -423,7 +423,7 @@ Partial Public Class FTPClient
                         ' Sizes above 1024 bytes show in KB: 5120 gives "5 KB" and 1,048,576 gives
                         ' "1,024 KB". Exactly 1024 shows "1024 Bytes".
                         If o.Length > 1024 Then
-                            .SubItems.Add(Format(o.Length / 1024, "#,##0 KB"))
+                            .SubItems.Add(Format(o.Length / 1024, "#,### KB"))
                         Else
                             .SubItems.Add(Format(o.Length, "##0 Bytes"))
                         End If

@@ -359,8 +359,6 @@ Partial Public Class FTPClient
 
                   downFileThread = New Thread(AddressOf DownloadFileAndListTheFiles)
                   downFileThread.IsBackground = True
-                  ' The thread shows the save dialog, which needs a single-threaded apartment.
-                  downFileThread.SetApartmentState(ApartmentState.STA)
                   downFileThread.Name = "DownloadFileThread"
                   downFileThread.Start()
                   Exit For
@@ -385,7 +383,8 @@ Partial Public Class FTPClient
                With DownloadDestination
                   .Filter = "Text files (*.txt)|*.txt|JPEG images (*.jpg)|*.jpg|GIF images (*.gif)|*.gif|BMP images (*.bmp)|*.bmp|PNG images (*.png)|*.png|TIF images (*.tif)|*.tif|HTML files (*.html)|*.html|All files|*.*"
                   .Title = "Please select a new destination for the " & lvitem.SubItems(0).Text
-                  If DownloadDestination.ShowDialog = DialogResult.OK Then
+                  ' The save dialog is shown by the window's thread: this worker has no single-threaded apartment for it.
+                  If CType(Me.Invoke(New Func(Of DialogResult)(AddressOf DownloadDestination.ShowDialog)), DialogResult) = DialogResult.OK Then
                      Try
                         Dim ftp As New FtpUpgradeKit.Utilities.FTP.FTPclient(downFileServername, downFileUserName, downFilePassword, False)
                         AddHandler ftp.FtpDownloadProgress, AddressOf FTPDownloadProgresEvent
