@@ -1,6 +1,6 @@
 #Region "FTPLibraries"
 
-Imports Jugoars
+Imports ExpTreeLib
 
 Imports FtpUpgradeKit.Utilities.FTP
 

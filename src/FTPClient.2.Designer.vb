@@ -18,7 +18,7 @@ Partial Class FTPClient
     Friend WithEvents mainMenuHelp As DevExpress.XtraBars.BarSubItem
     Friend WithEvents toolBarDisconnect As DevExpress.XtraBars.BarLargeButtonItem
     Friend WithEvents toolBarOptions As DevExpress.XtraBars.BarLargeButtonItem
-    Friend WithEvents ExpTree1 As Jugoars.ExpTree
+    Friend WithEvents ExpTree1 As ExpTreeLib.ExpTree
     Friend WithEvents statusBarShowInfo As DevExpress.XtraBars.BarStaticItem
     Friend WithEvents lv1 As System.Windows.Forms.ListView
     Friend WithEvents ColumnHeaderName As System.Windows.Forms.ColumnHeader

@@ -10,7 +10,7 @@ Imports System.Reflection
 Imports System.Data.DataView
 Imports System.Collections
 Imports FtpUpgradeKit.Utilities
-Imports Jugoars
+Imports ExpTreeLib
 #End Region
 
 Partial Public Class FTPClient

@@ -7,7 +7,7 @@ Imports FtpUpgradeKit.Utilities.FTP
 Imports System.Data.OleDb
 Imports Microsoft.Win32
 Imports FtpUpgradeKit.IconHandler
-Imports Jugoars
+Imports ExpTreeLib
 
 
 Partial Public Class FTPClient

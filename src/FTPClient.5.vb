@@ -9,7 +9,7 @@ Imports System.Windows.Forms
 Imports System.Drawing
 Imports System.Net
 Imports System.Net.Sockets
-Imports Jugoars
+Imports ExpTreeLib
 Imports FtpUpgradeKit.Utilities.MySQLDB
 Imports MySql.Data.MySqlClient
 Imports DevExpress.XtraEditors

@@ -238,7 +238,7 @@ Partial Public Class FTPClient
                 Try
                     For Each lvitem In lv1.SelectedItems
 
-                        Dim item As Jugoars.CShItem = CType(lvitem.Tag, Jugoars.CShItem)
+                        Dim item As ExpTreeLib.CShItem = CType(lvitem.Tag, ExpTreeLib.CShItem)
 
                         If item.IsLink OrElse item.IsDisk Then
                             MessageBox.Show("You can upload only valid files and directories")
@@ -347,7 +347,7 @@ Partial Public Class FTPClient
                 Try
                     For Each lvitem In lv1.SelectedItems
 
-                        Dim item As Jugoars.CShItem = CType(lvitem.Tag, Jugoars.CShItem)
+                        Dim item As ExpTreeLib.CShItem = CType(lvitem.Tag, ExpTreeLib.CShItem)
 
                         If item.IsLink OrElse item.IsDisk Then
                             MessageBox.Show("You can upload only valid files and directories")
@@ -414,7 +414,7 @@ Partial Public Class FTPClient
 
                 For Each lvitem In lv1.SelectedItems
 
-                    Dim item As Jugoars.CShItem = CType(lvitem.Tag, Jugoars.CShItem)
+                    Dim item As ExpTreeLib.CShItem = CType(lvitem.Tag, ExpTreeLib.CShItem)
 
                     If item.IsLink OrElse item.IsDisk Then
                         MessageBox.Show("You can upload only valid files and directories")
@@ -528,7 +528,7 @@ Partial Public Class FTPClient
 
             For Each lvitem In lv1.SelectedItems
 
-                Dim item As Jugoars.CShItem = CType(lvitem.Tag, Jugoars.CShItem)
+                Dim item As ExpTreeLib.CShItem = CType(lvitem.Tag, ExpTreeLib.CShItem)
 
                 If item.IsLink OrElse item.IsDisk Then
                     MessageBox.Show("You can upload only valid files and directories")
@@ -715,7 +715,7 @@ Partial Public Class FTPClient
 
                     ' This is the local tree's selected node, not the remote row, so the same
                     ' check applies to every selected server entry.
-                    Dim item As Jugoars.CShItem = ExpTree1.SelectedItem
+                    Dim item As ExpTreeLib.CShItem = ExpTree1.SelectedItem
 
                     If item.IsFolder = True Then
 

@@ -11,7 +11,7 @@ Partial Class FTPClient
         Dim SuperToolTip1 As DevExpress.Utils.SuperToolTip = New DevExpress.Utils.SuperToolTip()
         Me.SplitContainerControl1 = New DevExpress.XtraEditors.SplitContainerControl()
         Me.SplitContainerControl2 = New DevExpress.XtraEditors.SplitContainerControl()
-        Me.ExpTree1 = New Jugoars.ExpTree()
+        Me.ExpTree1 = New ExpTreeLib.ExpTree()
         Me.lv1 = New System.Windows.Forms.ListView()
         Me.ColumnHeaderName = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.ColumnHeaderAttributes = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
@@ -239,7 +239,7 @@ Partial Class FTPClient
         Me.ExpTree1.Cursor = System.Windows.Forms.Cursors.Default
         Me.ExpTree1.Name = "ExpTree1"
         Me.ExpTree1.ShowRootLines = False
-        Me.ExpTree1.StartUpDirectory = Jugoars.ExpTree.StartDir.Desktop
+        Me.ExpTree1.StartUpDirectory = ExpTreeLib.ExpTree.StartDir.Desktop
         '
         'lv1
         '

@@ -2,7 +2,7 @@
 Imports System.Threading
 Imports System.Net.Sockets
 Imports System.IO
-Imports Jugoars
+Imports ExpTreeLib
 Imports System.Threading.Thread
 Imports System.Diagnostics
 Imports System.Runtime.InteropServices

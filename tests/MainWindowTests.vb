@@ -144,9 +144,9 @@ Friend Module MainWindowDriver
 
     ''' <summary>Picks the folder in the local tree and selects the named items in the local list.</summary>
     Public Sub PickLocal(ByVal f As FTPClient, ByVal folder As String, ByVal ParamArray names As String())
-        Field(Of Jugoars.ExpTree)(f, "ExpTree1").ExpandANode(New Jugoars.CShItem(folder))
+        Field(Of ExpTreeLib.ExpTree)(f, "ExpTree1").ExpandANode(New ExpTreeLib.CShItem(folder))
         Dim lv1 As ListView = Field(Of ListView)(f, "lv1")
-        Assert.True(WaitFor(Function() lv1.Items.Count > 0 AndAlso CType(lv1.Items(0).Tag, Jugoars.CShItem).Path.StartsWith(folder)))
+        Assert.True(WaitFor(Function() lv1.Items.Count > 0 AndAlso CType(lv1.Items(0).Tag, ExpTreeLib.CShItem).Path.StartsWith(folder)))
         Pump(0.3)
         SelectRows(lv1, names)
     End Sub
@@ -310,8 +310,8 @@ Public Class MainWindowTests
                                                          stuck = True
                                                          iconsDone.Set()
                                                      End Sub, Nothing, 10000, Timeout.Infinite)
-            Field(Of Jugoars.ExpTree)(f, "ExpTree1").ExpandANode(New Jugoars.CShItem(dir))
-            Field(Of Jugoars.ExpTree)(f, "ExpTree1").ExpandANode(New Jugoars.CShItem(Path.Combine(dir, "sub")))
+            Field(Of ExpTreeLib.ExpTree)(f, "ExpTree1").ExpandANode(New ExpTreeLib.CShItem(dir))
+            Field(Of ExpTreeLib.ExpTree)(f, "ExpTree1").ExpandANode(New ExpTreeLib.CShItem(Path.Combine(dir, "sub")))
         End Using
         Assert.False(stuck, "picking the second folder hung")
         Assert.True(WaitFor(Function() Names(lv1).SequenceEqual({"run.sh"})))

@@ -1,9 +1,9 @@
-' Stand-in for Jugoars, the shell explorer library: the folder tree control ExpTree, the shell
+' Stand-in for ExpTreeLib, the shell explorer library: the folder tree control ExpTree, the shell
 ' item CShItem, SystemImageListManager and CProcDataObject. There is no Windows shell here, so
 ' the items are read from this machine's file system through System.IO, and the root of the
 ' tree is the file system root, shown as My Computer.
 
-Namespace Jugoars
+Namespace ExpTreeLib
 
     ''' <summary>
     ''' The folder tree of this machine. Folders are read when their node is first expanded, and
