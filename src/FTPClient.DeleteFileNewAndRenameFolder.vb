@@ -44,7 +44,7 @@ Partial Public Class FTPClient
                                                         ' This re-adds the double-click handler that was removed when the action
                                                         ' started. Adding it without that removal would make one double-click run
                                                         ' the handler twice.
-                                                        AddHandler CType(ctl, ListView).DoubleClick, AddressOf listView_DoubleClickk
+                                                        AddHandler CType(ctl, ListView).DoubleClick, AddressOf ServerFiles_DoubleClick
                                                     End If
                                                 End If
                                             Next
@@ -174,7 +174,7 @@ Partial Public Class FTPClient
         For Each ctl As Control In CType(theTabHolder.SelectedTabPage, System.Windows.Forms.Control).Controls
             If ctl.GetType Is GetType(ListView) Then
                 If ctl.Name.StartsWith("ServerFiles") Then
-                    RemoveHandler CType(ctl, ListView).DoubleClick, AddressOf listView_DoubleClickk
+                    RemoveHandler CType(ctl, ListView).DoubleClick, AddressOf ServerFiles_DoubleClick
                 End If
             End If
         Next
@@ -204,7 +204,7 @@ Partial Public Class FTPClient
         For Each ctl As Control In CType(theTabHolder.SelectedTabPage, System.Windows.Forms.Control).Controls
             If ctl.GetType Is GetType(ListView) Then
                 If ctl.Name.StartsWith("ServerFiles") Then
-                    AddHandler CType(ctl, ListView).DoubleClick, AddressOf listView_DoubleClickk
+                    AddHandler CType(ctl, ListView).DoubleClick, AddressOf ServerFiles_DoubleClick
                 End If
             End If
         Next
@@ -377,7 +377,7 @@ Partial Public Class FTPClient
         For Each ctl As Control In CType(theTabHolder.SelectedTabPage, System.Windows.Forms.Control).Controls
             If ctl.GetType Is GetType(ListView) Then
                 If ctl.Name.StartsWith("ServerFiles") Then
-                    RemoveHandler CType(ctl, ListView).DoubleClick, AddressOf listView_DoubleClickk
+                    RemoveHandler CType(ctl, ListView).DoubleClick, AddressOf ServerFiles_DoubleClick
                 End If
             End If
         Next
@@ -401,7 +401,7 @@ Partial Public Class FTPClient
         For Each ctl As Control In CType(theTabHolder.SelectedTabPage, System.Windows.Forms.Control).Controls
             If ctl.GetType Is GetType(ListView) Then
                 If ctl.Name.StartsWith("ServerFiles") Then
-                    AddHandler CType(ctl, ListView).DoubleClick, AddressOf listView_DoubleClickk
+                    AddHandler CType(ctl, ListView).DoubleClick, AddressOf ServerFiles_DoubleClick
                 End If
             End If
         Next

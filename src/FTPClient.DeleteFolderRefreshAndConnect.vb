@@ -32,7 +32,7 @@ Partial Public Class FTPClient
                 ' Must stay paired with the AddHandler in TurnOnAfterDeleteFolder. Calling one
                 ' without the other leaves the double-click handler detached or attached twice, so
                 ' it fires twice.
-                RemoveHandler CType(C, ListView).DoubleClick, AddressOf listView_DoubleClickk
+                RemoveHandler CType(C, ListView).DoubleClick, AddressOf ServerFiles_DoubleClick
             End If
         Next
         Dim currentpage As String = CType(Me.theTabHolder.SelectedTabPage, XtraTabPage).Name
@@ -52,7 +52,7 @@ Partial Public Class FTPClient
         submenuConnect.Enabled = True
         For Each C As Control In CType(Me.theTabHolder.SelectedTabPage, XtraTabPage).Controls
             If C.GetType Is GetType(ListView) AndAlso C.Name.StartsWith("ServerFiles") Then
-                AddHandler CType(C, ListView).DoubleClick, AddressOf listView_DoubleClickk
+                AddHandler CType(C, ListView).DoubleClick, AddressOf ServerFiles_DoubleClick
             End If
         Next
         For Each C As Control In Me.theTabHolder.TabPages

@@ -119,7 +119,7 @@ Partial Public Class FTPClient
         submenuConnect.Enabled = False
     End Sub
 
-    Private Sub TurnOnnAfterDoubleClick()
+    Private Sub TurnOnAfterDoubleClick()
         ' always stay
         toolBarConnect.Enabled = True
         logintrackbtnGo.Enabled = True
@@ -249,12 +249,12 @@ Partial Public Class FTPClient
             MakeItDefault(Cursors.Default)
 
             ' Puts back, on the window's thread and whether the listing worked or not, the handler
-            ' that listView_DoubleClickk removed before starting this thread, and the panel buttons,
+            ' that ServerFiles_DoubleClick removed before starting this thread, and the panel buttons,
             ' other tabs and connect controls it disabled.
             Me.Invoke(New MethodInvoker(Sub()
                                             For Each Control In theTabHolder.SelectedTabPage.Controls
                                                 If Control.[GetType]() Is GetType(ListView) AndAlso Control.Name.StartsWith("ServerFiles") Then
-                                                    AddHandler DirectCast(Control, ListView).DoubleClick, AddressOf listView_DoubleClickk
+                                                    AddHandler DirectCast(Control, ListView).DoubleClick, AddressOf ServerFiles_DoubleClick
                                                 End If
 
                                                 If Control.[GetType]() Is GetType(PanelControl) Then
@@ -268,7 +268,7 @@ Partial Public Class FTPClient
                                             Next
 
 
-                                            ' Re-enables the tab pages that listView_DoubleClickk disabled.
+                                            ' Re-enables the tab pages that ServerFiles_DoubleClick disabled.
                                             Dim AllTabPages As Control
                                             For Each AllTabPages In theTabHolder.TabPages
                                                 If AllTabPages.[GetType]() Is GetType(XtraTabPage) Then
@@ -278,7 +278,7 @@ Partial Public Class FTPClient
                                                 End If
                                             Next
 
-                                            TurnOnnAfterDoubleClick()
+                                            TurnOnAfterDoubleClick()
                                         End Sub))
         End Try
 
@@ -346,7 +346,7 @@ Partial Public Class FTPClient
     ''' controls off, this handler detached, other tabs disabled. DoubleClickAndListTheFiles undoes
     ''' each step when it finishes.
     ''' </summary>
-    Private Sub listView_DoubleClickk(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub ServerFiles_DoubleClick(ByVal sender As Object, ByVal e As EventArgs)
 
         ' DoDoubleClick starts no listing for a file row, so nothing is locked for it.
         If CType(sender, ListView).SelectedItems.Count = 0 OrElse CType(sender, ListView).SelectedItems(0).SubItems(2).Text = "File" Then Exit Sub
@@ -377,7 +377,7 @@ Partial Public Class FTPClient
 
         For Each Ctrl As Control In theTabHolder.SelectedTabPage.Controls
             If Ctrl.[GetType]() Is GetType(ListView) AndAlso Ctrl.Name.StartsWith("ServerFiles") Then
-                RemoveHandler DirectCast(Ctrl, ListView).DoubleClick, AddressOf listView_DoubleClickk
+                RemoveHandler DirectCast(Ctrl, ListView).DoubleClick, AddressOf ServerFiles_DoubleClick
             End If
         Next
 
@@ -419,7 +419,7 @@ Partial Public Class FTPClient
         For Each myf In myfolder.GetFiles()
             ' One row per file exists in ListView1 only while that file uploads. It carries the
             ' selected tab index, which AbortTheUpload reads back from column 4.
-            AddProgressBarr(myf.Name, "Upload ...", 0, 0, theTabHolder.SelectedTabPageIndex)
+            AddProgressBar(myf.Name, "Upload ...", 0, 0, theTabHolder.SelectedTabPageIndex)
 
             ftp.UploadWithPercentage(New FileInfo(myf.FullName), FullFolderLocation & "/" & myf.Name)
 
@@ -433,7 +433,7 @@ Partial Public Class FTPClient
         Next
     End Function
 
-    Private Sub UploadEntireFolderss(ByVal folder As String)
+    Private Sub UploadEntireFolders(ByVal folder As String)
 
         Dim folder2 As DirectoryInfo = New DirectoryInfo(folder)
         ' updFilePath must be filled by GetCredentialsForUploadFile before this runs, since it is

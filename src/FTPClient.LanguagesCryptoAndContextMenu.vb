@@ -201,7 +201,7 @@ Partial Public Class FTPClient
             logintracktxtUsername.EditValue = String.Empty
             logintracktxtPassword.EditValue = String.Empty
         Else
-            RemoveHandler theTabHolder.SelectedPageChanged, New DevExpress.XtraTab.TabPageChangedEventHandler(AddressOf theTabHolder_SelectedPageChangeddd)
+            RemoveHandler theTabHolder.SelectedPageChanged, New DevExpress.XtraTab.TabPageChangedEventHandler(AddressOf theTabHolder_SelectedPageChanged)
             theTabHolder.TabPages(theTabHolder.SelectedTabPageIndex).Dispose()
             logintrackComboURL.EditValue = String.Empty
             logintracktxtUsername.EditValue = String.Empty
@@ -252,7 +252,7 @@ Partial Public Class FTPClient
         For Each controll As Control In theTabHolder.SelectedTabPage.Controls
             If controll.GetType Is GetType(ListView) Then
                 If controll.Name.StartsWith("ServerFiles") Then
-                    RemoveHandler CType(controll, ListView).DoubleClick, AddressOf listView_DoubleClickk
+                    RemoveHandler CType(controll, ListView).DoubleClick, AddressOf ServerFiles_DoubleClick
                 End If
             End If
         Next
@@ -334,7 +334,7 @@ Partial Public Class FTPClient
         For Each gcontrol As Control In theTabHolder.SelectedTabPage.Controls
             If gcontrol.GetType Is GetType(System.Windows.Forms.ListView) Then
                 If gcontrol.Name.StartsWith("ServerFiles") Then
-                    RemoveHandler CType(gcontrol, ListView).DoubleClick, AddressOf listView_DoubleClickk
+                    RemoveHandler CType(gcontrol, ListView).DoubleClick, AddressOf ServerFiles_DoubleClick
                 End If
             End If
         Next
@@ -367,7 +367,7 @@ Partial Public Class FTPClient
         For Each gcontrol As Control In theTabHolder.SelectedTabPage.Controls
             If gcontrol.GetType Is GetType(System.Windows.Forms.ListView) Then
                 If gcontrol.Name.StartsWith("ServerFiles") Then
-                    AddHandler CType(gcontrol, ListView).DoubleClick, AddressOf listView_DoubleClickk
+                    AddHandler CType(gcontrol, ListView).DoubleClick, AddressOf ServerFiles_DoubleClick
                 End If
             End If
         Next
@@ -570,7 +570,7 @@ Partial Public Class FTPClient
         ftp.FtpCreateDirectory(urlDestination)
         Dim bCancel As Boolean
         For Each myfile As FileInfo In myfolder.GetFiles
-            AddProgressBarr(myfile.Name, "Upload ...", 0, 0, theTabHolder.SelectedTabPageIndex)
+            AddProgressBar(myfile.Name, "Upload ...", 0, 0, theTabHolder.SelectedTabPageIndex)
             ftp.UploadWithPercentage(New FileInfo(myfile.FullName), urlDestination & "/" & myfile.Name)
             RemoveFinishedTask(ListView1)
         Next

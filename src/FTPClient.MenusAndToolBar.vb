@@ -231,7 +231,7 @@ Partial Public Class FTPClient
         For Each ctrl In theTabHolder.SelectedTabPage.Controls
             If ctrl.[GetType]() Is GetType(ListView) Then
                 If (ctrl.Name.StartsWith("ServerFiles")) Then
-                    RemoveHandler DirectCast(ctrl, ListView).DoubleClick, AddressOf listView_DoubleClickk
+                    RemoveHandler DirectCast(ctrl, ListView).DoubleClick, AddressOf ServerFiles_DoubleClick
                 End If
             End If
         Next
@@ -368,7 +368,7 @@ Partial Public Class FTPClient
         Else
             ' The page-changed handler is unhooked before the last page is disposed, so disposing
             ' it does not run that handler.
-            RemoveHandler theTabHolder.SelectedPageChanged, AddressOf theTabHolder_SelectedPageChangeddd
+            RemoveHandler theTabHolder.SelectedPageChanged, AddressOf theTabHolder_SelectedPageChanged
             theTabHolder.TabPages(theTabHolder.SelectedTabPageIndex).Dispose()
 
             logintrackComboURL.EditValue = String.Empty
@@ -432,7 +432,7 @@ Partial Public Class FTPClient
             logintracktxtUsername.EditValue = String.Empty
             logintracktxtPassword.EditValue = String.Empty
         Else
-            RemoveHandler theTabHolder.SelectedPageChanged, AddressOf theTabHolder_SelectedPageChangeddd
+            RemoveHandler theTabHolder.SelectedPageChanged, AddressOf theTabHolder_SelectedPageChanged
             theTabHolder.TabPages(theTabHolder.SelectedTabPageIndex).Dispose()
 
             logintrackComboURL.EditValue = String.Empty
@@ -479,7 +479,7 @@ Partial Public Class FTPClient
         For Each ctrl In theTabHolder.SelectedTabPage.Controls
             If ctrl.[GetType]() Is GetType(ListView) Then
                 If (ctrl.Name.StartsWith("ServerFiles")) Then
-                    RemoveHandler DirectCast(ctrl, ListView).DoubleClick, AddressOf listView_DoubleClickk
+                    RemoveHandler DirectCast(ctrl, ListView).DoubleClick, AddressOf ServerFiles_DoubleClick
                 End If
             End If
         Next

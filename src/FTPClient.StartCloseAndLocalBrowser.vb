@@ -33,7 +33,7 @@ Partial Public Class FTPClient
     ''' True when closing may go ahead now. While uploads run it is False: after No they go on, and
     ''' after Yes the abort thread closes the program once they are aborted.
     ''' </summary>
-    Private Function OnExitAbortEvertything() As Boolean
+    Private Function OnExitAbortEverything() As Boolean
         ' Nothing is uploading, so closing goes ahead without a prompt.
         If ListView1.Items.Count = 0 Then
             Return True
@@ -155,7 +155,7 @@ Partial Public Class FTPClient
     End Sub
 
     Private Sub FTPClient_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
-        If Not OnExitAbortEvertything() Then
+        If Not OnExitAbortEverything() Then
             e.Cancel = True
             Exit Sub
         End If

@@ -30,7 +30,7 @@ Partial Public Class FTPClient
             Try
                 ' Unsubscribe from the event handler when adding a new server to prevent the secondary events Thread for
                 ' enabling/disabling the inputform events and buttons.
-                RemoveHandler theTabHolder.SelectedPageChanged, AddressOf theTabHolder_SelectedPageChangeddd
+                RemoveHandler theTabHolder.SelectedPageChanged, AddressOf theTabHolder_SelectedPageChanged
 
                 theTabHolder.Cursor = Cursors.WaitCursor
                 ' iName only grows, so each tab's page, combo, file list and credentials list get
@@ -98,7 +98,7 @@ Partial Public Class FTPClient
                 lv.Size = New Size(TabPage1.Width, TabPage1.Height - 40)
                 lv.UseCompatibleStateImageBehavior = False
                 lv.Anchor = AnchorStyles.Bottom Or AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right
-                AddHandler lv.DoubleClick, AddressOf listView_DoubleClickk
+                AddHandler lv.DoubleClick, AddressOf ServerFiles_DoubleClick
                 AddHandler lv.DragEnter, AddressOf ListView_DragEnter
                 AddHandler lv.DragDrop, AddressOf ListView_DragDrop
 
@@ -273,7 +273,7 @@ Partial Public Class FTPClient
                 ' The wait cursor is reset on every path, including after a failure.
                 theTabHolder.Cursor = Cursors.Default
                 ' Resubscribe the events handler ever the theTabHolder_SelectedPageChanged event
-                AddHandler theTabHolder.SelectedPageChanged, AddressOf theTabHolder_SelectedPageChangeddd
+                AddHandler theTabHolder.SelectedPageChanged, AddressOf theTabHolder_SelectedPageChanged
             End Try
         End If
     End Sub
@@ -302,7 +302,7 @@ Partial Public Class FTPClient
     End Sub
 
     ' Loads the stored login credentials of the selected tab into the login fields.
-    Private Sub theTabHolder_SelectedPageChangeddd(ByVal sender As Object, ByVal e As DevExpress.XtraTab.TabPageChangedEventArgs)
+    Private Sub theTabHolder_SelectedPageChanged(ByVal sender As Object, ByVal e As DevExpress.XtraTab.TabPageChangedEventArgs)
 
         For Each ctl As Control In theTabHolder.SelectedTabPage.Controls
             If ctl.GetType Is GetType(ListView) AndAlso ctl.Name.StartsWith("Credentials") Then
@@ -349,13 +349,13 @@ Partial Public Class FTPClient
         End If
     End Sub
 
-    Private Sub btnBackward_Clickk(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub GoBackward_Click(ByVal sender As Object, ByVal e As EventArgs)
         ' The worker thread only calls GoBackward, and GoBackward invokes itself on the UI thread,
         ' so the listing itself runs on the UI thread.
-        Dim GoBackwardClickTest As New Thread(AddressOf GoBackward)
-        GoBackwardClickTest.Priority = ThreadPriority.Normal
-        GoBackwardClickTest.IsBackground = True
-        GoBackwardClickTest.Start()
+        Dim goBackwardThread As New Thread(AddressOf GoBackward)
+        goBackwardThread.Priority = ThreadPriority.Normal
+        goBackwardThread.IsBackground = True
+        goBackwardThread.Start()
     End Sub
     Private Sub GoBackward()
         If Me.InvokeRequired Then

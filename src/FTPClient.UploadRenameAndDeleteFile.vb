@@ -83,16 +83,16 @@ Partial Public Class FTPClient
         Dim client As New Utilities.FTP.FTPclient(updFileServername, updFileUserName, updFilePassword, False)
         AddHandler client.FTPProgress, AddressOf FTPProgresEvent
         For sc = 0 To selecteditems.Length - 1
-            ' Folders go to UploadEntireFolderss, and only plain files get a progress row here. A
+            ' Folders go to UploadEntireFolders, and only plain files get a progress row here. A
             ' path that is neither is skipped without notice.
             If Directory.Exists(selecteditems(sc)) Then
-                UploadEntireFolderss(selecteditems(sc))
+                UploadEntireFolders(selecteditems(sc))
             ElseIf File.Exists(selecteditems(sc)) Then
                 Try
                     ' The progress row must exist before the upload starts, because
                     ' FTPProgresEvent finds it by name. Its columns are 0 name, 1 status, 2
                     ' percent, 3 data read and 4 tab index.
-                    AddProgressBarr(New FileInfo(selecteditems(sc)).Name, "Upload ...", 0, 0, theTabHolder.SelectedTabPageIndex)
+                    AddProgressBar(New FileInfo(selecteditems(sc)).Name, "Upload ...", 0, 0, theTabHolder.SelectedTabPageIndex)
                     ' The remote path is uploadPath plus the bare file name with no separator
                     ' added, so uploadPath must already end in one. For example, "/www/" &
                     ' "a.txt" gives "/www/a.txt".
@@ -259,10 +259,10 @@ Partial Public Class FTPClient
                                         Next
                                     End Sub))
     End Sub
-    Private Delegate Sub AddProgresBarrDelegate(ByVal fileordir As String, ByVal statusText As String, ByVal percents As Long, ByVal dataread As Long, ByVal index As Integer)
-    Private Sub AddProgressBarr(ByVal fileordir As String, ByVal statusText As String, ByVal percents As Long, ByVal dataread As Long, ByVal index As Integer)
+    Private Delegate Sub AddProgressBarDelegate(ByVal fileordir As String, ByVal statusText As String, ByVal percents As Long, ByVal dataread As Long, ByVal index As Integer)
+    Private Sub AddProgressBar(ByVal fileordir As String, ByVal statusText As String, ByVal percents As Long, ByVal dataread As Long, ByVal index As Integer)
         If Me.InvokeRequired Then
-            Dim d As New AddProgresBarrDelegate(AddressOf AddProgressBarr)
+            Dim d As New AddProgressBarDelegate(AddressOf AddProgressBar)
             Me.Invoke(d, New Object() {fileordir, statusText, percents, dataread, index})
         Else
             Dim newitem As ListViewItem
@@ -311,7 +311,7 @@ Partial Public Class FTPClient
                     Dim l1 As ListView = CType(ctr, ListView)
                     ' This must stay paired with the AddHandler in TurnOnAfterRenameFile. An extra
                     ' AddHandler with no matching removal makes a double-click fire twice.
-                    RemoveHandler l1.DoubleClick, AddressOf listView_DoubleClickk
+                    RemoveHandler l1.DoubleClick, AddressOf ServerFiles_DoubleClick
                 End If
             End If
         Next
@@ -337,7 +337,7 @@ Partial Public Class FTPClient
             If ctr.GetType() Is GetType(ListView) Then
                 If ctr.Name.StartsWith("ServerFiles") Then
                     Dim l1 As ListView = CType(ctr, ListView)
-                    AddHandler l1.DoubleClick, AddressOf listView_DoubleClickk
+                    AddHandler l1.DoubleClick, AddressOf ServerFiles_DoubleClick
                 End If
             End If
         Next
