@@ -192,9 +192,9 @@ Partial Public Class FTPClient
         Else
 
 
-            Dim ServerMovePath As String = String.Empty
-            Dim ServerRestoreFolder As String = String.Empty
-            Dim ServerRestorePassword As String = String.Empty
+            Dim hostname As String = String.Empty
+            Dim username As String = String.Empty
+            Dim password As String = String.Empty
             Dim targetFolder As String = String.Empty
             ' The last exact ComboBoxEdit found in a PanelControl on the tab supplies the remote
             ' folder. Subclasses do not match because the type test is exact.
@@ -222,14 +222,14 @@ Partial Public Class FTPClient
 
                 If details.GetType Is GetType(System.Windows.Forms.ListView) Then
                     If details.Name.StartsWith("Credentials") Then
-                        ServerMovePath = CType(details, System.Windows.Forms.ListView).Items(0).SubItems(0).Text
-                        ServerRestoreFolder = CType(details, System.Windows.Forms.ListView).Items(0).SubItems(1).Text
-                        ServerRestorePassword = CType(details, System.Windows.Forms.ListView).Items(0).SubItems(2).Text
+                        hostname = CType(details, System.Windows.Forms.ListView).Items(0).SubItems(0).Text
+                        username = CType(details, System.Windows.Forms.ListView).Items(0).SubItems(1).Text
+                        password = CType(details, System.Windows.Forms.ListView).Items(0).SubItems(2).Text
                     End If
                 End If
             Next
 
-            Dim MyFTP As New Utilities.FTP.FTPclient(ServerMovePath, ServerRestoreFolder, ServerRestorePassword, False)
+            Dim MyFTP As New Utilities.FTP.FTPclient(hostname, username, password, False)
 
             AddHandler MyFTP.FTPProgress, AddressOf MyFTP_FTPProgress
 
@@ -307,9 +307,9 @@ Partial Public Class FTPClient
         Else
 
 
-            Dim ServerMovePath As String = String.Empty
-            Dim ServerRestoreFolder As String = String.Empty
-            Dim ServerRestorePassword As String = String.Empty
+            Dim hostname As String = String.Empty
+            Dim username As String = String.Empty
+            Dim password As String = String.Empty
             Dim targetFolder As String = String.Empty
             For Each pan As Control In theTabHolder.SelectedTabPage.Controls
 
@@ -331,14 +331,14 @@ Partial Public Class FTPClient
 
                 If details.GetType Is GetType(System.Windows.Forms.ListView) Then
                     If details.Name.StartsWith("Credentials") Then
-                        ServerMovePath = CType(details, System.Windows.Forms.ListView).Items(0).SubItems(0).Text
-                        ServerRestoreFolder = CType(details, System.Windows.Forms.ListView).Items(0).SubItems(1).Text
-                        ServerRestorePassword = CType(details, System.Windows.Forms.ListView).Items(0).SubItems(2).Text
+                        hostname = CType(details, System.Windows.Forms.ListView).Items(0).SubItems(0).Text
+                        username = CType(details, System.Windows.Forms.ListView).Items(0).SubItems(1).Text
+                        password = CType(details, System.Windows.Forms.ListView).Items(0).SubItems(2).Text
                     End If
                 End If
             Next
 
-            Dim MyFTP As New Utilities.FTP.FTPclient(ServerMovePath, ServerRestoreFolder, ServerRestorePassword, False)
+            Dim MyFTP As New Utilities.FTP.FTPclient(hostname, username, password, False)
 
             AddHandler MyFTP.FTPProgress, AddressOf MyFTP_FTPProgress
 

@@ -179,14 +179,14 @@ Partial Public Class FTPClient
             End If
         Next
 
-        Dim cap As String
+        Dim currentPage As String
 
         ' Tab pages are matched by Name, so a page sharing the selected page's name stays enabled.
-        cap = (CType(theTabHolder.SelectedTabPage, System.Windows.Forms.Control).Name)
+        currentPage = (CType(theTabHolder.SelectedTabPage, System.Windows.Forms.Control).Name)
 
         For Each control As Control In theTabHolder.TabPages
             If control.GetType Is GetType(DevExpress.XtraTab.XtraTabPage) Then
-                If CType(control, XtraTabPage).Name <> cap Then CType(control, XtraTabPage).PageEnabled = False
+                If CType(control, XtraTabPage).Name <> currentPage Then CType(control, XtraTabPage).PageEnabled = False
             End If
         Next
 
@@ -382,13 +382,13 @@ Partial Public Class FTPClient
             End If
         Next
 
-        Dim cap As String
+        Dim currentPage As String
 
-        cap = (CType(theTabHolder.SelectedTabPage, System.Windows.Forms.Control).Name)
+        currentPage = (CType(theTabHolder.SelectedTabPage, System.Windows.Forms.Control).Name)
 
         For Each control As Control In theTabHolder.TabPages
             If control.GetType Is GetType(DevExpress.XtraTab.XtraTabPage) Then
-                If CType(control, XtraTabPage).Name <> cap Then CType(control, XtraTabPage).PageEnabled = False
+                If CType(control, XtraTabPage).Name <> currentPage Then CType(control, XtraTabPage).PageEnabled = False
             End If
         Next
     End Sub

@@ -503,12 +503,12 @@ Partial Public Class FTPClient
             Next
 
             ' The rows are copied first, since each one is removed in the loop.
-            For Each abc As ListViewItem In New ArrayList(ListView1.Items)
+            For Each row As ListViewItem In New ArrayList(ListView1.Items)
                 ' The tab must be switched before GetCredentialsForUploadFile, because it
                 ' reads the selected tab. The text in column 4 is converted implicitly to the
                 ' index. Both run on the window's thread, which owns the tabs.
                 Me.Invoke(New MethodInvoker(Sub()
-                                                theTabHolder.SelectedTabPageIndex = abc.SubItems(4).Text
+                                                theTabHolder.SelectedTabPageIndex = row.SubItems(4).Text
 
                                                 GetCredentialsForUploadFile()
                                             End Sub))
@@ -517,10 +517,10 @@ Partial Public Class FTPClient
                 ' The remote name is updFilePath plus the row's file name, e.g. "/www/" and
                 ' "a.zip" give "/www/a.zip". The existence check skips files the aborted upload
                 ' never created.
-                If ftp.FtpFileExists(updFilePath + abc.SubItems(0).Text) = True Then
-                    ftp.FtpDelete(updFilePath + abc.SubItems(0).Text)
+                If ftp.FtpFileExists(updFilePath + row.SubItems(0).Text) = True Then
+                    ftp.FtpDelete(updFilePath + row.SubItems(0).Text)
                 End If
-                Me.Invoke(New MethodInvoker(Sub() ListView1.Items.Remove(abc)))
+                Me.Invoke(New MethodInvoker(Sub() ListView1.Items.Remove(row)))
 
                 ' refresh
                 Dim m_oListing As FTPdirectory = ftp.ListDirectoryDetail(updFilePath, False)

@@ -26,13 +26,13 @@ Imports FtpUpgradeKit.Utilities.FTP
 Partial Public Class FTPClient
     Inherits DevExpress.XtraEditors.XtraForm
     Private Sub SaveLanguage(ByVal lang As String)
-        Dim mssearv As StreamWriter
-        mssearv = File.CreateText(Application.StartupPath + "/Language.txt")
-        mssearv.Write(lang)
-        mssearv.Flush()
-        mssearv.Close()
-        mssearv.Dispose()
-        mssearv = Nothing
+        Dim sw As StreamWriter
+        sw = File.CreateText(Application.StartupPath + "/Language.txt")
+        sw.Write(lang)
+        sw.Flush()
+        sw.Close()
+        sw.Dispose()
+        sw = Nothing
     End Sub
 
     Private Sub mnuLanguageEnglish_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles mnuLanguageEnglish.ItemClick
@@ -257,10 +257,10 @@ Partial Public Class FTPClient
             End If
         Next
 
-        Dim fFolderName As String = theTabHolder.SelectedTabPage.Name
+        Dim currentPage As String = theTabHolder.SelectedTabPage.Name
         For Each pageCtrl As Control In theTabHolder.TabPages
             If pageCtrl.GetType Is GetType(XtraTabPage) Then
-                If CType(pageCtrl, XtraTabPage).Name <> fFolderName Then
+                If CType(pageCtrl, XtraTabPage).Name <> currentPage Then
                     CType(pageCtrl, XtraTabPage).PageEnabled = False
                 End If
             End If
@@ -339,11 +339,11 @@ Partial Public Class FTPClient
             End If
         Next
 
-        Dim fFolderName As String = theTabHolder.SelectedTabPage.Name
+        Dim currentPage As String = theTabHolder.SelectedTabPage.Name
 
         For Each pageCtrl As Control In theTabHolder.TabPages
             If pageCtrl.GetType Is GetType(XtraTabPage) Then
-                If Not CType(pageCtrl, XtraTabPage).Name = fFolderName Then
+                If Not CType(pageCtrl, XtraTabPage).Name = currentPage Then
 
                     CType(pageCtrl, XtraTabPage).PageEnabled = False
                 End If
@@ -386,9 +386,9 @@ Partial Public Class FTPClient
         For Each ctrl As Control In theTabHolder.SelectedTabPage.Controls
             If ctrl.GetType Is GetType(System.Windows.Forms.ListView) Then
                 If ctrl.Name.StartsWith("Credentials") Then
-                    cnhPermServer = CType(ctrl, ListView).Items(0).SubItems(0).Text
-                    cnhPermUser = CType(ctrl, ListView).Items(0).SubItems(1).Text
-                    cnhPermPass = CType(ctrl, ListView).Items(0).SubItems(2).Text
+                    chnPermServer = CType(ctrl, ListView).Items(0).SubItems(0).Text
+                    chnPermUser = CType(ctrl, ListView).Items(0).SubItems(1).Text
+                    chnPermPass = CType(ctrl, ListView).Items(0).SubItems(2).Text
                 End If
             End If
         Next
@@ -398,7 +398,7 @@ Partial Public Class FTPClient
                 For Each k As Control In c.Controls
                     If k.GetType Is GetType(DevExpress.XtraEditors.ComboBoxEdit) Then
                         chnPermSemiTarget = CType(k, DevExpress.XtraEditors.ComboBoxEdit).Text
-                        cnhPermTarget = CType(k, DevExpress.XtraEditors.ComboBoxEdit).Text + PublicVariables.strFFname
+                        chnPermTarget = CType(k, DevExpress.XtraEditors.ComboBoxEdit).Text + PublicVariables.strFFname
                     End If
                 Next
 
@@ -411,8 +411,8 @@ Partial Public Class FTPClient
             ' The tab is read and locked on the window's thread, which owns its controls.
             Me.Invoke(New MethodInvoker(AddressOf GetCredentialsAndPath))
             Me.Invoke(New MethodInvoker(AddressOf StartChangingPermission))
-            ChangePermission(cnhPermServer, cnhPermUser, cnhPermPass, System.Convert.ToInt32(logintracktxtPort.EditValue.ToString()), cnhPermTarget, PublicVariables.intCommand, False)
-            Dim tempPermFTPClient As New FtpUpgradeKit.Utilities.FTP.FTPclient(cnhPermServer, cnhPermUser, cnhPermPass, False)
+            ChangePermission(chnPermServer, chnPermUser, chnPermPass, System.Convert.ToInt32(logintracktxtPort.EditValue.ToString()), chnPermTarget, PublicVariables.intCommand, False)
+            Dim tempPermFTPClient As New FtpUpgradeKit.Utilities.FTP.FTPclient(chnPermServer, chnPermUser, chnPermPass, False)
             Dim Permlist As FTPdirectory = tempPermFTPClient.ListDirectoryDetail(chnPermSemiTarget, False)
             RefreshListAfterChangedPermission(Permlist)
 
@@ -438,8 +438,8 @@ Partial Public Class FTPClient
             For Each c As Control In theTabHolder.SelectedTabPage.Controls
                 If c.GetType Is GetType(ListView) Then
                     If c.Name.StartsWith("ServerFiles") Then
-                        cnhPermList = CType(c, ListView)
-                        cnhPermList.Items.Clear()
+                        chnPermList = CType(c, ListView)
+                        chnPermList.Items.Clear()
                     End If
                 End If
             Next
@@ -447,7 +447,7 @@ Partial Public Class FTPClient
             If (list.GetFiles().Count > 0) OrElse (list.GetDirectories.Count > 0) Then
 
                 For Each dir As FTPfileInfo In list.GetDirectories
-                    lvitem = cnhPermList.Items.Add(dir.Filename, 0)
+                    lvitem = chnPermList.Items.Add(dir.Filename, 0)
                     lvitem.SubItems.Add(Format(dir.Size, "##0 Bytes"))
                     lvitem.SubItems.Add("Folder")
                     lvitem.SubItems.Add(dir.FileDateTime)
@@ -457,7 +457,7 @@ Partial Public Class FTPClient
                 For Each fil As FTPfileInfo In list.GetFiles
                     If fil.Extension = Nothing Then
                         ImageList1.Images.Add(New Bitmap(My.Resources.Encrypted24))
-                        lvitem = cnhPermList.Items.Add(fil.Filename, iImg)
+                        lvitem = chnPermList.Items.Add(fil.Filename, iImg)
                         lvitem.SubItems.Add(Format(fil.Size / 1024, "#,##0 KB"))
                         lvitem.SubItems.Add("File")
                         lvitem.SubItems.Add(fil.FileDateTime)
@@ -465,7 +465,7 @@ Partial Public Class FTPClient
                         iImg = iImg + 1
                     Else
                         ImageList1.Images.Add(New Bitmap(IconHandler.IconHandler.IconFromExtension(fil.Extension, IconSize.Large).ToBitmap))
-                        lvitem = cnhPermList.Items.Add(fil.Filename, iImg)
+                        lvitem = chnPermList.Items.Add(fil.Filename, iImg)
                         lvitem.SubItems.Add(Format(fil.Size / 1024, "#,##0 KB"))
                         lvitem.SubItems.Add("File")
                         lvitem.SubItems.Add(fil.FileDateTime)

@@ -114,8 +114,8 @@ Partial Public Class FTPClient
 
             ' A new client is built from the login fields on every listing, so it always uses
             ' whatever those fields hold at that moment.
-            Dim ftpSecureClient As New Utilities.FTP.FTPclient(CStr(logintrackComboURL.EditValue), CStr(logintracktxtUsername.EditValue), CStr(logintracktxtPassword.EditValue), False)
-            ListAllFiles(ftpSecureClient, path)
+            Dim client As New Utilities.FTP.FTPclient(CStr(logintrackComboURL.EditValue), CStr(logintracktxtUsername.EditValue), CStr(logintracktxtPassword.EditValue), False)
+            ListAllFiles(client, path)
 
         Catch ex As WebException
             ' A DNS failure is reported as a bad address. Every other web failure is reported as a

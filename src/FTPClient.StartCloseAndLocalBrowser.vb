@@ -24,7 +24,7 @@ Partial Public Class FTPClient
     ''' </summary>
     Shared Event1 As New ManualResetEvent(True)
     Public Shared title As String = String.Empty
-    Private b As MemoryStream
+    Private bannerStream As MemoryStream
 #End Region
 
 #Region "EXIT OR CLOSE"
@@ -222,12 +222,12 @@ Partial Public Class FTPClient
             ' nothing to load; the next timer tick picks one again.
             If cmbAffiliate.EditValue Is Nothing Then Exit Sub
             ' The download runs before the InvokeRequired check, so it happens on the worker
-            ' thread started by cmbAffiliate_EditValueChanged. b keeps the bytes until the
+            ' thread started by cmbAffiliate_EditValueChanged. bannerStream keeps the bytes until the
             ' UI-thread branch uses them and resets it to Nothing.
-            If b Is Nothing Then
+            If bannerStream Is Nothing Then
                 Dim dataClient As New WebClient()
                 Dim buffer As Byte() = dataClient.DownloadData(cmbAffiliate.EditValue.ToString)
-                b = New MemoryStream(buffer)
+                bannerStream = New MemoryStream(buffer)
             End If
 
             If Me.InvokeRequired Then
@@ -249,15 +249,15 @@ Partial Public Class FTPClient
 
                         pbAffiliate.Visible = False
                     End If
-                    b = Nothing
+                    bannerStream = Nothing
                     Exit Sub
                 Else
                     If swfHolder.Visible = True Then
                         swfHolder.Visible = False
                         pbAffiliate.Visible = True
                     End If
-                    pbAffiliate.Image = New Bitmap(CType(b, Stream))
-                    b = Nothing
+                    pbAffiliate.Image = New Bitmap(CType(bannerStream, Stream))
+                    bannerStream = Nothing
                 End If
             End If
         Catch exWebException As WebException
@@ -319,23 +319,23 @@ Partial Public Class FTPClient
             ' The customer ID goes in as a parameter, not as text inside the SQL.
             PublicVariables.da.SelectCommand.Parameters.AddWithValue("@CustomerID", custID)
             PublicVariables.da.Fill(dtCmb)
-            Dim sculptColumn1 As New DevExpress.XtraEditors.Controls.LookUpColumnInfo
-            sculptColumn1.Caption = "Title"
+            Dim titleColumn As New DevExpress.XtraEditors.Controls.LookUpColumnInfo
+            titleColumn.Caption = "Title"
             ' Field names are taken by position, so they follow the column order of the SELECT
             ' above.
-            sculptColumn1.FieldName = dtCmb.Columns(0).ColumnName
-            cmbAffiliate.Properties.Columns.Add(sculptColumn1)
+            titleColumn.FieldName = dtCmb.Columns(0).ColumnName
+            cmbAffiliate.Properties.Columns.Add(titleColumn)
 
-            Dim sculptColumn2 As New DevExpress.XtraEditors.Controls.LookUpColumnInfo
-            sculptColumn2.Caption = "Image"
-            sculptColumn2.FieldName = dtCmb.Columns(1).ColumnName
-            cmbAffiliate.Properties.Columns.Add(sculptColumn2)
+            Dim imageColumn As New DevExpress.XtraEditors.Controls.LookUpColumnInfo
+            imageColumn.Caption = "Image"
+            imageColumn.FieldName = dtCmb.Columns(1).ColumnName
+            cmbAffiliate.Properties.Columns.Add(imageColumn)
 
-            Dim sculptColumn3 As New DevExpress.XtraEditors.Controls.LookUpColumnInfo
-            sculptColumn3.Caption = "URL"
-            sculptColumn3.FieldName = dtCmb.Columns(2).ColumnName
-            sculptColumn3.Visible = False
-            cmbAffiliate.Properties.Columns.Add(sculptColumn3)
+            Dim urlColumn As New DevExpress.XtraEditors.Controls.LookUpColumnInfo
+            urlColumn.Caption = "URL"
+            urlColumn.FieldName = dtCmb.Columns(2).ColumnName
+            urlColumn.Visible = False
+            cmbAffiliate.Properties.Columns.Add(urlColumn)
 
             cmbAffiliate.Properties.DisplayMember = "AffiliateTitle"
             ' EditValue is the Image column, so it is the address LoadImage downloads and the text

@@ -317,10 +317,10 @@ Partial Public Class FTPClient
         Next
         ' Tabs are matched by Name, so any tab that shares the selected tab's Name also stays
         ' enabled.
-        Dim passit As String = theTabHolder.SelectedTabPage.Name
+        Dim currentPage As String = theTabHolder.SelectedTabPage.Name
         For Each ctr As Control In CType(theTabHolder.TabPages, XtraTabPageCollection)
             If ctr.GetType() Is GetType(XtraTabPage) Then
-                If Not CType(ctr, XtraTabPage).Name = passit Then
+                If Not CType(ctr, XtraTabPage).Name = currentPage Then
                     CType(ctr, XtraTabPage).PageEnabled = False
                 End If
             End If
@@ -386,9 +386,9 @@ Partial Public Class FTPClient
         ' last one wins.
         For Each ctr As Control In theTabHolder.SelectedTabPage.Controls
             If ctr.GetType() Is GetType(PanelControl) Then
-                For Each bla As Control In ctr.Controls
-                    If bla.GetType() Is GetType(ComboBoxEdit) Then
-                        renFilePath = CType(bla, ComboBoxEdit).Text
+                For Each ctl As Control In ctr.Controls
+                    If ctl.GetType() Is GetType(ComboBoxEdit) Then
+                        renFilePath = CType(ctl, ComboBoxEdit).Text
                     End If
                 Next
             End If
@@ -510,9 +510,9 @@ Partial Public Class FTPClient
         Next
         For Each ctr As Control In theTabHolder.SelectedTabPage.Controls
             If ctr.GetType() Is GetType(PanelControl) Then
-                For Each bla As Control In ctr.Controls
-                    If bla.GetType() Is GetType(ComboBoxEdit) Then
-                        delFilePath = CType(bla, ComboBoxEdit).Text
+                For Each ctl As Control In ctr.Controls
+                    If ctl.GetType() Is GetType(ComboBoxEdit) Then
+                        delFilePath = CType(ctl, ComboBoxEdit).Text
                     End If
                 Next
             End If

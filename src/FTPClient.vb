@@ -210,11 +210,11 @@ Partial Class FTPClient
     Private fsOutput As FileStream
 
     '-----------------------------------------PERMISSIONS
-    Private cnhPermList As ListView
-    Private cnhPermServer As String
-    Private cnhPermUser As String
-    Private cnhPermPass As String
-    Private cnhPermTarget As String
+    Private chnPermList As ListView
+    Private chnPermServer As String
+    Private chnPermUser As String
+    Private chnPermPass As String
+    Private chnPermTarget As String
     Private chnPermSemiTarget As String
     Private chnPermThread As Thread
     Private chnPermChmod As Integer

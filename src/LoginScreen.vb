@@ -201,22 +201,22 @@ Public Class LoginScreen
         If File.Exists(Application.StartupPath + "/Credentials.xml") Then
             Try
                 Dim XMLfilepath As String = Path.Combine(Application.StartupPath, "Credentials.xml")
-                Using xtw As New XmlTextReader(XMLfilepath)
-                    xtw.XmlResolver = Nothing
-                    xtw.WhitespaceHandling = WhitespaceHandling.None
+                Using xtr As New XmlTextReader(XMLfilepath)
+                    xtr.XmlResolver = Nothing
+                    xtr.WhitespaceHandling = WhitespaceHandling.None
 
                     'Set startup filtering to read "Credentials" nodes.
-                    While xtw.Name <> "Credentials"
-                        xtw.Read()
+                    While xtr.Name <> "Credentials"
+                        xtr.Read()
                     End While
 
                     'Reads the values into the node Variables. The password is kept protected for this user of the machine.
-                    While xtw.Name = "Credentials"
-                        xtw.ReadStartElement("Credentials")
-                        UsernameTextBox.Text = xtw.ReadElementString("username")
-                        PasswordTextBox.Text = System.Text.Encoding.UTF8.GetString(System.Security.Cryptography.ProtectedData.Unprotect(Convert.FromBase64String(xtw.ReadElementString("password")), Nothing, System.Security.Cryptography.DataProtectionScope.CurrentUser))
+                    While xtr.Name = "Credentials"
+                        xtr.ReadStartElement("Credentials")
+                        UsernameTextBox.Text = xtr.ReadElementString("username")
+                        PasswordTextBox.Text = System.Text.Encoding.UTF8.GetString(System.Security.Cryptography.ProtectedData.Unprotect(Convert.FromBase64String(xtr.ReadElementString("password")), Nothing, System.Security.Cryptography.DataProtectionScope.CurrentUser))
                         checkRemeberMe.Checked = True
-                        xtw.ReadEndElement()
+                        xtr.ReadEndElement()
                     End While
                 End Using
             Catch XMLExc As XmlException
@@ -235,15 +235,15 @@ Public Class LoginScreen
                 Dim XMLfilepath As String = Path.Combine(Application.StartupPath, "Credentials.xml")
                 'Create the XMLdoc.
 
-                Using xparent As XmlWriter = XmlWriter.Create(XMLfilepath)
-                    xparent.WriteStartElement("Credentials")
+                Using xw As XmlWriter = XmlWriter.Create(XMLfilepath)
+                    xw.WriteStartElement("Credentials")
 
-                    xparent.WriteElementString("username", UsernameTextBox.Text)
-                    xparent.WriteElementString("password", Convert.ToBase64String(System.Security.Cryptography.ProtectedData.Protect(System.Text.Encoding.UTF8.GetBytes(PasswordTextBox.Text), Nothing, System.Security.Cryptography.DataProtectionScope.CurrentUser)))
-                    xparent.WriteEndElement()
+                    xw.WriteElementString("username", UsernameTextBox.Text)
+                    xw.WriteElementString("password", Convert.ToBase64String(System.Security.Cryptography.ProtectedData.Protect(System.Text.Encoding.UTF8.GetBytes(PasswordTextBox.Text), Nothing, System.Security.Cryptography.DataProtectionScope.CurrentUser)))
+                    xw.WriteEndElement()
                 End Using
-            Catch FieldAcessException As FieldAccessException
-                MessageBox.Show(FieldAcessException.Source)
+            Catch FieldExc As FieldAccessException
+                MessageBox.Show(FieldExc.Source)
             Catch ex As Exception
                 MessageBox.Show(ex.Message)
             End Try

@@ -46,48 +46,48 @@ Public Class Permissions
     ''' "rwxr-xr-x" gives 400+200+100+40+10+4+1 = 755.
     ''' </summary>
     Private Sub AssignPermissionsToCheckBoxes()
-        Dim strOOwnerExecute As String = strPermFormat.Substring(0, 1)
-        If strOOwnerExecute = "r" Then
+        Dim strOwnerRead As String = strPermFormat.Substring(0, 1)
+        If strOwnerRead = "r" Then
             chkOwnerRead.Checked = True
             txtNumValue.Text = Integer.Parse(txtNumValue.Text) + Integer.Parse(chkOwnerRead.Tag.ToString)
         End If
 
-        Dim strOOwnerWrite As String = strPermFormat.Substring(1, 1)
-        If strOOwnerWrite = "w" Then
+        Dim strOwnerWrite As String = strPermFormat.Substring(1, 1)
+        If strOwnerWrite = "w" Then
             chkOwnerWrite.Checked = True
             txtNumValue.Text = Integer.Parse(txtNumValue.Text) + Integer.Parse(chkOwnerWrite.Tag.ToString)
         End If
 
-        Dim strOOwnerRead As String = strPermFormat.Substring(2, 1)
-        If strOOwnerRead = "x" Then
+        Dim strOwnerExecute As String = strPermFormat.Substring(2, 1)
+        If strOwnerExecute = "x" Then
             chkOwnerExecute.Checked = True
             txtNumValue.Text = Integer.Parse(txtNumValue.Text) + Integer.Parse(chkOwnerExecute.Tag.ToString)
         End If
 
 
-        Dim strOGroupExecute As String = strPermFormat.Substring(3, 1)
-        If strOGroupExecute = "r" Then
+        Dim strGroupRead As String = strPermFormat.Substring(3, 1)
+        If strGroupRead = "r" Then
             chkGroupRead.Checked = True
             txtNumValue.Text = Integer.Parse(txtNumValue.Text) + Integer.Parse(chkGroupRead.Tag.ToString)
         End If
 
 
-        Dim strOGroupWrite As String = strPermFormat.Substring(4, 1)
-        If strOGroupWrite = "w" Then
+        Dim strGroupWrite As String = strPermFormat.Substring(4, 1)
+        If strGroupWrite = "w" Then
             chkGroupWrite.Checked = True
             txtNumValue.Text = Integer.Parse(txtNumValue.Text) + Integer.Parse(chkGroupWrite.Tag.ToString)
         End If
 
 
-        Dim strOGroupRead As String = strPermFormat.Substring(5, 1)
-        If strOGroupRead = "x" Then
+        Dim strGroupExecute As String = strPermFormat.Substring(5, 1)
+        If strGroupExecute = "x" Then
             chkGroupExecute.Checked = True
             txtNumValue.Text = Integer.Parse(txtNumValue.Text) + Integer.Parse(chkGroupExecute.Tag.ToString)
         End If
 
 
-        Dim strWorldExecute As String = strPermFormat.Substring(6, 1)
-        If strWorldExecute = "r" Then
+        Dim strWorldRead As String = strPermFormat.Substring(6, 1)
+        If strWorldRead = "r" Then
             chkWorldRead.Checked = True
             txtNumValue.Text = Integer.Parse(txtNumValue.Text) + Integer.Parse(chkWorldRead.Tag.ToString)
         End If
@@ -100,8 +100,8 @@ Public Class Permissions
         End If
 
 
-        Dim strWorldRead As String = strPermFormat.Substring(8, 1)
-        If strWorldRead = "x" Then
+        Dim strWorldExecute As String = strPermFormat.Substring(8, 1)
+        If strWorldExecute = "x" Then
             chkWorldExecute.Checked = True
             txtNumValue.Text = Integer.Parse(txtNumValue.Text) + Integer.Parse(chkWorldExecute.Tag.ToString)
         End If
