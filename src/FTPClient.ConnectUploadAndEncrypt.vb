@@ -112,7 +112,7 @@ Partial Public Class FTPClient
             Dim myfile As FileInfo
             For Each myfile In myfolder.GetFiles
 
-                MyFTP.UploadWithPercentage(New FileInfo(myfile.FullName), targetFolder & "/" & myfile.Name.ToString)
+                MyFTP.UploadWithPercentage(New FileInfo(myfile.FullName), targetFolder & "/" & myfile.Name)
 
             Next
 
@@ -132,7 +132,7 @@ Partial Public Class FTPClient
 
             For Each myfile In myfolder.GetFiles
 
-                MyFTP.UploadWithPercentage(New FileInfo(myfile.FullName), targetFolder & "/" & myfile.Name.ToString)
+                MyFTP.UploadWithPercentage(New FileInfo(myfile.FullName), targetFolder & "/" & myfile.Name)
 
             Next
 
@@ -408,7 +408,7 @@ Partial Public Class FTPClient
         If lv1.SelectedItems.Count > 0 Then
 
             ' This is set before the loop so UploadEntireFolder sees it.
-            targetFolder = CType(cmbCurrentPath, DevExpress.XtraEditors.ComboBoxEdit).Text
+            targetFolder = cmbCurrentPath.Text
 
             Try
 
@@ -582,7 +582,7 @@ Partial Public Class FTPClient
 
             ' This must be set before UploadEntireFolder runs, because that method reads this
             ' field as the remote parent.
-            targetFolder = CType(cmbCurrentPath, DevExpress.XtraEditors.ComboBoxEdit).Text
+            targetFolder = cmbCurrentPath.Text
 
             For Each uploadfile In directoryCollection
 
@@ -704,7 +704,7 @@ Partial Public Class FTPClient
 
         If lvRemote.SelectedItems.Count > 0 Then
 
-            targetFolder = CType(cmbCurrentPath, DevExpress.XtraEditors.ComboBoxEdit).Text
+            targetFolder = cmbCurrentPath.Text
 
 
             Try
@@ -739,7 +739,7 @@ Partial Public Class FTPClient
 
                                     'yung user na ang mag ddecide kung san nya ba isesave yung cinmopy nyang file
 
-                                    targetFolder = CType(cmbCurrentPath, DevExpress.XtraEditors.ComboBoxEdit).Text
+                                    targetFolder = cmbCurrentPath.Text
 
                                     BeginInvoke(CallListViewDownloadFixer)
 

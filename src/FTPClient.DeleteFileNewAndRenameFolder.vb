@@ -11,7 +11,7 @@ Partial Public Class FTPClient
         Try
             Dim ftpclient As New Utilities.FTP.FTPclient(Me.delFileServername, Me.delFileUserName, Me.delFilePassword, False)
 
-            For Each ctl As Control In CType(theTabHolder.SelectedTabPage, System.Windows.Forms.Control).Controls
+            For Each ctl As Control In theTabHolder.SelectedTabPage.Controls
                 If ctl.GetType Is GetType(ListView) Then
                     If ctl.Name.StartsWith("ServerFiles") Then
 
@@ -38,7 +38,7 @@ Partial Public Class FTPClient
 
             ' On the window's thread, which owns the lists, tabs and buttons.
             Me.Invoke(New MethodInvoker(Sub()
-                                            For Each ctl As Control In CType(theTabHolder.SelectedTabPage, System.Windows.Forms.Control).Controls
+                                            For Each ctl As Control In theTabHolder.SelectedTabPage.Controls
                                                 If ctl.GetType Is GetType(ListView) Then
                                                     If ctl.Name.StartsWith("ServerFiles") Then
                                                         ' This re-adds the double-click handler that was removed when the action
@@ -84,7 +84,7 @@ Partial Public Class FTPClient
 
             ' Every "ServerFiles" list on the selected tab is cleared, but only the last one found
             ' is refilled.
-            For Each ctl As Control In CType(theTabHolder.SelectedTabPage, System.Windows.Forms.Control).Controls
+            For Each ctl As Control In theTabHolder.SelectedTabPage.Controls
                 If ctl.GetType Is GetType(ListView) Then
                     If ctl.Name.StartsWith("ServerFiles") Then
                         Me.delFileListview = CType(ctl, ListView)
@@ -171,7 +171,7 @@ Partial Public Class FTPClient
         Me.logintrackbtnGo.Enabled = False
         Me.submenuConnect.Enabled = False
 
-        For Each ctl As Control In CType(theTabHolder.SelectedTabPage, System.Windows.Forms.Control).Controls
+        For Each ctl As Control In theTabHolder.SelectedTabPage.Controls
             If ctl.GetType Is GetType(ListView) Then
                 If ctl.Name.StartsWith("ServerFiles") Then
                     RemoveHandler CType(ctl, ListView).DoubleClick, AddressOf ServerFiles_DoubleClick
@@ -182,7 +182,7 @@ Partial Public Class FTPClient
         Dim currentPage As String
 
         ' Tab pages are matched by Name, so a page sharing the selected page's name stays enabled.
-        currentPage = (CType(theTabHolder.SelectedTabPage, System.Windows.Forms.Control).Name)
+        currentPage = theTabHolder.SelectedTabPage.Name
 
         For Each control As Control In theTabHolder.TabPages
             If control.GetType Is GetType(DevExpress.XtraTab.XtraTabPage) Then
@@ -201,7 +201,7 @@ Partial Public Class FTPClient
         Me.logintrackbtnGo.Enabled = True
         Me.submenuConnect.Enabled = True
 
-        For Each ctl As Control In CType(theTabHolder.SelectedTabPage, System.Windows.Forms.Control).Controls
+        For Each ctl As Control In theTabHolder.SelectedTabPage.Controls
             If ctl.GetType Is GetType(ListView) Then
                 If ctl.Name.StartsWith("ServerFiles") Then
                     AddHandler CType(ctl, ListView).DoubleClick, AddressOf ServerFiles_DoubleClick
@@ -226,7 +226,7 @@ Partial Public Class FTPClient
     ''' </summary>
     Private Sub GetCredentialsForNewFolder()
 
-        For Each ctl As Control In CType(theTabHolder.SelectedTabPage, System.Windows.Forms.Control).Controls
+        For Each ctl As Control In theTabHolder.SelectedTabPage.Controls
             If ctl.GetType Is GetType(ListView) Then
                 If ctl.Name.StartsWith("Credentials") Then
                     Me.newFolderServername = CType(ctl, ListView).Items(0).SubItems(0).Text
@@ -239,7 +239,7 @@ Partial Public Class FTPClient
 
         ' The current server path is the text of a combo box inside a panel on the selected tab.
         ' If more than one matches, the last one wins.
-        For Each ctl As Control In CType(theTabHolder.SelectedTabPage, System.Windows.Forms.Control).Controls
+        For Each ctl As Control In theTabHolder.SelectedTabPage.Controls
             If ctl.GetType Is GetType(PanelControl) Then
                 For Each ctl1 As Control In ctl.Controls
                     If ctl1.GetType Is GetType(ComboBoxEdit) Then
@@ -308,7 +308,7 @@ Partial Public Class FTPClient
             Me.Invoke(New RefreshListAfterCreatingNewFolderDelegate(AddressOf RefreshListAfterCreatingNewFolder), args)
         Else
 
-            For Each ctl As Control In CType(theTabHolder.SelectedTabPage, System.Windows.Forms.Control).Controls
+            For Each ctl As Control In theTabHolder.SelectedTabPage.Controls
                 If ctl.GetType Is GetType(ListView) Then
                     If ctl.Name.StartsWith("ServerFiles") Then
                         Me.newFolderListview = CType(ctl, ListView)
@@ -374,7 +374,7 @@ Partial Public Class FTPClient
         Me.logintrackbtnGo.Enabled = False
         Me.submenuConnect.Enabled = False
 
-        For Each ctl As Control In CType(theTabHolder.SelectedTabPage, System.Windows.Forms.Control).Controls
+        For Each ctl As Control In theTabHolder.SelectedTabPage.Controls
             If ctl.GetType Is GetType(ListView) Then
                 If ctl.Name.StartsWith("ServerFiles") Then
                     RemoveHandler CType(ctl, ListView).DoubleClick, AddressOf ServerFiles_DoubleClick
@@ -384,7 +384,7 @@ Partial Public Class FTPClient
 
         Dim currentPage As String
 
-        currentPage = (CType(theTabHolder.SelectedTabPage, System.Windows.Forms.Control).Name)
+        currentPage = theTabHolder.SelectedTabPage.Name
 
         For Each control As Control In theTabHolder.TabPages
             If control.GetType Is GetType(DevExpress.XtraTab.XtraTabPage) Then
@@ -398,7 +398,7 @@ Partial Public Class FTPClient
         Me.logintrackbtnGo.Enabled = True
         Me.submenuConnect.Enabled = True
 
-        For Each ctl As Control In CType(theTabHolder.SelectedTabPage, System.Windows.Forms.Control).Controls
+        For Each ctl As Control In theTabHolder.SelectedTabPage.Controls
             If ctl.GetType Is GetType(ListView) Then
                 If ctl.Name.StartsWith("ServerFiles") Then
                     AddHandler CType(ctl, ListView).DoubleClick, AddressOf ServerFiles_DoubleClick
@@ -422,7 +422,7 @@ Partial Public Class FTPClient
     Private Function GetCredentialsForRenameFolder() As Boolean
         Me.renFolderTarget = Nothing
 
-        For Each ctl As Control In CType(theTabHolder.SelectedTabPage, System.Windows.Forms.Control).Controls
+        For Each ctl As Control In theTabHolder.SelectedTabPage.Controls
             If ctl.GetType Is GetType(ListView) Then
                 If ctl.Name.StartsWith("Credentials") Then
                     Me.renFolderServername = CType(ctl, ListView).Items(0).SubItems(0).Text
@@ -454,7 +454,7 @@ Partial Public Class FTPClient
         Next
 
 
-        For Each ctl As Control In CType(theTabHolder.SelectedTabPage, System.Windows.Forms.Control).Controls
+        For Each ctl As Control In theTabHolder.SelectedTabPage.Controls
             If ctl.GetType Is GetType(PanelControl) Then
                 For Each ctl1 As Control In ctl.Controls
                     If ctl1.GetType Is GetType(ComboBoxEdit) Then
@@ -520,7 +520,7 @@ Partial Public Class FTPClient
             Me.Invoke(New RefreshListAfterRenameFolderDelegate(AddressOf RefreshListAfterRenameFolder), args)
         Else
 
-            For Each ctl As Control In CType(theTabHolder.SelectedTabPage, System.Windows.Forms.Control).Controls
+            For Each ctl As Control In theTabHolder.SelectedTabPage.Controls
                 If ctl.GetType Is GetType(ListView) Then
                     If ctl.Name.StartsWith("ServerFiles") Then
                         Me.renFolderListview = CType(ctl, ListView)

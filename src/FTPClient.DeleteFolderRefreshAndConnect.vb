@@ -27,7 +27,7 @@ Partial Public Class FTPClient
         toolBarConnect.Enabled = False
         logintrackbtnGo.Enabled = False
         submenuConnect.Enabled = False
-        For Each C As Control In CType(Me.theTabHolder.SelectedTabPage, XtraTabPage).Controls
+        For Each C As Control In Me.theTabHolder.SelectedTabPage.Controls
             If C.GetType Is GetType(ListView) AndAlso C.Name.StartsWith("ServerFiles") Then
                 ' Must stay paired with the AddHandler in TurnOnAfterDeleteFolder. Calling one
                 ' without the other leaves the double-click handler detached or attached twice, so
@@ -35,7 +35,7 @@ Partial Public Class FTPClient
                 RemoveHandler CType(C, ListView).DoubleClick, AddressOf ServerFiles_DoubleClick
             End If
         Next
-        Dim currentpage As String = CType(Me.theTabHolder.SelectedTabPage, XtraTabPage).Name
+        Dim currentpage As String = Me.theTabHolder.SelectedTabPage.Name
         For Each C As Control In Me.theTabHolder.TabPages
             If C.GetType Is GetType(XtraTabPage) AndAlso CType(C, XtraTabPage).Name <> currentpage Then
                 CType(C, XtraTabPage).PageEnabled = False
@@ -50,7 +50,7 @@ Partial Public Class FTPClient
         toolBarConnect.Enabled = True
         logintrackbtnGo.Enabled = True
         submenuConnect.Enabled = True
-        For Each C As Control In CType(Me.theTabHolder.SelectedTabPage, XtraTabPage).Controls
+        For Each C As Control In Me.theTabHolder.SelectedTabPage.Controls
             If C.GetType Is GetType(ListView) AndAlso C.Name.StartsWith("ServerFiles") Then
                 AddHandler CType(C, ListView).DoubleClick, AddressOf ServerFiles_DoubleClick
             End If
@@ -68,14 +68,14 @@ Partial Public Class FTPClient
     ''' last one wins.
     ''' </summary>
     Private Sub GetCredentialsForDeleteFolder()
-        For Each c As Control In CType(Me.theTabHolder.SelectedTabPage, XtraTabPage).Controls
+        For Each c As Control In Me.theTabHolder.SelectedTabPage.Controls
             If c.GetType Is GetType(ListView) AndAlso c.Name.StartsWith("Credentials") Then
                 delFolderServername = CType(c, ListView).Items(0).SubItems(0).Text
                 delFolderUserName = CType(c, ListView).Items(0).SubItems(1).Text
                 delFolderPassword = CType(c, ListView).Items(0).SubItems(2).Text
             End If
         Next
-        For Each c As Control In CType(Me.theTabHolder.SelectedTabPage, XtraTabPage).Controls
+        For Each c As Control In Me.theTabHolder.SelectedTabPage.Controls
             If c.GetType Is GetType(PanelControl) Then
                 For Each cc As Control In c.Controls
                     If cc.GetType Is GetType(ComboBoxEdit) Then
@@ -111,7 +111,7 @@ Partial Public Class FTPClient
     Private Sub DeleteFolderAndListTheFiles()
         Try
             Dim client As New Utilities.FTP.FTPclient(delFolderServername, delFolderUserName, delFolderPassword, False)
-            For Each c As Control In CType(Me.theTabHolder.SelectedTabPage, XtraTabPage).Controls
+            For Each c As Control In Me.theTabHolder.SelectedTabPage.Controls
                 If c.GetType Is GetType(ListView) AndAlso c.Name.StartsWith("ServerFiles") Then
                     ' lvitem is the shared form field, so this loop overwrites whatever it held. The
                     ' selected rows are read on the window's thread, which owns the list.
@@ -169,7 +169,7 @@ Partial Public Class FTPClient
             Dim d As New RefreshListAfterDeleteFolderDelegate(AddressOf RefreshListAfterDeleteFolder)
             Me.Invoke(d, New Object() {list})
         Else
-            For Each c As Control In CType(Me.theTabHolder.SelectedTabPage, XtraTabPage).Controls
+            For Each c As Control In Me.theTabHolder.SelectedTabPage.Controls
                 If c.GetType Is GetType(ListView) AndAlso c.Name.StartsWith("ServerFiles") Then
                     delFolderListview = CType(c, ListView)
                     delFolderListview.Items.Clear()
@@ -232,14 +232,14 @@ Partial Public Class FTPClient
 #Region " ##### Bottone Refresh ###################################################### "
 
     Private Sub RetrieveData()
-        For Each c As Control In CType(Me.theTabHolder.SelectedTabPage, XtraTabPage).Controls
+        For Each c As Control In Me.theTabHolder.SelectedTabPage.Controls
             If c.GetType Is GetType(ListView) AndAlso c.Name.StartsWith("Credentials") Then
                 m_Servername = CType(c, ListView).Items(0).SubItems(0).Text
                 m_UserName = CType(c, ListView).Items(0).SubItems(1).Text
                 m_Password = CType(c, ListView).Items(0).SubItems(2).Text
             End If
         Next
-        For Each c As Control In CType(Me.theTabHolder.SelectedTabPage, XtraTabPage).Controls
+        For Each c As Control In Me.theTabHolder.SelectedTabPage.Controls
             If c.GetType Is GetType(PanelControl) Then
                 For Each cc As Control In c.Controls
                     If cc.GetType Is GetType(ComboBoxEdit) Then
@@ -280,7 +280,7 @@ Partial Public Class FTPClient
             Dim d As New RefreshListDelegate(AddressOf RefreshList)
             Me.Invoke(d, New Object() {list})
         Else
-            For Each c As Control In CType(Me.theTabHolder.SelectedTabPage, XtraTabPage).Controls
+            For Each c As Control In Me.theTabHolder.SelectedTabPage.Controls
                 If c.GetType Is GetType(ListView) AndAlso c.Name.StartsWith("ServerFiles") Then
                     m_Listview = CType(c, ListView)
                     m_Listview.Items.Clear()

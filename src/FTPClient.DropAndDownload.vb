@@ -51,7 +51,7 @@ Partial Public Class FTPClient
          ' The progress row must be the first row in ListView1, because FTPDragProgresEvent only
          ' ever writes to item 0.
          DragAddProgressBar(myFiles.Name, "Upload ...", 0, 0, theTabHolder.SelectedTabPageIndex)
-         ftp.UploadWithPercentage(New FileInfo(myFiles.FullName), ftpDir & "/" & myFiles.Name.ToString)
+         ftp.UploadWithPercentage(New FileInfo(myFiles.FullName), ftpDir & "/" & myFiles.Name)
 
          ' On the window's thread, which owns the list.
          Me.Invoke(New MethodInvoker(Sub()

@@ -160,16 +160,6 @@ Partial Public Class FTPClient
             csCryptoStream.Close()
             fsInput.Close()
             fsOutput.Close()
-            Dim fsifinfoo As System.IO.FileInfo
-            Dim fsofinfoo As System.IO.FileInfo
-            If Direction = CryptoAction.ActionEncrypt Then
-                fsifinfoo = New System.IO.FileInfo(strInputFile)
-            End If
-
-            If Direction = CryptoAction.ActionDecrypt Then
-                fsofinfoo = New System.IO.FileInfo(strInputFile)
-            End If
-            Dim fCRLF As String = vbCrLf
 
         Catch exFNF As Exception When Err.Number = 53
             MsgBox("Please check to make sure the path and filenameare correct and if the file exists.", _
@@ -595,8 +585,7 @@ Partial Public Class FTPClient
             If ll.GetType Is GetType(System.Windows.Forms.ListView) Then
                 If ll.Name.StartsWith("ServerFiles") Then
                     Dim info As ListViewHitTestInfo = CType(ll, ListView).HitTest(e.X, e.Y)
-                    Dim item As New ListViewItem
-                    item = info.Item
+                    Dim item As ListViewItem = info.Item
                     ' Released over empty space, there is no row to show.
                     If item IsNot Nothing Then MessageBox.Show(item.SubItems(0).Text)
                 End If

@@ -73,7 +73,7 @@ Partial Public Class FTPClient
                     If aCont.GetType Is GetType(PanelControl) Then
                         For Each aCont2 As Control In CType(aCont, PanelControl).Controls
                             If aCont2.GetType Is GetType(ComboBoxEdit) Then
-                                lastPart = CType(aCont2, TextEdit).Text
+                                lastPart = aCont2.Text
                             End If
 
                         Next
@@ -256,7 +256,7 @@ Partial Public Class FTPClient
                         swfHolder.Visible = False
                         pbAffiliate.Visible = True
                     End If
-                    pbAffiliate.Image = New Bitmap(CType(bannerStream, Stream))
+                    pbAffiliate.Image = New Bitmap(bannerStream)
                     bannerStream = Nothing
                 End If
             End If
@@ -546,8 +546,8 @@ Partial Public Class FTPClient
 
     Private Sub lv1_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lv1.VisibleChanged
         If lv1.Visible Then
-            SystemImageListManager.SetListViewImageList(CType(lv1, ListView), True, False)
-            SystemImageListManager.SetListViewImageList(CType(lv1, ListView), False, False)
+            SystemImageListManager.SetListViewImageList(lv1, True, False)
+            SystemImageListManager.SetListViewImageList(lv1, False, False)
 
         End If
     End Sub

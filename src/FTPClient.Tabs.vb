@@ -219,7 +219,7 @@ Partial Public Class FTPClient
                             ' Size is shown in whole kilobytes with group separators. For example,
                             ' 1,536,000 bytes is 1500 KB and shows as "1,500 KB", and 1500 bytes
                             ' is about 1.46 KB and shows as "1 KB". A size of 0 shows "0 KB".
-                            lvitem.SubItems.Add(Format(CDbl((file).Size / 1024), "#,##0 KB"))
+                            lvitem.SubItems.Add(Format(file.Size / 1024, "#,##0 KB"))
                             lvitem.SubItems.Add("File")
                             lvitem.SubItems.Add(file.FileDateTime)
                             lvitem.SubItems.Add(file.Permission)
@@ -227,7 +227,7 @@ Partial Public Class FTPClient
                         Else
                             Me.ImageList1.Images.Add(New Bitmap(IconHandler.IconHandler.IconFromExtension(file.Extension, IconHandler.IconSize.Large).ToBitmap()))
                             lvitem = fieldList.Items.Add(file.Filename, iImg)
-                            lvitem.SubItems.Add(Format(CDbl((file).Size / 1024), "#,##0 KB"))
+                            lvitem.SubItems.Add(Format(file.Size / 1024, "#,##0 KB"))
                             lvitem.SubItems.Add("File")
                             lvitem.SubItems.Add(file.FileDateTime)
                             lvitem.SubItems.Add(file.Permission)
@@ -250,8 +250,7 @@ Partial Public Class FTPClient
                 GetON()
 
             Catch ex As WebException
-                Dim my_wbEx As System.Net.WebException = ex
-                If my_wbEx.Status = System.Net.WebExceptionStatus.NameResolutionFailure Then
+                If ex.Status = System.Net.WebExceptionStatus.NameResolutionFailure Then
                     ' At this point the selected page is the one just added, so disposing it
                     ' removes the tab for the failed server.
                     theTabHolder.TabPages(theTabHolder.SelectedTabPageIndex).Dispose()
@@ -425,14 +424,14 @@ Partial Public Class FTPClient
                                     If file.Extension = Nothing Then
                                         Me.ImageList1.Images.Add(New Bitmap(My.Resources.Encrypted24))
                                         lvitem = DirectCast(ctl, ListView).Items.Add(file.Filename, iImg)
-                                        lvitem.SubItems.Add(Format(CDbl((file).Size / 1024), "#,##0 KB"))
+                                        lvitem.SubItems.Add(Format(file.Size / 1024, "#,##0 KB"))
                                         lvitem.SubItems.Add("File")
                                         lvitem.SubItems.Add(file.FileDateTime)
                                         iImg = iImg + 1
                                     Else
                                         Me.ImageList1.Images.Add(New Bitmap(IconHandler.IconHandler.IconFromExtension(file.Extension, IconHandler.IconSize.Large).ToBitmap()))
                                         lvitem = DirectCast(ctl, ListView).Items.Add(file.Filename, iImg)
-                                        lvitem.SubItems.Add(Format(CDbl((file).Size / 1024), "#,##0 KB"))
+                                        lvitem.SubItems.Add(Format(file.Size / 1024, "#,##0 KB"))
                                         lvitem.SubItems.Add("File")
                                         lvitem.SubItems.Add(file.FileDateTime)
                                         iImg = iImg + 1
@@ -446,8 +445,7 @@ Partial Public Class FTPClient
             Next
 
         Catch ex As WebException
-            Dim my_wbEx As System.Net.WebException = ex
-            If my_wbEx.Status = System.Net.WebExceptionStatus.NameResolutionFailure Then
+            If ex.Status = System.Net.WebExceptionStatus.NameResolutionFailure Then
                 MessageBox.Show("Please enter correct FTP Server address")
             Else
                 MessageBox.Show("Please check your username and pasword")
@@ -526,8 +524,7 @@ Partial Public Class FTPClient
 
             ListAllFiles(ftp, "/")
         Catch ex As System.Net.WebException
-            Dim my_wbEx As System.Net.WebException = ex
-            If my_wbEx.Status = System.Net.WebExceptionStatus.NameResolutionFailure Then
+            If ex.Status = System.Net.WebExceptionStatus.NameResolutionFailure Then
                 MessageBox.Show("Please enter correct FTP Server address")
             Else
                 MessageBox.Show("Please check your username and pasword")

@@ -318,7 +318,7 @@ Partial Public Class FTPClient
         ' Tabs are matched by Name, so any tab that shares the selected tab's Name also stays
         ' enabled.
         Dim currentPage As String = theTabHolder.SelectedTabPage.Name
-        For Each ctr As Control In CType(theTabHolder.TabPages, XtraTabPageCollection)
+        For Each ctr As Control In theTabHolder.TabPages
             If ctr.GetType() Is GetType(XtraTabPage) Then
                 If Not CType(ctr, XtraTabPage).Name = currentPage Then
                     CType(ctr, XtraTabPage).PageEnabled = False
@@ -342,7 +342,7 @@ Partial Public Class FTPClient
             End If
         Next
         ' Every disabled tab is re-enabled, whatever disabled it.
-        For Each ctr As Control In CType(theTabHolder.TabPages, XtraTabPageCollection)
+        For Each ctr As Control In theTabHolder.TabPages
             If ctr.GetType() Is GetType(XtraTabPage) Then
                 If CType(ctr, XtraTabPage).PageEnabled = False Then
                     CType(ctr, XtraTabPage).PageEnabled = True
@@ -361,9 +361,9 @@ Partial Public Class FTPClient
         For Each ctr As Control In theTabHolder.SelectedTabPage.Controls
             If ctr.GetType() Is GetType(ListView) Then
                 If ctr.Name.StartsWith("Credentials") Then
-                    renFileServername = (CType(ctr, ListView).Items(0).SubItems(0).Text)
-                    renFileUserName = (CType(ctr, ListView).Items(0).SubItems(1).Text)
-                    renFilePassword = (CType(ctr, ListView).Items(0).SubItems(2).Text)
+                    renFileServername = CType(ctr, ListView).Items(0).SubItems(0).Text
+                    renFileUserName = CType(ctr, ListView).Items(0).SubItems(1).Text
+                    renFilePassword = CType(ctr, ListView).Items(0).SubItems(2).Text
                 End If
                 If ctr.GetType() Is GetType(ListView) Then
                     If ctr.Name.StartsWith("ServerFiles") Then
@@ -502,9 +502,9 @@ Partial Public Class FTPClient
         For Each ctr As Control In theTabHolder.SelectedTabPage.Controls
             If ctr.GetType() Is GetType(ListView) Then
                 If ctr.Name.StartsWith("Credentials") Then
-                    delFileServername = (CType(ctr, ListView).Items(0).SubItems(0).Text)
-                    delFileUserName = (CType(ctr, ListView).Items(0).SubItems(1).Text)
-                    delFilePassword = (CType(ctr, ListView).Items(0).SubItems(2).Text)
+                    delFileServername = CType(ctr, ListView).Items(0).SubItems(0).Text
+                    delFileUserName = CType(ctr, ListView).Items(0).SubItems(1).Text
+                    delFilePassword = CType(ctr, ListView).Items(0).SubItems(2).Text
                 End If
             End If
         Next
