@@ -101,7 +101,7 @@ Public Class BesideProgram
     End Sub
 End Class
 
-''' <summary>Jobs 1 to 6: the login window.</summary>
+''' <summary>The login window.</summary>
 Public Class LoginTests
     Inherits BesideProgram
 
@@ -113,7 +113,7 @@ Public Class LoginTests
     End Sub
 
     <Fact>
-    Public Sub Job1_MemberLoginOpensMainWindowAndIsTracked()
+    Public Sub MemberLoginOpensMainWindowAndIsTracked()
         Dim appName As String = CStr(QueryScalar("SELECT ApplicationName FROM Members WHERE CustomerUserName=?p", "demo"))
         Dim nick As String = CStr(QueryScalar("SELECT CustomerNickName FROM Members WHERE CustomerUserName=?p", "demo"))
         Dim before As Long = CountLogins(nick)
@@ -132,7 +132,7 @@ Public Class LoginTests
     End Sub
 
     <Fact>
-    Public Sub Job2_TrialLoginOpensTrialWindowWithoutTracking()
+    Public Sub TrialLoginOpensTrialWindowWithoutTracking()
         Dim before As Long = CountLogins("Trial user")
         Dim f As LoginScreen = OpenLogin()
         TryLogin(f, " trial ", "123")
@@ -145,7 +145,7 @@ Public Class LoginTests
     End Sub
 
     <Fact>
-    Public Sub Job3_EmptyUserNameOrPasswordIsRefused()
+    Public Sub EmptyUserNameOrPasswordIsRefused()
         Dim f As LoginScreen = OpenLogin()
         TryLogin(f, "  ", "demo")
         TryLogin(f, "demo", "")
@@ -157,7 +157,7 @@ Public Class LoginTests
     End Sub
 
     <Fact>
-    Public Sub Job3_WrongCredentialsClearTheBoxesAndTheThirdTryExits()
+    Public Sub WrongCredentialsClearTheBoxesAndTheThirdTryExits()
         Dim s As Form = Sentinel()
         Dim f As LoginScreen = OpenLogin()
         For attempt As Integer = 1 To 2
@@ -175,7 +175,7 @@ Public Class LoginTests
     End Sub
 
     <Fact>
-    Public Sub Job3_BannedMemberIsToldAndTheProgramExits()
+    Public Sub BannedMemberIsToldAndTheProgramExits()
         Dim before As Long = CountLogins("Banned")
         Dim s As Form = Sentinel()
         Dim f As LoginScreen = OpenLogin()
@@ -189,7 +189,7 @@ Public Class LoginTests
     End Sub
 
     <Fact>
-    Public Sub Job4_RememberMeWritesCredentialsThatFillTheNextLogin()
+    Public Sub RememberMeWritesCredentialsThatFillTheNextLogin()
         Dim f As LoginScreen = OpenLogin()
         Field(Of CheckBox)(f, "checkRemeberMe").Checked = True
         TryLogin(f, "trial", "123")
@@ -213,7 +213,7 @@ Public Class LoginTests
     End Sub
 
     <Fact>
-    Public Sub Job5_CancelExits()
+    Public Sub CancelExits()
         Dim s As Form = Sentinel()
         Dim f As LoginScreen = OpenLogin()
         Field(Of Button)(f, "Cancel").PerformClick()
@@ -226,7 +226,7 @@ Public Class LoginTests
     End Sub
 
     <Fact>
-    Public Sub Job6_LoginTextsFollowTheSavedLanguage()
+    Public Sub LoginTextsFollowTheSavedLanguage()
         File.WriteAllText(PathOf("Language.txt"), "fr")
         Dim f As LoginScreen = OpenLogin()
         Assert.Equal("Connexion", Field(Of Button)(f, "Login").Text)

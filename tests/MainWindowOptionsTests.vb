@@ -5,12 +5,12 @@ Imports DevExpress.XtraEditors
 Imports FtpUpgradeKit
 Imports FtpUpgradeKit.Utilities
 
-''' <summary>Jobs 24 to 29 of JOBS.md and the window's start (issue 8): options, help, affiliates, exit and what is kept.</summary>
+''' <summary>The main window's start, options, help, affiliates, exit and what is kept.</summary>
 Public Class MainWindowOptionsTests
     Inherits MainWindowFixture
 
     <Fact>
-    Public Sub Job24_EachLanguageChangesMenuAndToolBarTextsAtOnceAndIsKept()
+    Public Sub EachLanguageChangesMenuAndToolBarTextsAtOnceAndIsKept()
         Dim f As FTPClient = OpenMain()
         For Each language As String() In {({"mnuLanguageFrench", "fr", "Fichier", "Connexion"}), ({"mnuLanguageGerman", "de", "Datei", "Verbinden"}),
                                           ({"mnuLanguageItalian", "it", "File", "Connetti"}), ({"mnuLanguageMacedonian", "mk", "Датотека", "Поврзи"}),
@@ -25,7 +25,7 @@ Public Class MainWindowOptionsTests
     End Sub
 
     <Fact>
-    Public Sub Job25_ThemeSetsTheSkinAndIsKept()
+    Public Sub ThemeSetsTheSkinAndIsKept()
         Dim f As FTPClient = OpenMain()
         Click(f, "mnuThemeCaramel")
         Assert.Equal("Caramel", UserLookAndFeel.Default.SkinName)
@@ -36,7 +36,7 @@ Public Class MainWindowOptionsTests
     End Sub
 
     <Fact>
-    Public Sub Job26_ViewMenuSetsTheViewOfTheRemoteList()
+    Public Sub ViewMenuSetsTheViewOfTheRemoteList()
         Dim f As FTPClient = OpenMain()
         Click(f, "submenuList")
         Connect(f, "127.0.0.1" & Remote())
@@ -48,7 +48,7 @@ Public Class MainWindowOptionsTests
     End Sub
 
     <Fact>
-    Public Sub Job27_AboutShowsTheProgramAndUpgradeAndRebrandingOpenTheMembersAddresses()
+    Public Sub AboutShowsTheProgramAndUpgradeAndRebrandingOpenTheMembersAddresses()
         Dim about As String = Nothing
         AnswerDialogs(DialogResult.OK, Sub(d) about = Field(Of Control)(d, "lblProductName").Text & " " & Field(Of Control)(d, "lblVersion").Text)
         Dim f As FTPClient = OpenMain()
@@ -65,7 +65,7 @@ Public Class MainWindowOptionsTests
     End Sub
 
     <Fact>
-    Public Sub Job28_AffiliateBannersShowRotateGoToTheFlashHolderAndOpenTheirUrl()
+    Public Sub AffiliateBannersShowRotateGoToTheFlashHolderAndOpenTheirUrl()
         Dim f As FTPClient = OpenMain()
         Dim banner As PictureBox = Field(Of PictureBox)(f, "pbAffiliate")
         Dim affiliates As LookUpEdit = Field(Of LookUpEdit)(f, "cmbAffiliate")
@@ -93,7 +93,7 @@ Public Class MainWindowOptionsTests
 
     ''' <summary>Banners that can't be had: with the members database out of reach, or with every banner's image missing.</summary>
     <Fact>
-    Public Sub Job28_WithoutItsBannersTheWindowOpensAndStays()
+    Public Sub WithoutTheAffiliateBannersTheWindowOpensAndStays()
         Dim members As MySql.Data.MySqlClient.MySqlConnection = PublicVariables.mysqlcon
         Dim f As FTPClient
         PublicVariables.mysqlcon = New MySql.Data.MySqlClient.MySqlConnection(New MySql.Data.MySqlClient.MySqlConnectionStringBuilder(members.ConnectionString) With {.Port = 1}.ConnectionString)
@@ -126,7 +126,7 @@ Public Class MainWindowOptionsTests
     End Function
 
     <Fact>
-    Public Sub Job29_ExitSavesTheOpenConnectionsAndTheNextStartReopensThem()
+    Public Sub ExitSavesTheOpenConnectionsAndTheNextStartReopensThem()
         Dim one As String = Remote(), two As String = Remote()
         Directory.CreateDirectory(FtpRoot & one & "sub")
         File.WriteAllText(FtpRoot & one & "sub/in.txt", "in")
@@ -165,7 +165,7 @@ Public Class MainWindowOptionsTests
     End Sub
 
     <Fact>
-    Public Sub Job29_ClosingWhileUploadingAsksNoKeepsItOpenYesDeletesTheHalfSentFileAndCloses()
+    Public Sub ClosingWhileUploadingAsksNoKeepsItOpenYesDeletesTheHalfSentFileAndCloses()
         Dim folder As String = Remote()
         Dim f As FTPClient = OpenMain()
         Connect(f, "127.0.0.1" & folder)
@@ -191,7 +191,7 @@ Public Class MainWindowOptionsTests
     End Sub
 
     <Fact>
-    Public Sub Issue8_StartRestoresLanguageSkinAndSavedConnections()
+    Public Sub StartRestoresLanguageSkinAndSavedConnections()
         Dim folder As String = Remote()
         File.WriteAllText(FtpRoot & folder & "kept.txt", "k")
         File.WriteAllText(Beside("Language.txt"), "de")

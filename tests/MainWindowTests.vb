@@ -270,12 +270,12 @@ Public MustInherit Class MainWindowFixture
     End Function
 End Class
 
-''' <summary>Jobs 7 to 23 of JOBS.md: browsing, connecting, transfers and the remote file and folder commands.</summary>
+''' <summary>The main window: browsing, connecting, transfers and the remote file and folder commands.</summary>
 Public Class MainWindowTests
     Inherits MainWindowFixture
 
     <Fact>
-    Public Sub Job07_LocalFolderListsItsItemsAndOpensThemOnDoubleClick()
+    Public Sub LocalFolderListsItsItemsAndOpensThemOnDoubleClick()
         Dim dir As String = Local("a.txt", New String("x"c, 5120), "b.txt", "hello", ".hidden", "h")
         File.SetAttributes(Path.Combine(dir, "b.txt"), FileAttributes.ReadOnly)
         Directory.CreateDirectory(Path.Combine(dir, "sub"))
@@ -318,7 +318,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub Job08_GoConnectButtonAndFileConnectEachOpenATabOnTheServerRoot()
+    Public Sub GoConnectButtonAndFileConnectEachOpenATabOnTheServerRoot()
         Dim folder As String = Remote()
         Directory.CreateDirectory(FtpRoot & folder & "sub")
         File.WriteAllText(FtpRoot & folder & "r.txt", "r")
@@ -341,7 +341,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub Job08_EmptyAddressUnknownHostAndWrongPasswordEachGetTheirMessage()
+    Public Sub EmptyAddressUnknownHostAndWrongPasswordEachGetTheirMessage()
         Dim f As FTPClient = OpenMain()
         Click(f, "logintrackbtnGo")
         Assert.Equal({"Please enter the server URL to the Address field"}, Answered.ToArray)
@@ -367,7 +367,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub Job09_EachConnectionHasItsTabAndPickingOnePutsItsLoginBack()
+    Public Sub EachConnectionHasItsTabAndPickingOnePutsItsLoginBack()
         Dim one As String = Remote(), two As String = Remote()
         Dim f As FTPClient = OpenMain()
         Connect(f, "127.0.0.1" & one)
@@ -389,7 +389,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub Job10_DoubleClickEntersAFolderAndUpGoesBack()
+    Public Sub DoubleClickEntersAFolderAndUpGoesBack()
         Dim folder As String = Remote()
         Directory.CreateDirectory(FtpRoot & folder & "sub/deeper")
         File.WriteAllText(FtpRoot & folder & "sub/x.txt", "x")
@@ -411,7 +411,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub Job11_RefreshFromToolBarFileMenuAndContextMenuRelistsTheServer()
+    Public Sub RefreshFromToolBarFileMenuAndContextMenuRelistsTheServer()
         Dim folder As String = Remote()
         Dim f As FTPClient = OpenMain()
         Connect(f, "127.0.0.1" & folder)
@@ -423,7 +423,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub Job12_UploadFromArrowToolBarAndFileMenuWithProgressRows()
+    Public Sub UploadFromArrowToolBarAndFileMenuWithProgressRows()
         Dim folder As String = Remote()
         Dim dir As String = Local("m.txt", "menu", "t.txt", "tool")
         File.WriteAllBytes(Path.Combine(dir, "big.bin"), Enumerable.Range(0, 1 << 20).Select(Function(i) CByte(i Mod 251)).ToArray)
@@ -458,7 +458,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub Job13_TickedBoxUploadsTheFileEncryptedWithTheMembersKey()
+    Public Sub TickedBoxUploadsTheFileEncryptedWithTheMembersKey()
         Dim folder As String = Remote()
         Dim dir As String = Local("secret.txt", "the plain content of a secret file")
         Dim f As FTPClient = OpenMain()
@@ -490,7 +490,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub Job14_FilesAndFoldersDroppedOnTheRemoteListAreUploaded()
+    Public Sub FilesAndFoldersDroppedOnTheRemoteListAreUploaded()
         Dim folder As String = Remote()
         Dim dir As String = Local("drop.txt", "dropped")
         Directory.CreateDirectory(Path.Combine(dir, "tree", "deep"))
@@ -507,7 +507,7 @@ Public Class MainWindowTests
 
     ''' <summary>A folder dropped on a tab that shows a subfolder is uploaded into that subfolder.</summary>
     <Fact>
-    Public Sub Job14_FolderDroppedInsideASubfolderLandsThere()
+    Public Sub FolderDroppedInsideASubfolderLandsThere()
         Dim folder As String = Remote()
         Directory.CreateDirectory(FtpRoot & folder & "sub")
         Dim dir As String = Local()
@@ -524,7 +524,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub Job15_DownloadAsksForEachSelectedFileSavesItAndTheWindowStaysOpen()
+    Public Sub DownloadAsksForEachSelectedFileSavesItAndTheWindowStaysOpen()
         Dim folder As String = Remote()
         Dim dir As String = Local()
         File.WriteAllText(FtpRoot & folder & "one.txt", "first")
@@ -553,7 +553,7 @@ Public Class MainWindowTests
         Assert.Equal({"one.txt", "two.txt"}, Names(ServerList(f)).ToArray)
     End Sub
 
-    ''' <summary>One job of the remote commands: each of the three items, with its dialog answered, then the list.</summary>
+    ''' <summary>One of the remote commands: each of the three items, with its dialog answered, then the list.</summary>
     Private Sub ThroughDialog(ByVal items As String(), ByVal prepare As Action(Of FTPClient, Form, Integer), ByVal done As Func(Of FTPClient, String, Integer, Boolean), Optional ByVal before As Action(Of FTPClient, Integer) = Nothing)
         Dim folder As String = Remote()
         For i As Integer = 0 To 2
@@ -572,14 +572,14 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub Job16_NewFolderFromToolBarFileMenuAndContextMenu()
+    Public Sub NewFolderFromToolBarFileMenuAndContextMenu()
         ThroughDialog({"toolBarNewFolder", "submenuNewFolder", "contextNewFolder"},
                       Sub(f, d, i) Field(Of TextBox)(d, "txtNewFolder").Text = "new" & i,
                       Function(f, root, i) Directory.Exists(root & "new" & i) AndAlso Names(ServerList(f)).Contains("new" & i))
     End Sub
 
     <Fact>
-    Public Sub Job17_RenameFolderFromToolBarFileMenuAndContextMenu()
+    Public Sub RenameFolderFromToolBarFileMenuAndContextMenu()
         ThroughDialog({"toolBarRenameFolder", "submenuRenameFolder", "contextRenameFolder"},
                       Sub(f, d, i) Field(Of TextBox)(d, "txtNewName").Text = "renamed" & i,
                       Function(f, root, i) Directory.Exists(root & "renamed" & i) AndAlso Not Directory.Exists(root & "dir" & i) AndAlso Names(ServerList(f)).Contains("renamed" & i),
@@ -587,7 +587,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub Job18_DeleteFolderFromToolBarFileMenuAndContextMenu()
+    Public Sub DeleteFolderFromToolBarFileMenuAndContextMenu()
         ThroughDialog({"toolBarDeleteFolder", "submenuDeleteFolder", "contextDeleteFolder"},
                       Sub(f, d, i) Assert.IsType(Of DeleteFolderDialog)(d),
                       Function(f, root, i) Not Directory.Exists(root & "dir" & i) AndAlso Not Names(ServerList(f)).Contains("dir" & i),
@@ -595,7 +595,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub Job19_RenameFileFromToolBarFileMenuAndContextMenu()
+    Public Sub RenameFileFromToolBarFileMenuAndContextMenu()
         ThroughDialog({"toolBarRenameFile", "submenuRenameFile", "contextRenameFile"},
                       Sub(f, d, i) Field(Of TextBox)(d, "txtNewName").Text = "renamed" & i & ".txt",
                       Function(f, root, i) File.Exists(root & "renamed" & i & ".txt") AndAlso Not File.Exists(root & "file" & i & ".txt") AndAlso Names(ServerList(f)).Contains("renamed" & i & ".txt"),
@@ -603,7 +603,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub Job20_DeleteFileFromToolBarFileMenuAndContextMenu()
+    Public Sub DeleteFileFromToolBarFileMenuAndContextMenu()
         ThroughDialog({"toolBarDeleteFile", "submenuDeleteFile", "contextDeleteFile"},
                       Sub(f, d, i) Assert.IsType(Of DeleteFileDialog)(d),
                       Function(f, root, i) Not File.Exists(root & "file" & i & ".txt") AndAlso Not Names(ServerList(f)).Contains("file" & i & ".txt"),
@@ -612,7 +612,7 @@ Public Class MainWindowTests
 
     ''' <summary>Cancel in each of the five dialogs puts the window back as it was before the command.</summary>
     <Fact>
-    Public Sub Jobs16To20_CancelInEachDialogLeavesConnectAndDoubleClickWorking()
+    Public Sub CancelInEachDialogLeavesConnectAndDoubleClickWorking()
         Dim folder As String = Remote()
         Directory.CreateDirectory(FtpRoot & folder & "dir")
         File.WriteAllText(FtpRoot & folder & "file.txt", "f")
@@ -639,7 +639,7 @@ Public Class MainWindowTests
 
     ''' <summary>Rename file with a folder selected, or rename folder with nothing selected, sends no rename.</summary>
     <Fact>
-    Public Sub Jobs17And19_RenameWithNoSuitableRowChangesNothingOnTheServer()
+    Public Sub RenameWithNoSuitableRowChangesNothingOnTheServer()
         Dim folder As String = Remote()
         Directory.CreateDirectory(FtpRoot & folder & "dir")
         Dim f As FTPClient = OpenMain()
@@ -657,7 +657,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub Job21_PermissionsShowsTheRightsAndOkChangesThemOnTheServer()
+    Public Sub PermissionsShowsTheRightsAndOkChangesThemOnTheServer()
         Dim folder As String = Remote()
         File.WriteAllText(FtpRoot & folder & "p.txt", "p")
         Process.Start("chmod", "644 " & FtpRoot & folder & "p.txt").WaitForExit()
@@ -688,7 +688,7 @@ Public Class MainWindowTests
     ''' unlocked: Connect and the other tab enabled, no wait cursor, the context menu on, double-click hooked once.
     ''' </summary>
     <Fact>
-    Public Sub Jobs10To21_ARefusalOfTheServerIsShownAndTheWindowUnlocked()
+    Public Sub ARefusalOfTheServerIsShownAndTheWindowUnlocked()
         Dim folder As String = Remote()
         Directory.CreateDirectory(FtpRoot & folder & "dir")
         File.WriteAllText(FtpRoot & folder & "file.txt", "f")
@@ -733,7 +733,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub Job22_DisconnectFromToolBarFileMenuAndContextMenuClosesTabs()
+    Public Sub DisconnectFromToolBarFileMenuAndContextMenuClosesTabs()
         Dim folder As String = Remote()
         File.WriteAllText(FtpRoot & folder & "row.txt", "r")
         Dim f As FTPClient = OpenMain()
@@ -760,7 +760,7 @@ Public Class MainWindowTests
 
     ''' <summary>A dragged upload alone, then one by the arrow button beside a dragged one: Abort stops them all.</summary>
     <Fact>
-    Public Sub Job23_AbortStopsEveryUploadAndDeletesTheHalfSentFiles()
+    Public Sub AbortStopsEveryUploadAndDeletesTheHalfSentFiles()
         Dim folder As String = Remote()
         Dim f As FTPClient = OpenMain()
         Connect(f, "127.0.0.1" & folder)
